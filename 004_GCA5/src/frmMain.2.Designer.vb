@@ -1,0 +1,52 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents tabSpells As C1.Win.C1Command.C1DockingTabPage
+    Friend WithEvents tabEquipment As C1.Win.C1Command.C1DockingTabPage
+    Friend WithEvents tabTemplates As C1.Win.C1Command.C1DockingTabPage
+    Friend WithEvents usrTraits As GCA5.usrClassicTraitLists
+    Friend WithEvents popupTabTraits As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents popupTraitsTabsAtTop As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents popupTraitsTabsAtBottom As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CharacterToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents toolbitEdit As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents toolbitDecrement As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolbitIncrement As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator13 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents toolbitDelete As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator20 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents toolbitModifiers As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuRightClickEdit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator18 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents toolbitShowHidden As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolbitShowComponents As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator25 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents toolbitUndelete As System.Windows.Forms.ToolStripButton
+    Friend WithEvents usrTraitAttributes As GCA5.usrClassicTraitAttributes
+    Friend WithEvents toolbitOpen As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents mnurightclickModifiers As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolbitNew As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents toolbitNewChoose As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolbitNewDefault As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolbitLibrary As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents toolbitLibrary2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolbitCharLibrary As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents statusSearch As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents C1PrintDocument1 As C1.C1Preview.C1PrintDocument
+    Friend WithEvents splitSheetView As System.Windows.Forms.SplitContainer
+    Friend WithEvents C1PreviewThumbnailView1 As C1.Win.C1Preview.C1PreviewThumbnailView
+    Friend WithEvents splitPreview As System.Windows.Forms.SplitContainer
+    Friend WithEvents PreviewToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents toolbitComboSheets As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents toolbitPreviewZoomOut As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolbitPreviewZoomText As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents toolbitPreviewZoomIn As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator27 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents toolbitPreviewWholePage As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolbitPreviewPageWidth As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator28 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripLabel1 As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents toolbitPreviewPrint As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator29 As System.Windows.Forms.ToolStripSeparator
+End Class

@@ -1,0 +1,65 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents usrSheetViewLibraryList As GCA5.usrLibraryPanel
+    Friend WithEvents toolbitConsoleMode As System.Windows.Forms.ToolStripButton
+    Friend WithEvents C1DockingTabPage5 As C1.Win.C1Command.C1DockingTabPage
+    Friend WithEvents toolbitPreviewLibraryPane As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator19 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents toolbitPreviewThumbsPane As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuRightClickHighlight As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRightClickGMSheet As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRightClickHighlightOn As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRightClickHighlightOff As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRightClickGMSheetOn As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRightClickGMSheetOff As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator30 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuRightClickBonuses As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRightClickBonusesOn As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRightClickBonusesOff As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRightClickParent As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRightClickParentAddTo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRightClickParentAddFlag As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator31 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuRightClickParentRemoveFlag As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRightClickParentRemoveFrom As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator21 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuRightClickNeeds As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRightClickNeedsCheckAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRightClickNeedsCheckSelected As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRightClickComponent As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRightClickComponentEnable As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRightClickComponentDisable As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRightClickCopy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRightClickCopyTraits As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRightClickCopyMods As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRightClickPaste As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator16 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CharTabsImages As System.Windows.Forms.ImageList
+    Friend WithEvents usrCompactViewLibraryList As GCA5.usrLibraryPanel
+    Friend WithEvents toolbitPreviewPageSetup As System.Windows.Forms.ToolStripButton
+    Friend WithEvents usrLogPanel As GCA5.usrLogPanel
+    Friend WithEvents splitViewInfoAndLog As System.Windows.Forms.SplitContainer
+    Friend WithEvents MenuStripMain As System.Windows.Forms.MenuStrip
+    Friend WithEvents menuFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuFileNew As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileNewChoose As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuFileOpen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuFileMRUItems As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuFileClose As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuFileCloseAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents menuFileSave As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuFileSaveAs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuFileSaveAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents menuFilePrint As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuFilePreview As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PrintSetupToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuFilePageSetup As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator22 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents menuFileExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuEdit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UndoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+
+End Class

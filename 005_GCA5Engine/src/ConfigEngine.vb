@@ -1,0 +1,11 @@
+Option Compare Text
+Option Explicit On
+Imports Utilities
+Imports UUSubs
+Partial Public Class ConfigEngine
+
+
+#Region "Interpreting of special symbols"
+#End Region
+
+End Class
