@@ -1,0 +1,15 @@
+Namespace My
+
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute(),
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>
+    Friend Module MySettingsProperty
+
+        <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>
+        Friend ReadOnly Property Settings() As Global.PackageUpdaterElevated.My.MySettings
+            Get
+                Return Global.PackageUpdaterElevated.My.MySettings.Default
+            End Get
+        End Property
+    End Module
+End Namespace
