@@ -126,12 +126,12 @@ Public Class FileTree
     End Function
 
     ''' <summary>
-    ''' "C:\src\a.dll" gives "a.dll"; a name with no "\" is returned whole.
+    ''' "C:\src\a.dll" gives "a.dll"; a name with no path separator is returned whole.
     ''' </summary>
     Public Function FileShortName() As String
         FileShortName = ""
 
-        Dim pos As Integer = InStrRev(Name, "\")
+        Dim pos As Integer = InStrRev(Name, Path.DirectorySeparatorChar)
 
         If pos > 0 Then
             FileShortName = Mid(Name, pos + 1)

@@ -202,7 +202,7 @@ Public Class frmMain
         Dim tempF As FileTree
         Dim curFile As String
         Dim curFolder As String
-        foldernamepoint = InStrRev(path, "\")
+        foldernamepoint = InStrRev(path, IO.Path.DirectorySeparatorChar)
         If foldernamepoint > 0 Then
             foldername = Mid(path, foldernamepoint + 1)
         Else

@@ -109,14 +109,14 @@ Public Class BoxAttackModes_Plugin
 
 #Region " Character Events "
 
-    Public Event CharacterChanged() Implements Interfaces.IUnifiedViewBox.CharacterChanged
-    Public Event ListChanged(ByVal Filter As Integer, ByVal State As Interfaces.BoxFunctionality) Implements Interfaces.IUnifiedViewBox.ListChanged
-    Public Event TraitsSelected() Implements Interfaces.IUnifiedViewBox.TraitsSelected
+    Public Event CharacterChanged(ByVal sender As Interfaces.IUnifiedViewBox) Implements Interfaces.IUnifiedViewBox.CharacterChanged
+    Public Event ListChanged(ByVal TraitType As TraitTypes, ByVal sender As Interfaces.IUnifiedViewBox) Implements Interfaces.IUnifiedViewBox.ListChanged
+    Public Event TraitsSelected(ByVal sender As Interfaces.IUnifiedViewBox) Implements Interfaces.IUnifiedViewBox.TraitsSelected
     ''' <summary>
     ''' Raised when the box asks to span a different number of columns.
     ''' </summary>
-    Public Event SpanChange(ByVal Span As Integer, ByVal ThisChart As Interfaces.IUnifiedViewBox) Implements Interfaces.IUnifiedViewBox.SpanChange
-    Public Event ShowOptions(ByVal ThisChart As Interfaces.IUnifiedViewBox) Implements Interfaces.IUnifiedViewBox.ShowOptions
+    Public Event SpanChange(ByVal columns As Integer, ByVal sender As Interfaces.IUnifiedViewBox) Implements Interfaces.IUnifiedViewBox.SpanChange
+    Public Event ShowOptions(ByVal sender As Interfaces.IUnifiedViewBox) Implements Interfaces.IUnifiedViewBox.ShowOptions
 
 #End Region
 
@@ -204,30 +204,30 @@ Public Class BoxAttackModes_Plugin
         Dim RightCorner As Integer = TheItemWidth - IconWidth
 
         'now just draw that ting.
-        If curItem.get_TagItem("locked") <> "" Then
+        If curItem.TagItem("locked") <> "" Then
             ' Only the first matching state in this chain is drawn, in the order locked, inactive,
             ' keep, linked, linked from.
             myImage = GetResourceImage("list_16_lock")
             ThePoint = New Point(LeftCorner, ItemTopEdge + curY)
             TheGraphic.DrawImage(myImage, New Rectangle(ThePoint.X, ThePoint.Y, myImage.Width, myImage.Height), 0, 0, myImage.Width, myImage.Height, GraphicsUnit.Pixel, Attribs)
-        ElseIf curItem.get_TagItem("inactive") <> "" Then
+        ElseIf curItem.TagItem("inactive") <> "" Then
             myImage = GetResourceImage("list_16_stop")
             ThePoint = New Point(LeftCorner, ItemTopEdge + curY)
             TheGraphic.DrawImage(myImage, New Rectangle(ThePoint.X, ThePoint.Y, myImage.Width, myImage.Height), 0, 0, myImage.Width, myImage.Height, GraphicsUnit.Pixel, Attribs)
-        ElseIf curItem.get_TagItem("keep") <> "" Then
+        ElseIf curItem.TagItem("keep") <> "" Then
             myImage = GetResourceImage("list_16_link")
             ThePoint = New Point(LeftCorner, ItemTopEdge + curY)
             TheGraphic.DrawImage(myImage, New Rectangle(ThePoint.X, ThePoint.Y, myImage.Width, myImage.Height), 0, 0, myImage.Width, myImage.Height, GraphicsUnit.Pixel, Attribs)
-        ElseIf curItem.get_TagItem("linked") <> "" Then
-            If curItem.get_TagItem("linkedname") = "" Then
+        ElseIf curItem.TagItem("linked") <> "" Then
+            If curItem.TagItem("linkedname") = "" Then
                 myImage = GetResourceImage("list_16_link_break")
             Else
                 myImage = GetResourceImage("list_16_link")
             End If
             ThePoint = New Point(LeftCorner, ItemTopEdge + curY)
             TheGraphic.DrawImage(myImage, New Rectangle(ThePoint.X, ThePoint.Y, myImage.Width, myImage.Height), 0, 0, myImage.Width, myImage.Height, GraphicsUnit.Pixel, Attribs)
-        ElseIf curItem.get_TagItem("linkedfrom") <> "" Then
-            If curItem.get_TagItem("brokenlinks") = "" Then
+        ElseIf curItem.TagItem("linkedfrom") <> "" Then
+            If curItem.TagItem("brokenlinks") = "" Then
                 myImage = GetResourceImage("list_16_link")
             Else
                 myImage = GetResourceImage("list_16_link_break")
@@ -237,7 +237,7 @@ Public Class BoxAttackModes_Plugin
         End If
 
         ' The watch icon uses the same slot and is drawn over any state icon.
-        If curItem.get_TagItem("gms") <> "" Then
+        If curItem.TagItem("gms") <> "" Then
             myImage = GetResourceImage("alpha_16_watch")
             ThePoint = New Point(LeftCorner, ItemTopEdge + curY)
             TheGraphic.DrawImage(myImage, New Rectangle(ThePoint.X, ThePoint.Y, myImage.Width, myImage.Height), 0, 0, myImage.Width, myImage.Height, GraphicsUnit.Pixel, Attribs)
@@ -245,7 +245,7 @@ Public Class BoxAttackModes_Plugin
 
         ' Later checks in the right slot paint over earlier ones, so a bundle icon covers any
         ' parent or child icon.
-        If curItem.get_TagItem("isparent") <> "" Then
+        If curItem.TagItem("isparent") <> "" Then
             myImage = GetResourceImage("alpha_16_parent_open")
             ThePoint = New Point(RightCorner, ItemTopEdge + curY)
             TheGraphic.DrawImage(myImage, New Rectangle(ThePoint.X, ThePoint.Y, myImage.Width, myImage.Height), 0, 0, myImage.Width, myImage.Height, GraphicsUnit.Pixel, Attribs)
@@ -259,7 +259,7 @@ Public Class BoxAttackModes_Plugin
             If Not curParent Is Nothing Then
                 ' A child profile of 1 or 2 on the parent chooses the alternates or the
                 ' shared-modifiers icon. Other values draw nothing.
-                Dim ChildType As Integer = Val(curParent.get_TagItem("childprofile"))
+                Dim ChildType As Integer = Val(curParent.TagItem("childprofile"))
                 If ChildType = 1 Then
                     myImage = GetResourceImage("alpha_16_alts")
                     ThePoint = New Point(RightCorner, ItemTopEdge + curY)
@@ -272,7 +272,7 @@ Public Class BoxAttackModes_Plugin
             End If
         End If
 
-        If curItem.get_TagItem("pkids") <> "" Then
+        If curItem.TagItem("pkids") <> "" Then
             myImage = GetResourceImage("alpha_16_bundle")
             ThePoint = New Point(RightCorner, ItemTopEdge + curY)
             TheGraphic.DrawImage(myImage, New Rectangle(ThePoint.X, ThePoint.Y, myImage.Width, myImage.Height), 0, 0, myImage.Width, myImage.Height, GraphicsUnit.Pixel, Attribs)
@@ -566,7 +566,7 @@ Public Class BoxAttackModes_Plugin
     ''' ranged.
     ''' </summary>
     Private Function ValidTrait(ByVal curItem As GCATrait) As Boolean
-        If curItem.get_TagItem("hide") <> "" Then
+        If curItem.TagItem("hide") <> "" Then
             If UIConfig.ShowHidden(curItem.ItemType) = False Then Return False
         End If
 
@@ -684,7 +684,7 @@ Public Class BoxAttackModes_Plugin
                             ' With the option on, a trait that has chardb shows its block score in
                             ' the parenthesis in place of the parry score, e.g. "12 (9)".
                             If ShowShieldBlockAsParry = True Then
-                                If curItem.get_TagItem("chardb") <> "" Then
+                                If curItem.TagItem("chardb") <> "" Then
                                     FieldValue = curItem.DamageModeTagItem(curMode, "charskillscore") & " (" & curItem.DamageModeTagItem(curMode, "charblockscore") & ")"
                                 End If
                             End If
@@ -1440,10 +1440,10 @@ Public Class BoxAttackModes_Plugin
         IsHidden = False
         ' Hidden traits, and inactive ones when the owner grays them out, are drawn with the text
         ' alpha from HiddenItemTransparencyLevel.
-        If curItem.get_TagItem("hide") = "yes" Then
+        If curItem.TagItem("hide") = "yes" Then
             IsHidden = True
         End If
-        If curItem.get_TagItem("inactive") <> "" Then
+        If curItem.TagItem("inactive") <> "" Then
             If RootOwnerChar(curItem).GrayOutInactiveItems Then
                 IsHidden = True
             End If
@@ -1484,7 +1484,7 @@ Public Class BoxAttackModes_Plugin
             MyBrush = New SolidBrush(MyColorProfile.SelectedTraitBackColor)
             MyPen = New Pen(MyColorProfile.SelectedTraitBorderColor)
         Else
-            If curItem.get_TagItem("highlight") <> "" Then
+            If curItem.TagItem("highlight") <> "" Then
 
                 BGColor = MyColorProfile.HightlightedTraitForeColor
                 If EntryIsParent Then
@@ -1492,14 +1492,14 @@ Public Class BoxAttackModes_Plugin
                 End If
 
                 Dim ccToBeDrawn As Color
-                Select Case curItem.get_TagItem("highlight").ToLower
+                Select Case curItem.TagItem("highlight").ToLower
                     Case "yes"
                         ccToBeDrawn = Color.FromName("yellow")
                         ' Highlights are drawn at alpha 100 of 255 so the trait's text stays
                         ' readable over them.
                         ccToBeDrawn = Color.FromArgb(100, ccToBeDrawn)
                     Case Else
-                        ccToBeDrawn = GetColor(curItem.get_TagItem("highlight"))
+                        ccToBeDrawn = GetColor(curItem.TagItem("highlight"))
                         ccToBeDrawn = Color.FromArgb(100, ccToBeDrawn)
                 End Select
                 MyBrush = New SolidBrush(ccToBeDrawn)
@@ -1671,7 +1671,7 @@ Public Class BoxAttackModes_Plugin
             If curField.Data.IDKey = 0 Then Continue For
             If Not SelectedItems.Contains(curField.Data.CollectionKey) Then SelectedItems.Add(curField, curField.data.CollectionKey)
         Next
-        If SelectedItems.Count > 0 Then RaiseEvent TraitsSelected()
+        If SelectedItems.Count > 0 Then RaiseEvent TraitsSelected(Me)
 
     End Sub
 
@@ -2064,7 +2064,7 @@ Public Class BoxAttackModes_Plugin
     End Sub
 
     Private _Title As String = "Melee Attacks"
-    Public Property Title() As String Implements Interfaces.IUnifiedViewBox.Title
+    Public Property Title() As String
         Get
             Return _Title
         End Get
@@ -2074,7 +2074,7 @@ Public Class BoxAttackModes_Plugin
     End Property
 
     Private _ShadeAltLines As Boolean = True
-    Public Property ShadeAltLines() As Boolean Implements Interfaces.IUnifiedViewBox.ShadeAltLines
+    Public Property ShadeAltLines() As Boolean
         Get
             Return _ShadeAltLines
         End Get
@@ -2084,7 +2084,7 @@ Public Class BoxAttackModes_Plugin
     End Property
 
     Private _SubduedTitle As Boolean = False
-    Public Property SubduedTitle() As Boolean Implements Interfaces.IUnifiedViewBox.SubduedTitle
+    Public Property SubduedTitle() As Boolean
         Get
             Return _SubduedTitle
         End Get
@@ -2093,7 +2093,7 @@ Public Class BoxAttackModes_Plugin
         End Set
     End Property
 
-    Public Property ItemType() As Integer Implements Interfaces.IUnifiedViewBox.ItemType
+    Public Property ItemType() As Integer
         Get
             Return WeaponType
         End Get
@@ -2115,7 +2115,7 @@ Public Class BoxAttackModes_Plugin
     End Property
 
     Private _DoubleWidth As Boolean = True
-    Public Property DoubleWidth() As Boolean Implements Interfaces.IUnifiedViewBox.DoubleWidth
+    Public Property DoubleWidth() As Boolean
         Get
             Return _DoubleWidth
         End Get
@@ -2124,13 +2124,13 @@ Public Class BoxAttackModes_Plugin
         End Set
     End Property
 
-    Public ReadOnly Property ColorProfile() As BoxSettingsTraits Implements Interfaces.IUnifiedViewBox.ColorProfile
+    Public ReadOnly Property ColorProfile() As BoxSettingsTraits
         Get
             Return MyColorProfile
         End Get
     End Property
 
-    Public Property ShowGearMenu() As Boolean Implements Interfaces.IUnifiedViewBox.ShowGearMenu
+    Public Property ShowGearMenu() As Boolean
         Get
             Return btnOptions.Visible
         End Get

@@ -134,7 +134,7 @@ Public Class BoxGeneralInfoShell_Plugin
 
     Private MyTitle As String = "General Information"
 
-    Public Property Title() As String Implements Interfaces.IUnifiedViewBox.Title
+    Public Property Title() As String
         Get
             Return MyTitle
         End Get
@@ -210,11 +210,11 @@ Public Class BoxGeneralInfoShell_Plugin
         UsrGeneralInfo.UpdateYourDirtyItems()
     End Sub
 
-    Public Sub Rebuild() Implements Interfaces.IUnifiedViewBox.Rebuild
+    Public Sub Rebuild()
         UsrGeneralInfo.Rebuild()
     End Sub
 
-    Public Sub SetBorder() Implements Interfaces.IUnifiedViewBox.SetBorder
+    Public Sub SetBorder()
         pnlSurface.BackColor = MyColorProfile.BorderColor
     End Sub
 End Class

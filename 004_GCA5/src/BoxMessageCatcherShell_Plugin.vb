@@ -92,11 +92,11 @@ Public Class BoxMessageCatcherShell_Plugin
         pnlSurface.BackColor = MyColorProfile.BorderColor
     End Sub
 
-    Public Event CharacterChanged(ByVal useBox As GCA5.Interfaces.IUnifiedViewBox) Implements GCA5.Interfaces.IUnifiedViewBox.CharacterChanged
-    Public Event ListChanged(ByVal useBox As Interfaces.IUnifiedViewBox) Implements Interfaces.IUnifiedViewBox.ListChanged
-    Public Event TraitsSelected(ByVal useBox As Interfaces.IUnifiedViewBox, ByVal lstTraits As GCA5Engine.SortedTraitCollection) Implements Interfaces.IUnifiedViewBox.TraitsSelected
-    Public Event SpanChange(ByVal useBox As Interfaces.IUnifiedViewBox, ByVal cnt As Integer) Implements Interfaces.IUnifiedViewBox.SpanChange
-    Public Event ShowOptions(ByVal useBox As Interfaces.IUnifiedViewBox, ByVal Options As GCA5Engine.SheetOptionsManager) Implements Interfaces.IUnifiedViewBox.ShowOptions
+    Public Event CharacterChanged(ByVal sender As GCA5.Interfaces.IUnifiedViewBox) Implements GCA5.Interfaces.IUnifiedViewBox.CharacterChanged
+    Public Event ListChanged(ByVal TraitType As TraitTypes, ByVal sender As Interfaces.IUnifiedViewBox) Implements Interfaces.IUnifiedViewBox.ListChanged
+    Public Event TraitsSelected(ByVal sender As Interfaces.IUnifiedViewBox) Implements Interfaces.IUnifiedViewBox.TraitsSelected
+    Public Event SpanChange(ByVal columns As Integer, ByVal sender As Interfaces.IUnifiedViewBox) Implements Interfaces.IUnifiedViewBox.SpanChange
+    Public Event ShowOptions(ByVal sender As Interfaces.IUnifiedViewBox) Implements Interfaces.IUnifiedViewBox.ShowOptions
 
     Public Function PluginName() As String Implements Interfaces.IPluginBase.PluginName
         PluginName = "Message Catcher Box"

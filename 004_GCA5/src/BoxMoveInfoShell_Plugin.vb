@@ -9,11 +9,11 @@ Public Class BoxMoveInfoShell_Plugin : Implements IUnifiedViewBox
     ''' <summary>
     ''' None of these events is raised in this class; they are here only to meet IUnifiedViewBox.
     ''' </summary>
-    Public Event CharacterChanged(ByVal NewCharacter As GCA5Engine.GCACharacter) Implements GCA5.Interfaces.IUnifiedViewBox.CharacterChanged
-    Public Event ListChanged() Implements GCA5.Interfaces.IUnifiedViewBox.ListChanged
-    Public Event TraitsSelected(ByVal Traits As GCA5Engine.SortedTraitCollection) Implements GCA5.Interfaces.IUnifiedViewBox.TraitsSelected
-    Public Event SpanChange(ByVal NewSpan As Integer, ByVal MaxSpan As Integer) Implements GCA5.Interfaces.IUnifiedViewBox.SpanChange
-    Public Event ShowOptions(ByVal Options As GCA5Engine.SheetOptionsManager) Implements GCA5.Interfaces.IUnifiedViewBox.ShowOptions
+    Public Event CharacterChanged(ByVal sender As GCA5.Interfaces.IUnifiedViewBox) Implements GCA5.Interfaces.IUnifiedViewBox.CharacterChanged
+    Public Event ListChanged(ByVal TraitType As TraitTypes, ByVal sender As GCA5.Interfaces.IUnifiedViewBox) Implements GCA5.Interfaces.IUnifiedViewBox.ListChanged
+    Public Event TraitsSelected(ByVal sender As GCA5.Interfaces.IUnifiedViewBox) Implements GCA5.Interfaces.IUnifiedViewBox.TraitsSelected
+    Public Event SpanChange(ByVal columns As Integer, ByVal sender As GCA5.Interfaces.IUnifiedViewBox) Implements GCA5.Interfaces.IUnifiedViewBox.SpanChange
+    Public Event ShowOptions(ByVal sender As GCA5.Interfaces.IUnifiedViewBox) Implements GCA5.Interfaces.IUnifiedViewBox.ShowOptions
 
     Private MyChar As GCACharacter = Nothing
     Private MyColorProfile As New BoxSettingsTraits
@@ -48,7 +48,7 @@ Public Class BoxMoveInfoShell_Plugin : Implements IUnifiedViewBox
 
     Public Property InstanceKey() As String Implements Interfaces.IPlugin.InstanceKey
 
-    Public Sub RebuildDisplay() Implements Interfaces.IPlugin.Rebuild
+    Public Sub RebuildDisplay() Implements Interfaces.IPlugin.RebuildDisplay
         Me.Rebuild()
     End Sub
 
@@ -56,7 +56,7 @@ Public Class BoxMoveInfoShell_Plugin : Implements IUnifiedViewBox
     ''' Refresh, dirty-item updates and list changes all do the same work, passing the update to the
     ''' inner box.
     ''' </summary>
-    Public Sub RefreshDisplay() Implements GCA5.Interfaces.IPlugin.Refresh
+    Public Sub RefreshDisplay() Implements GCA5.Interfaces.IPlugin.RefreshDisplay
         Me.UpdateYourDirtyItems()
     End Sub
 
@@ -135,7 +135,7 @@ Public Class BoxMoveInfoShell_Plugin : Implements IUnifiedViewBox
 
     Public Property ColumnSpan() As Integer = 1 Implements GCA5.Interfaces.IUnifiedViewBox.ColumnSpan
 
-    Public Property Title() As String Implements GCA5.Interfaces.IUnifiedViewBox.Title
+    Public Property Title() As String
         Get
             Return usrMoveInfoBox.Title
         End Get
@@ -145,7 +145,7 @@ Public Class BoxMoveInfoShell_Plugin : Implements IUnifiedViewBox
     End Property
 
 
-    Public Property ShadeAltLines() As Boolean Implements GCA5.Interfaces.IUnifiedViewBox.ShadeAltLines
+    Public Property ShadeAltLines() As Boolean
         Get
             Return usrMoveInfoBox.ShadeAltLines
         End Get

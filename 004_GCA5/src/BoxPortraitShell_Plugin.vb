@@ -21,11 +21,11 @@ Partial Public Class BoxPortraitShell_Plugin
     Private MyBorderWidth As Integer = 5
 
     'Required events
-    Public Event CharacterChanged(ByRef obj As GCACharacter) Implements IUnifiedViewBox.CharacterChanged    'REQUIRED!! Otherwise the window position won't be saved
-    Public Event ListChanged(ByRef obj As IUnifiedViewBox) Implements IUnifiedViewBox.ListChanged           'REQUIRED!! Otherwise no other boxes will be updated when a value changes
-    Public Event TraitsSelected(ByVal obj As SortedTraitCollection) Implements Interfaces.IUnifiedViewBox.TraitsSelected
-    Public Event SpanChange(ByVal obj As IUnifiedViewBox, ByVal NewSpan As Integer) Implements Interfaces.IUnifiedViewBox.SpanChange
-    Public Event ShowOptions(ByVal obj As IUnifiedViewBox) Implements Interfaces.IUnifiedViewBox.ShowOptions
+    Public Event CharacterChanged(ByVal sender As IUnifiedViewBox) Implements IUnifiedViewBox.CharacterChanged    'REQUIRED!! Otherwise the window position won't be saved
+    Public Event ListChanged(ByVal TraitType As TraitTypes, ByVal sender As IUnifiedViewBox) Implements IUnifiedViewBox.ListChanged           'REQUIRED!! Otherwise no other boxes will be updated when a value changes
+    Public Event TraitsSelected(ByVal sender As Interfaces.IUnifiedViewBox) Implements Interfaces.IUnifiedViewBox.TraitsSelected
+    Public Event SpanChange(ByVal columns As Integer, ByVal sender As Interfaces.IUnifiedViewBox) Implements Interfaces.IUnifiedViewBox.SpanChange
+    Public Event ShowOptions(ByVal sender As Interfaces.IUnifiedViewBox) Implements Interfaces.IUnifiedViewBox.ShowOptions
 
     'Name and DESCRIPTION are REQUIRED for the collection of PLUGINS.  If you
     ' are not programming NEW type forms, this is not needed.

@@ -2346,7 +2346,7 @@ Public Class BoxProtection
             TextFormat.Alignment = StringAlignment.Near
             ' FormatFlags None lets the notes wrap across the measured width, the same width
             ' lstShields_MeasureItem used.
-            TextFormat.FormatFlags = StringFormatFlags.None
+            TextFormat.FormatFlags = 0
             nColLeft = ShieldColLefts(0)
             nColWidth = ShieldColWidths(0) + ShieldColWidths(1)
             sText = ArmorItemAsGCATrait.DRNotesText(" • ")

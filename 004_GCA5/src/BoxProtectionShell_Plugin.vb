@@ -13,11 +13,11 @@ Public Class BoxProtectionShell_Plugin
     ''' <summary>Used by the form to determine that a trait has been selected and it's time to refresh.</summary>
     Public Event CharacterChanged(ByVal sender As IUnifiedViewBox) Implements IUnifiedViewBox.CharacterChanged
     ''' <summary>Used by the form to determine that the contents of the selected list may have changed and we're listening in.</summary>
-    Public Event ListChanged(ByVal sender As IUnifiedViewBox) Implements IUnifiedViewBox.ListChanged
+    Public Event ListChanged(ByVal TraitType As TraitTypes, ByVal sender As IUnifiedViewBox) Implements IUnifiedViewBox.ListChanged
     ''' <summary>Used by the form to determine that one or more we refreshed to affect a trait(s) and some external action should be taken</summary>
     Public Event TraitsSelected(ByVal sender As IUnifiedViewBox) Implements IUnifiedViewBox.TraitsSelected
     ''' <summary>Used by the form to keep track of columnspans in TableLayoutPanel</summary>
-    Public Event SpanChange(columns As Integer, sender As IUnifiedViewBox) Implements IUnifiedViewBox.SpanChange
+    Public Event SpanChange(ByVal columns As Integer, ByVal sender As IUnifiedViewBox) Implements IUnifiedViewBox.SpanChange
     ''' <summary>Used by the form to signal that it is time to show appropriate options for this view.</summary>
     Public Event ShowOptions(ByVal sender As IUnifiedViewBox) Implements IUnifiedViewBox.ShowOptions
     ''' <summary>Allows the sheet to determine that a locations defenses have been updated.</summary>

@@ -36,14 +36,14 @@ Partial Public Class BoxReactions_Plugin
     Private maxWidth As Integer = 0
     Private maxHeight As Integer = 0
 
-    Public Property Title As String = "Reaction Modifiers" Implements GCA5.Interfaces.IUnifiedViewBox.Title
+    Public Property Title As String = "Reaction Modifiers"
 
 #Region "Events for ISystemBox"
-    Public Event CharacterChanged(obj As GCA5Engine.GCACharacter) Implements GCA5.Interfaces.IUnifiedViewBox.CharacterChanged
-    Public Event ListChanged() Implements GCA5.Interfaces.IUnifiedViewBox.ListChanged
-    Public Event TraitsSelected(Sorted As GCA5Engine.SortedTraitCollection) Implements GCA5.Interfaces.IUnifiedViewBox.TraitsSelected
-    Public Event SpanChange(ByVal NewSpan As Integer) Implements GCA5.Interfaces.IUnifiedViewBox.SpanChange
-    Public Event ShowOptions(options() As String) Implements GCA5.Interfaces.IUnifiedViewBox.ShowOptions
+    Public Event CharacterChanged(ByVal sender As GCA5.Interfaces.IUnifiedViewBox) Implements GCA5.Interfaces.IUnifiedViewBox.CharacterChanged
+    Public Event ListChanged(ByVal TraitType As TraitTypes, ByVal sender As GCA5.Interfaces.IUnifiedViewBox) Implements GCA5.Interfaces.IUnifiedViewBox.ListChanged
+    Public Event TraitsSelected(ByVal sender As GCA5.Interfaces.IUnifiedViewBox) Implements GCA5.Interfaces.IUnifiedViewBox.TraitsSelected
+    Public Event SpanChange(ByVal columns As Integer, ByVal sender As GCA5.Interfaces.IUnifiedViewBox) Implements GCA5.Interfaces.IUnifiedViewBox.SpanChange
+    Public Event ShowOptions(ByVal sender As GCA5.Interfaces.IUnifiedViewBox) Implements GCA5.Interfaces.IUnifiedViewBox.ShowOptions
 #End Region
 
     Public Function PluginName() As String Implements Interfaces.IPlugin.PluginName

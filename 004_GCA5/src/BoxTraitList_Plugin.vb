@@ -16,19 +16,19 @@ Public Class BoxTraitList_Plugin
     Dim MyOptions As SheetOptionsManager
     Dim HasSuperST As Boolean = False
 
-    Public Function PluginName() As String
+    Public Function PluginName() As String Implements Interfaces.IUnifiedViewBox.PluginName
         Return "Trait List Box"
     End Function
 
-    Public Function PluginDescription() As String
+    Public Function PluginDescription() As String Implements Interfaces.IUnifiedViewBox.PluginDescription
         Return "Provides trait listings for various traits."
     End Function
 
-    Public Function PluginVersion() As String
+    Public Function PluginVersion() As String Implements Interfaces.IUnifiedViewBox.PluginVersion
         Return "1.0"
     End Function
 
-    Public Sub UpgradeOptions(Options As SheetOptionsManager)
+    Public Sub UpgradeOptions(Options As SheetOptionsManager) Implements Interfaces.IUnifiedViewBox.UpgradeOptions
 
     End Sub
 
@@ -102,15 +102,15 @@ Public Class BoxTraitList_Plugin
         DoubleClickOpensTraits = CBool(MyOptions.SheetOption("DoubleClickOpensTraits").Value)
     End Sub
 
-    Public Event CharacterChanged(obj As Interfaces.IUnifiedViewBox) Implements Interfaces.IUnifiedViewBox.CharacterChanged
+    Public Event CharacterChanged(ByVal sender As Interfaces.IUnifiedViewBox) Implements Interfaces.IUnifiedViewBox.CharacterChanged
 
-    Public Event ListChanged(ItemType As GCA5Engine.TraitTypes, obj As Interfaces.IUnifiedViewBox) Implements Interfaces.IUnifiedViewBox.ListChanged
+    Public Event ListChanged(ByVal TraitType As TraitTypes, ByVal sender As Interfaces.IUnifiedViewBox) Implements Interfaces.IUnifiedViewBox.ListChanged
 
-    Public Event TraitsSelected(obj As Interfaces.IUnifiedViewBox) Implements Interfaces.IUnifiedViewBox.TraitsSelected
+    Public Event TraitsSelected(ByVal sender As Interfaces.IUnifiedViewBox) Implements Interfaces.IUnifiedViewBox.TraitsSelected
 
-    Public Event SpanChange(NewSpan As Integer, obj As Interfaces.IUnifiedViewBox) Implements Interfaces.IUnifiedViewBox.SpanChange
+    Public Event SpanChange(ByVal columns As Integer, ByVal sender As Interfaces.IUnifiedViewBox) Implements Interfaces.IUnifiedViewBox.SpanChange
 
-    Public Event ShowOptions(Options As SheetOptionsManager, obj As Interfaces.IUnifiedViewBox) Implements Interfaces.IUnifiedViewBox.ShowOptions
+    Public Event ShowOptions(ByVal sender As Interfaces.IUnifiedViewBox) Implements Interfaces.IUnifiedViewBox.ShowOptions
 
     Private _InstanceKey As String
     Public Property InstanceKey As String Implements Interfaces.IUnifiedViewBox.InstanceKey
@@ -130,7 +130,7 @@ Public Class BoxTraitList_Plugin
         UpdateYourDirtyItems()
     End Sub
 
-    Public Sub UpdateDirtyItems()
+    Public Sub UpdateDirtyItems() Implements Interfaces.IUnifiedViewBox.UpdateDirtyItems
         UpdateYourDirtyItems()
     End Sub
 
@@ -261,7 +261,7 @@ Public Class BoxTraitList_Plugin
 
     Private WaitingOnType As Boolean = True
     Private _ReferenceName As String = ""
-    Public Property ReferenceName As String Implements Interfaces.IUnifiedViewBox.ReferenceName
+    Public Property ReferenceName As String
         Get
             Return _ReferenceName
         End Get
@@ -271,7 +271,7 @@ Public Class BoxTraitList_Plugin
     End Property
 
     Private _IsEasyDrag As Boolean = False
-    Public Property IsEasyDrag As Boolean Implements Interfaces.IUnifiedViewBox.IsEasyDrag
+    Public Property IsEasyDrag As Boolean
         Get
             Return _IsEasyDrag
         End Get
@@ -339,7 +339,7 @@ Public Class BoxTraitList_Plugin
 #Region "FixHeightToContents"
     Private _FixHeightToContents As Boolean = True
 
-    Public Property FixHeightToContents As Boolean Implements Interfaces.IUnifiedViewBox.FixHeightToContents
+    Public Property FixHeightToContents As Boolean
         Get
             Return _FixHeightToContents
         End Get
@@ -353,7 +353,7 @@ Public Class BoxTraitList_Plugin
 #Region "AllowInColumnEdits"
     Private _AllowInColumnEdits As Boolean = False
 
-    Public Property AllowInColumnEdits As Boolean Implements Interfaces.IUnifiedViewBox.AllowInColumnEdits
+    Public Property AllowInColumnEdits As Boolean
         Get
             Return _AllowInColumnEdits
         End Get
@@ -3281,7 +3281,7 @@ Public Class BoxTraitList_Plugin
         Rebuild()
     End Sub
 
-    Public Sub SetBorder() Implements Interfaces.IUnifiedViewBox.SetBorder
+    Public Sub SetBorder()
         pnlSurface.BackColor = MyColorProfile.BorderColor
         btnOptions.Size = New Size(16, LineHeight)
         btnOptions.Location = New Point(pnlTop.Width - 16, lblCharacterItems.Top)
@@ -3349,7 +3349,7 @@ Public Class BoxTraitList_Plugin
     ''' <summary>
     ''' Clears the painted buttons while the old rows still exist, then reloads.
     ''' </summary>
-    Public Overloads Sub Rebuild() Implements Interfaces.IUnifiedViewBox.Rebuild
+    Public Overloads Sub Rebuild()
         ClearPhantomButtons()
         SetLists()
 

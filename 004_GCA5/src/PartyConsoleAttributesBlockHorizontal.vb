@@ -25,7 +25,7 @@ Public Class PartyConsoleAttributesBlockHorizontal
             MyConsoleBlockData = value
             If MyConsoleBlockData Is Nothing Then Exit Property
             MyChar = MyConsoleBlockData.Character
-            MyColorProfile = myengineconfig.SystemBoxColors.CharacterTraitColors(1)
+            MyColorProfile = EngineConfig.SystemBoxColors.CharacterTraitColors(1)
             AdjustLayout()
         End Set
     End Property

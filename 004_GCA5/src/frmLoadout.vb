@@ -221,11 +221,11 @@ Public Class frmLoadout
 
             ' Armor and shield rebuilding is skipped when the copied loadout has none.
             If CurLoadOut.ArmorItems.Count > 0 Then
-                CurLoadOut.RebuildActiveArmorParts(True)
+                CurLoadOut.RebuildActiveArmorParts()
             End If
 
             If CurLoadOut.ShieldItems.Count > 0 Then
-                CurLoadOut.RebuildActiveShields(True)
+                CurLoadOut.RebuildActiveShields()
             End If
         Next LoadOutKey
 
@@ -282,11 +282,11 @@ Public Class frmLoadout
         CurLoadOut.Calculate()
 
         If CurLoadOut.ArmorItems.Count > 0 Then
-            CurLoadOut.RebuildActiveArmorParts(True)
+            CurLoadOut.RebuildActiveArmorParts()
         End If
 
         If CurLoadOut.ShieldItems.Count > 0 Then
-            CurLoadOut.RebuildActiveShields(True)
+            CurLoadOut.RebuildActiveShields()
         End If
 
         MyActiveLoadout = MySourceChar.CurrentLoadout
@@ -656,11 +656,11 @@ Public Class frmLoadout
             MySourceChar.LoadOuts.Add(CurLoadOut)
 
             If CurLoadOut.ArmorItems.Count > 0 Then
-                CurLoadOut.RebuildActiveArmorParts(True)
+                CurLoadOut.RebuildActiveArmorParts()
             End If
 
             If CurLoadOut.ShieldItems.Count > 0 Then
-                CurLoadOut.RebuildActiveShields(True)
+                CurLoadOut.RebuildActiveShields()
             End If
         Next LoadOutKey
 

@@ -227,7 +227,7 @@ Partial Public Class frmMain
 
 #Region "User Interface Extensions"
 
-	Public Sub Undelete()
+	Public Sub Undelete() Handles menuToolsUndelete.Click, toolbitUndelete.Click
 
 		If Sys.CurChar Is Nothing Then Exit Sub
 

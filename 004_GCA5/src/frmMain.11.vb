@@ -15,7 +15,7 @@ Partial Public Class frmMain
     ''' Modal editor pattern: TooBusyForLoadingCharacters is True while the dialog is open and False
     ''' after it closes. The character is marked updated only when the dialog was not canceled.
     ''' </summary>
-    Public Sub ShowAppearance()
+    Public Sub ShowAppearance() Handles menuViewAppearance.Click, toolbitAppearance.Click
         Dim NewFrm As New frmAppearance
         Me.TooBusyForLoadingCharacters = True
         Me.Cursor = Cursors.WaitCursor
@@ -34,7 +34,7 @@ Partial Public Class frmMain
         Me.TooBusyForLoadingCharacters = False
     End Sub
 
-    Public Sub ShowProtection()
+    Public Sub ShowProtection() Handles menuViewProtection.Click, toolbitProtection.Click
         Me.ShowProtection(Me.Sys.CurChar)
     End Sub
 
@@ -110,7 +110,7 @@ Partial Public Class frmMain
         Me.TooBusyForLoadingCharacters = False
     End Sub
 
-    Public Sub ShowCredits()
+    Public Sub ShowCredits() Handles menuHelpCredits.Click
         Dim NewFrm As New frmCredits
         If Me.DisplayConfig.InTabletMode Then
             NewFrm.MaximizeBox = False
@@ -119,7 +119,7 @@ Partial Public Class frmMain
         NewFrm.Dispose()
     End Sub
 
-    Public Sub ShowDescription()
+    Public Sub ShowDescription() Handles menuViewDescription.Click
         Dim NewFrm As New frmNotes
         If Me.DisplayConfig.InTabletMode Then
             NewFrm.MaximizeBox = False
@@ -138,7 +138,7 @@ Partial Public Class frmMain
         Me.TooBusyForLoadingCharacters = False
     End Sub
 
-    Public Sub ShowNotes()
+    Public Sub ShowNotes() Handles menuViewNotes.Click, toolbitNotes.Click
         Dim NewFrm As New frmNotes
         If Me.DisplayConfig.InTabletMode Then
             NewFrm.MaximizeBox = False
@@ -156,7 +156,7 @@ Partial Public Class frmMain
         Me.TooBusyForLoadingCharacters = False
     End Sub
 
-    Public Sub ShowLoadOuts()
+    Public Sub ShowLoadOuts() Handles menuViewLoadouts.Click, toolbitLoadoutManager.Click
         Dim NewFrm As New frmLoadout
         If Me.DisplayConfig.InTabletMode Then
             NewFrm.MaximizeBox = False
@@ -183,7 +183,7 @@ Partial Public Class frmMain
         Me.TooBusyForLoadingCharacters = False
     End Sub
 
-    Public Sub ShowTransforms()
+    Public Sub ShowTransforms() Handles menuViewTransform.Click, toolbitTransformManager.Click
         Dim NewFrm As New frmTransform
         If Me.DisplayConfig.InTabletMode Then
             NewFrm.MaximizeBox = False
@@ -208,7 +208,7 @@ Partial Public Class frmMain
         Me.TooBusyForLoadingCharacters = False
     End Sub
 
-    Public Sub ShowPortrait()
+    Public Sub ShowPortrait() Handles menuViewPortrait.Click, toolbitPortrait.Click
         Dim NewFrm As New frmPortrait
         If Me.DisplayConfig.InTabletMode Then
             NewFrm.MaximizeBox = False
@@ -228,7 +228,7 @@ Partial Public Class frmMain
         Me.TooBusyForLoadingCharacters = False
     End Sub
 
-    Public Sub ShowMessages()
+    Public Sub ShowMessages() Handles menuViewMessages.Click
         Dim NewFrm As New frmCharMessages
         If Me.DisplayConfig.InTabletMode Then
             NewFrm.MaximizeBox = False
@@ -248,7 +248,7 @@ Partial Public Class frmMain
         Me.TooBusyForLoadingCharacters = False
     End Sub
 
-    Public Sub ShowGroups()
+    Public Sub ShowGroups() Handles menuViewGroups.Click
         Dim NewFrm As New frmGroups
         If Me.DisplayConfig.InTabletMode Then
             NewFrm.MaximizeBox = False
@@ -267,7 +267,7 @@ Partial Public Class frmMain
         NewFrm.Show()
     End Sub
 
-    Public Sub ShowSearch()
+    Public Sub ShowSearch() Handles menuToolsSearch.Click, toolbitSearch.Click
         Dim NewFrm As New frmSearch
         If Me.DisplayConfig.InTabletMode Then
             NewFrm.MaximizeBox = False
@@ -285,7 +285,7 @@ Partial Public Class frmMain
         Me.TooBusyForLoadingCharacters = False
     End Sub
 
-    Public Sub ShowPartyLog()
+    Public Sub ShowPartyLog() Handles mnuPartyLog.Click
         ' With no current character no party log is opened and the busy flag is left unchanged.
         If Me.Sys.CurChar Is Nothing Then
             Exit Sub
@@ -309,7 +309,7 @@ Partial Public Class frmMain
         Me.TooBusyForLoadingCharacters = False
     End Sub
 
-    Private Sub ShowBuildBook()
+    Private Sub ShowBuildBook() Handles menuToolsBuildBook.Click
         ' The My.Forms default instance is reused on every call. If it has been disposed, a new
         ' one is created when it is next accessed.
         Dim NewFrm As Form = My.Forms.frmBuildBook
@@ -438,7 +438,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub ShowPageSetup()
+    Private Sub ShowPageSetup() Handles menuFilePageSetup.Click
         Dim NewFrm As New PageSetupDialog
         Dim NewDialogResult As DialogResult
 

@@ -131,7 +131,7 @@ Partial Public Class frmMain
     ''' display strips and shifts each strip by its grip width, so the buttons stay where they are
     ''' on screen.
     ''' </summary>
-    Private Sub LockToolbars()
+    Private Sub LockToolbars() Handles menuToolsToolbarLock.Click
         Dim sngXPosCalc(0 To 2) As Point
         Dim Locks(0 To 2) As String
         sngXPosCalc(0) = FileToolStrip.Location

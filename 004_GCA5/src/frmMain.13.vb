@@ -206,7 +206,7 @@ Partial Public Class frmMain
   ''' Sets the form font to 8.25 pt with 9 pt menus. The larger zooms use 10/11 pt and 12/13 pt. The
   ''' font family is kept and only the size changes.
   ''' </summary>
-  Public Sub ZoomFormNormal()  ' Change font to Normal size
+  Public Sub ZoomFormNormal() Handles menuViewZoomNormal.Click  ' Change font to Normal size
     menuViewZoomMedium.Image = Nothing
     menuViewZoomNormal.Image = New Bitmap(My.Resources.alpha_24_tick)
     menuViewZoomLarge.Image = Nothing
@@ -239,7 +239,7 @@ Partial Public Class frmMain
   ''' Medium zoom sets the form to 10 pt and the menus to 11 pt. Only the Medium menu item carries
   ''' the tick.
   ''' </summary>
-  Public Sub ZoomFormLarger()
+  Public Sub ZoomFormLarger() Handles menuViewZoomMedium.Click
     menuViewZoomMedium.Image = New Bitmap(My.Resources.alpha_24_tick)
     menuViewZoomNormal.Image = Nothing
     menuViewZoomLarge.Image = Nothing
@@ -267,7 +267,7 @@ Partial Public Class frmMain
   ''' Largest zoom sets the form to 12 pt and the menus to 13 pt. Only the Large menu item carries
   ''' the tick.
   ''' </summary>
-  Public Sub ZoomFormLargest()
+  Public Sub ZoomFormLargest() Handles menuViewZoomLarge.Click
     menuViewZoomMedium.Image = Nothing
     menuViewZoomNormal.Image = Nothing
     menuViewZoomLarge.Image = New Bitmap(My.Resources.alpha_24_tick)
@@ -295,7 +295,7 @@ Partial Public Class frmMain
   ''' Toggles rather than sets. Each call flips ForceTabletMode and InTabletMode together, and the
   ''' tick on the menu item follows them.
   ''' </summary>
-  Private Sub SetTabletMode()
+  Private Sub SetTabletMode() Handles menuViewZoomTabletMode.Click
     If UIConfig.ForceTabletMode Then
       ' turn Tablet Mode off
       UIConfig.ForceTabletMode = False
@@ -319,7 +319,7 @@ Partial Public Class frmMain
   ''' Toggles touch mode. UpdateToolStrips reads InTouchMode to choose between the 48- and 24-pixel
   ''' images. The flag is flipped before BuildToolstrips runs.
   ''' </summary>
-  Private Sub ZoomTouch()
+  Private Sub ZoomTouch() Handles menuViewZoomTouch.Click
     If DisplayConfig.InTouchMode Then
       DisplayConfig.InTouchMode = False
     Else
@@ -483,7 +483,7 @@ Partial Public Class frmMain
   ''' Opens the modifier dialog for the unlocked traits of the stored selection. Temp backups are
   ''' saved first, before any trait is flagged or changed.
   ''' </summary>
-  Private Sub EditMods()
+  Private Sub EditMods() Handles mnuTraitsModifiers.Click, mnurightclickModifiers.Click, toolbitModifiers.Click
     If MyCurrentlySelectedItems Is Nothing Then Exit Sub
     SaveTempBackups()
     Dim ct As GCATrait

@@ -326,7 +326,7 @@ Partial Public Class frmMain
 
 #Region "Selected Item Sub Menu Items"
 
-    Public Sub CurrentlySelected_IncrementTraits()
+    Public Sub CurrentlySelected_IncrementTraits() Handles toolbitIncrement.Click
         If MyCurrentlySelectedItems Is Nothing Then Exit Sub
         ' WaitOnEvents is held for the whole loop. The display is refreshed only after it is
         ' reset.
@@ -342,7 +342,7 @@ Partial Public Class frmMain
         RefreshCharDisplay()
     End Sub
 
-    Public Sub CurrentlySelected_DecrementTraits()
+    Public Sub CurrentlySelected_DecrementTraits() Handles toolbitDecrement.Click
         If MyCurrentlySelectedItems Is Nothing Then Exit Sub
         WaitOnEvents = True
         EngineConfig.WorkingStart("toolDecrement", MyCurrentlySelectedItems.Count, "Decrementing...")
@@ -356,15 +356,15 @@ Partial Public Class frmMain
         RefreshCharDisplay()
     End Sub
 
-    Public Sub CurrentlySelected_EditTraits()
+    Public Sub CurrentlySelected_EditTraits() Handles mnuTraitsEdit.Click, mnuRightClickEdit.Click, toolbitEdit.Click
         EditItems()
     End Sub
 
-    Public Sub CurrentlySelected_DeleteTraits()
+    Public Sub CurrentlySelected_DeleteTraits() Handles mnuTraitsDelete.Click, mnurightclickDelete.Click, toolbitDelete.Click
         DeleteSelectedTraits()
     End Sub
 
-    Public Sub CurrentlySelected_CopyTraits()
+    Public Sub CurrentlySelected_CopyTraits() Handles mnuTraitsCopyTraits.Click, mnuRightClickCopyTraits.Click
         If MyCurrentlySelectedItems Is Nothing Then Exit Sub
         If MyCurrentlySelectedItems.Count() = 0 Then Exit Sub
         WaitOnEvents = True
@@ -378,7 +378,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Public Sub CurrentlySelected_CopyMods()
+    Public Sub CurrentlySelected_CopyMods() Handles mnuTraitsCopyMods.Click, mnuRightClickCopyMods.Click
         WaitOnEvents = True
         If MyCurrentlySelectedItems Is Nothing Then
             WaitOnEvents = False
@@ -389,7 +389,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Public Sub CurrentlySelected_ConvertTemplatesToParents()
+    Public Sub CurrentlySelected_ConvertTemplatesToParents() Handles mnuTraitsConvertTemplate.Click, mnuRightClickConvertTemplate.Click
         If MyCurrentlySelectedItems Is Nothing Then Exit Sub
 
         Me.Cursor = Cursors.WaitCursor

@@ -347,7 +347,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Toggles ShowMeDirty, keeps the toolbar check in step, then redraws the character.
     ''' </summary>
-    Private Sub ShowDirty()
+    Private Sub ShowDirty() Handles toolbitShowDirty.Click
 
         If EngineConfig.ShowMeDirty = True Then
             EngineConfig.ShowMeDirty = False
@@ -363,7 +363,7 @@ Partial Public Class frmMain
     ''' Backups are saved before the prompt, so they exist even if the user cancels. With no unsaved
     ''' characters, the check runs at once.
     ''' </summary>
-    Private Sub UpdaterNEW_PrepareForUpdating()
+    Private Sub UpdaterNEW_PrepareForUpdating() Handles menuHelpUpdate.Click, menuHelpForceUpdate.Click
         Dim MsgBoxResult As MsgBoxResult
 
         SaveTempBackups()
@@ -502,7 +502,7 @@ Partial Public Class frmMain
             MsgBox("Couldn't find '" & FullUpdaterPathElevated & "' so can't update.")
             Return False
         End If
-        EngineConfig.UpdaterRemoteHost = "https://updates.example/gca5/updates/_release"
+        EngineConfig.UpdaterRemoteHost = MyUserSettings.StringValue("EngineConfig", "UpdaterRemoteHost", "https://updates.example/gca5/updates/_release")
         Dim PackageUpdaterInstructions As New PackageUpdaterInstructions
         PackageUpdaterInstructions.Name = "GCA5 Package Manager"
         PackageUpdaterInstructions.SourceProjectFolder = EngineConfig.UpdaterRemoteHost

@@ -266,7 +266,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Friend Sub CharacterOpenFiles()
+    Friend Sub CharacterOpenFiles() Handles menuFileOpen.Click, toolbitOpen.ButtonClick
         Dim dialog As New OpenFileDialog
         Dim bIsReadOnly As Boolean = False
         Dim PathFinder As String
@@ -440,7 +440,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Friend Sub CharacterSave()
+    Friend Sub CharacterSave() Handles menuFileSave.Click, toolbitSave.Click
         CharacterSave(Sys.CurChar)
     End Sub
 
@@ -541,11 +541,11 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub CharacterSaveAs()
+    Private Sub CharacterSaveAs() Handles menuFileSaveAs.Click
         CharacterSaveAs(Sys.CurChar)
     End Sub
 
-    Friend Sub CharacterSaveAll()
+    Friend Sub CharacterSaveAll() Handles menuFileSaveAll.Click
 
         'New method to save each open character.. 
 
@@ -564,7 +564,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Friend Sub CharacterSaveAsTemplate()
+    Friend Sub CharacterSaveAsTemplate() Handles menuFileSaveAsTemplate.Click
         'bring up the import template options dialog
         If (Sys.CurChar Is Nothing) Then Exit Sub
 
@@ -752,7 +752,7 @@ Partial Public Class frmMain
 
 #Region "Writes the current list of characters to a party file"
 
-    Public Sub SavePartyList()
+    Public Sub SavePartyList() Handles mnuPartySave.Click
         If Sys.CurChar Is Nothing Then Exit Sub
 
         Dim index As Integer, CharName As String

@@ -73,7 +73,7 @@ Partial Public Class frmMain
         Me.WaitOnEvents = False
     End Sub
 
-    Friend Sub CharacterCloseAll()
+    Friend Sub CharacterCloseAll() Handles menuFileCloseAll.Click
         Dim i As Integer
 
         Me.LockUI()

@@ -48,7 +48,7 @@ Partial Public Class frmMain
     ''' PluginClassInfo.ClassName, and VB Collection.Add throws on a duplicate key. So one class
     ''' name must never be both loaded and disabled, and never appear twice.
     ''' </summary>
-    Private Sub ShowPlugins()
+    Private Sub ShowPlugins() Handles menuToolsPlugins.Click
 
         Dim PluginList As Microsoft.VisualBasic.Collection
         Dim NewList As Microsoft.VisualBasic.Collection
@@ -295,7 +295,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub ShowExport()
+    Private Sub ShowExport() Handles menuFileExport.Click, toolbitExport.ButtonClick
 
         Dim NewPlugin As PluginReference
         ' Set before the dialog and cleared on every path that returns.

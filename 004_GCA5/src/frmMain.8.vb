@@ -616,7 +616,6 @@ Partial Public Class frmMain
         LogPrintSafe(LogText, Priority)
     End Sub
 
-    Private Delegate Sub SafeLogPrintDelegate(ByVal LogText As String, Optional ByVal Priority As Priority = GCA5Engine.Priority.Informational) 'delegate of LogPrint, for thread safety via UI thread
 
     Public Sub LogClear() Implements GCA5Engine.INotify.LogClear
         usrLogPanel.LogClear()

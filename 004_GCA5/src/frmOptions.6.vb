@@ -4,31 +4,6 @@ Partial Public Class frmOptions
 
 #Region "Our Character-Specific Options holder"
 	Partial Private Class CharacterOptions
-
-		Property CurrentTraitGrouping As TraitTypes
-
-		Property RuleOf As Integer
-
-		Property GlobalRuleOf As Boolean
-		Property UseDiceAddsConversion As Boolean
-		Property ModMultPercents As Boolean
-		Property AllowNonIQOptSpecs As Boolean
-		Property AllowStackingDeflect As Boolean
-		Property AllowStackingFortify As Boolean
-		Property NoDefaultLevelDiscount As Boolean
-		Property FlagOverspentSkills As Boolean
-		Property ApplyDBToActiveDefenses As Boolean
-
-		Property ShowBreak As Boolean
-		Property ShowMalf As Boolean
-		Property ShowLC As Boolean
-		Property ShowCharacterTraitSymbols As Boolean
-		Property RenderNonLoadoutItemsInactive As Boolean
-		Property GrayOutInactiveItems As Boolean
-		Property IncludeUnassignedItemsInCurrentLoadout As Boolean
-
-		Property AllowUserTraitOrdering As Boolean
-
 	End Class
 #End Region
 

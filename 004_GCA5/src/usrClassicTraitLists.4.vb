@@ -93,13 +93,6 @@ Partial Public Class usrClassicTraitLists
     Private FilterText As String = ""
     Private NoShowCats As New Collection
 
-    Public Property ItemType() As Integer
-
-    Public Property Character() As GCA5Engine.GCACharacter
-
-
-    'when true, dragging any part of the control will initiate a drag event
-    Public Property IsEasyDrag As Boolean = False
 
 
 #End Region

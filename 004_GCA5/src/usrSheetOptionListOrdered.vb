@@ -1,5 +1,4 @@
 Imports GCA5Engine
-Imports GCA5.Interfaces.ISheetOptionControl
 
 Public Class usrSheetOptionListOrdered
     Implements GCA5.Interfaces.ISheetOptionControl

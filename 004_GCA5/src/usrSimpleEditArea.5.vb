@@ -43,7 +43,6 @@ Partial Public Class usrSimpleEditArea
 
 #Region "Public Properties"
 
-    Public Property ShowAllFields As Boolean = False
 
 #End Region
 

@@ -7,6 +7,9 @@
     Public Enum WriteMode
         Overwrite = 0
         Append = 1
+        ' The names the program also uses for starting the file afresh.
+        STARTFROMBEGINNING = 0
+        Write = 0
     End Enum
 
     Private FileLines As Collection

@@ -21,6 +21,7 @@ Partial Public Class GCACharacter
         Dim HandleOwnershipAndKeep As Boolean
         Dim HandleLocked As Boolean
         Dim HandleCount As Boolean
+        Dim HandleCountValue As String = ""
         Dim hasLoadOuts As Boolean
         Dim preftext As String
         Dim foo As Integer

@@ -267,7 +267,7 @@ Partial Public Class GCACharacter
                     ' cannot undo it.
                     If InStr(replacename.ToLower, "#preserve") > 0 Then
                         preserve = True
-                        ReplaceAll(replacename, "#preserve", "")
+                        modTools.ReplaceAll(replacename, "#preserve", "")
                     End If
 
                     If LCase(Strings.Left(targetname, 4)) = "all " Then

@@ -2,7 +2,7 @@ Imports System.Security.Cryptography
 Imports System.Xml.Schema
 
 Partial Public Class GCACharacter
-   Inherits ITaggedObject
+   Implements ITaggedObject
 
 #Region "Properties"
 

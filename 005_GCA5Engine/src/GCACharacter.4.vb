@@ -524,7 +524,7 @@ Partial Public Class GCACharacter
         ' must end with one.
         Dim readxsd As XmlReader = XmlReader.Create(EngineConfig.BaseSystemDataFolder & "gca5.xsd")
 
-        Dim readerValidationHandler As ValidationEventHandler = New ValidationEventHandler(AddressOf Me.XMLSchemaReadingHandler)
+        Dim readerValidationHandler As Schema.ValidationEventHandler = New Schema.ValidationEventHandler(AddressOf Me.XMLSchemaReadingHandler)
 
         ' Read schema
         myConfigReaderSchema = XmlSchema.Read(readxsd, readerValidationHandler)
@@ -547,7 +547,7 @@ Partial Public Class GCACharacter
 
         ' With a handler attached, validation errors are reported through Notify and reading
         ' continues instead of throwing.
-        AddHandler settingsReader.ValidationEventHandler, New ValidationEventHandler(AddressOf Me.XMLValidationCallBack)
+        AddHandler settingsReader.ValidationEventHandler, New Schema.ValidationEventHandler(AddressOf Me.XMLValidationCallBack)
 
 
         Return settingsReader

@@ -161,7 +161,7 @@ Partial Public Class GCACharacter
     End Get
   End Property
 
-  Public ReadOnly Property CollectionKey() As String Implements ITaggedObject.CollectionKey
+  Public ReadOnly Property CollectionKey() As String
     Get
       Return CharacterKey
     End Get
@@ -378,7 +378,7 @@ Partial Public Class GCACharacter
   ''' <summary>
   ''' This also returns a new copy of the tags.
   ''' </summary>
-  Public ReadOnly Property TagDictionaryExpanded() As Dictionary(Of String, String)
+  Public ReadOnly Property TagDictionaryExpanded() As Dictionary(Of String, String) Implements ITaggedObject.TagDictionaryExpanded
     Get
       Dim tag As KeyValuePair(Of String, String)
       Dim result As New Dictionary(Of String, String)

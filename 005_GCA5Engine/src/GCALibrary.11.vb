@@ -2,10 +2,6 @@ Option Explicit On
 
 Partial Public Class GCALibrary
 #Region "Class Constants"
-    ''' <summary>
-    ''' Highest type number ItemPositionByNameAndTypeOnly accepts.
-    ''' </summary>
-    Const InStats As Int32 = 12
 #End Region
 #Region "Class Variables"
 #End Region

@@ -64,7 +64,10 @@ Partial Public Class GCALibrary
         '       also sets the "LoadState" variable for each file in the library
         '       to "NotLoaded" (which defaults to zero, so we don't need to worry about that)
         Dim MyDataFilesThisLib() As String = New String(0) {}
-        MyDataFilesThisLib = ReturnLibraryFiles(LibraryWithPath)
+        ' ReturnLibraryFiles gives a 1-based Collection; index 0 of the array stays unused.
+        Dim LibraryFiles As Collection = ReturnLibraryFiles(LibraryWithPath)
+        ReDim MyDataFilesThisLib(LibraryFiles.Count)
+        For i = 1 To LibraryFiles.Count : MyDataFilesThisLib(i) = CStr(LibraryFiles(i)) : Next
         ' These three arrays share one size so that index i names the same book in each.
         ' MissingFiles(i) stays empty unless book i is skipped below.
         ReDim MissingFiles(UBound(MyDataFilesThisLib))

@@ -13,7 +13,7 @@
     Public Property Name As String = ""
     Public Property NameExt As String = ""
 
-    Public Property IDKey As Long
+    Public Property IDKey As Long Implements ICollectibleObject.IDKey, IModifiableObject.IDKey
         Get
             Return pIDKey
         End Get
@@ -25,7 +25,7 @@
         End Set
     End Property
 
-    Public ReadOnly Property CollectionKey As String
+    Public ReadOnly Property CollectionKey As String Implements IModifiableObject.CollectionKey
         Get
             Return pCollectionKey
         End Get
@@ -52,7 +52,7 @@
         End Set
     End Property
 
-    Public ReadOnly Property OwnerObject As Object
+    Public ReadOnly Property OwnerObject As Object Implements IModifiableObject.OwnerObject
         Get
             Return MyOwner
         End Get
@@ -71,7 +71,7 @@
     ''' <summary>
     ''' Name "Armor", tl "8" and nameext "Heavy" give "Armor/TL8, Heavy".
     ''' </summary>
-    Public ReadOnly Property FullNameTL As String
+    Public ReadOnly Property FullNameTL As String Implements IModifiableObject.FullNameTL
         Get
             Dim Result As String = Name
             Dim TechLevel As String = TagItem("tl")
@@ -253,7 +253,7 @@
     ''' else is kept in the Tags dictionary under a lowercase key. "reskin" is stored as
     ''' displaynameformula. Unknown tags read as "".
     ''' </summary>
-    Public Property TagItem(ByVal Tag As String) As String
+    Public Property TagItem(ByVal Tag As String) As String Implements ITaggedObject.TagItem, IModifiableObject.TagItem
         Get
             Dim Result As String
             Dim LowerTag As String = Tag.ToLower
@@ -403,7 +403,7 @@
     ''' A new dictionary. Nameext and group appear only when not blank, and vars are flattened as
     ''' "a=1, b=2".
     ''' </summary>
-    Public ReadOnly Property TagDictionaryExpanded As Dictionary(Of String, String)
+    Public ReadOnly Property TagDictionaryExpanded As Dictionary(Of String, String) Implements ITaggedObject.TagDictionaryExpanded
         Get
             Dim Result As New Dictionary(Of String, String)
             Result.Add("name", Name)
@@ -987,7 +987,7 @@
 
         TagItem("value") = OutFormula
     End Sub
-    Public Sub Calculate()
+    Public Sub Calculate() Implements IModifiableObject.Calculate
         Calculate(False)
     End Sub
     ''' <summary>

@@ -3,7 +3,7 @@ Option Explicit On
 Imports System.Xml.Serialization
 
 Partial Public Class GCATrait
-    Inherits ITaggedObject
+    Implements ITaggedObject
     Implements ICollectibleObject
     Implements IModifiableObject
 

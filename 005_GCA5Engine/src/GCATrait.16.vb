@@ -358,7 +358,7 @@ Partial Public Class GCATrait
     ''' &lt;modifiers&gt;; then the character's bonus block for this IDKey. XMLRead accepts these
     ''' blocks by element name.
     ''' </summary>
-    Public Sub XMLWrite(ByVal Writer As XmlWriter) Implements ITaggedObject.XMLWrite
+    Public Sub XMLWrite(ByVal Writer As XmlWriter)
         Dim ThisTagValue, ThisTagName As String
         Dim ThisExt As System.Collections.Generic.KeyValuePair(Of String, String)
         Dim index As Integer

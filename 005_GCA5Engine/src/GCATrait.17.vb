@@ -411,7 +411,7 @@ Partial Public Class GCATrait
 #End Region
 
 #Region "IModifiableObject Implementations"
-    Public Function BaseDisplayScore() As String Implements IModifiableObject.BaseDisplayScore
+    Public Function BaseDisplayScore() As String
         Select Case ItemType
             Case TraitTypes.Stats
                 Return Score.ToString
@@ -437,7 +437,7 @@ Partial Public Class GCATrait
         End Select
     End Function
 
-    Public Function BaseDisplayName() As String Implements IModifiableObject.BaseDisplayName
+    Public Function BaseDisplayName() As String
         Dim DisplayName As String = ""
 
         Dim DisplayTL As String = ""
@@ -561,7 +561,7 @@ Partial Public Class GCATrait
 #End Region
 
 #Region "ITaggedObject Implementations"
-    Public Function TagDict_Tags() As Collection Implements ITaggedObject.TagDict_Tags
+    Public Function TagDict_Tags() As Collection
         Dim tcol As New Collection
         ' This lists keys from TagDictionaryExpanded, not Tags. Collection keys ignore case, so
         ' two keys differing only by case would make Add throw.
@@ -575,7 +575,7 @@ Partial Public Class GCATrait
     ''' Searches are case-insensitive substring matches over tag values (not tag names) and variable
     ''' names and values. An empty FindThis matches any non-empty field that is checked.
     ''' </summary>
-    Public Function TagDict_AnyTagContains(ByVal FindThis As String, Optional IncludeNameAndType As Boolean = False, Optional IncludeDescriptionAndNotes As Boolean = False) As Boolean Implements ITaggedObject.TagDict_AnyTagContains
+    Public Function TagDict_AnyTagContains(ByVal FindThis As String, Optional IncludeNameAndType As Boolean = False, Optional IncludeDescriptionAndNotes As Boolean = False) As Boolean
         If IncludeNameAndType Then
             If InStr(Name, FindThis, CompareMethod.Text) > 0 Then Return True
             If InStr(NameExt, FindThis, CompareMethod.Text) > 0 Then Return True
@@ -610,7 +610,7 @@ lbl_Exit:
         Return FoundIt
     End Function
 
-    Public Function TagDict_ContainsTag(ByVal ThisTag As String) As Boolean Implements ITaggedObject.TagDict_ContainsTag
+    Public Function TagDict_ContainsTag(ByVal ThisTag As String) As Boolean
         ' This checks only Tags, not the expanded dictionary used by TagDict_Tags.
         If Tags.ContainsKey(ThisTag) Then
             Return True

@@ -14,7 +14,7 @@ Partial Class GCATrait
 
     '================================================================================================================================================================================================================
 
-    Public WriteOnly Property TagItem(ByVal Tag As String) As String Implements IModifiableObject.TagItem
+    Private WriteOnly Property TagItemSet(ByVal Tag As String) As String
 
         Set(ByVal value As String)
             Dim newTrim As String
@@ -152,7 +152,7 @@ Partial Class GCATrait
 
     '================================================================================================================================================================================================================
 
-    Public ReadOnly Property TagDictionary() As Dictionary(Of String, String) Implements ITaggedObject.TagDictionary
+    Public ReadOnly Property TagDictionary() As Dictionary(Of String, String)
         Get
             ' This returns a new dictionary, so callers can change it without touching Tags.
             ' "drnotes" never reaches Tags through TagItem, so the Add below does not collide on
@@ -342,7 +342,7 @@ Partial Class GCATrait
 
     '================================================================================================================================================================================================================
 
-    Public ReadOnly Property TagList() As String Implements ITaggedObject.TagList
+    Public ReadOnly Property TagList() As String
         Get      ' assumes need to compress out mods
             ' Every item starts with a comma, so the result always begins with ",". For example:
             ' ",name(Sword),points(5),needscheck(0),taboofailed(0)". Values are written inside the
@@ -417,7 +417,7 @@ Partial Class GCATrait
 
     '================================================================================================================================================================================================================
 
-    Public ReadOnly Property TagListNoFill() As String Implements ITaggedObject.TagListNoFill
+    Public ReadOnly Property TagListNoFill() As String
         Get     ' assumes need to compress out mods
             ' This is a reduced list: only name, nameext, type, the stored tags and vars. Points,
             ' flags, DR notes and mode tags are left out.
@@ -451,7 +451,7 @@ Partial Class GCATrait
 
     '================================================================================================================================================================================================================
 
-    Public ReadOnly Property TagListNoFillValuesOnly() As String Implements ITaggedObject.TagListNoFillValuesOnly
+    Public ReadOnly Property TagListNoFillValuesOnly() As String
         Get     ' assumes need to compress out mods
             ' This writes values without keys or commas after the fixed "TagValuesOnly()" marker.
             ' For example: "TagValuesOnly()(Sword)(Broadsword)". Blank NameExt or type are

@@ -99,7 +99,7 @@ Partial Public Class GCATrait
 	''' Unlike the system-item version, this always writes the name and writes every tag unfiltered,
 	''' including "char" tags.
 	''' </summary>
-	Public ReadOnly Property TagListForSaving() As String Implements ITaggedObject.TagListForSaving
+	Public ReadOnly Property TagListForSaving() As String
 		Get
 			'***************************************************************
 			'Purpose: Provides the tags to make up the datafile for this item.
@@ -185,7 +185,7 @@ Partial Public Class GCATrait
 		End Get
 	End Property
 
-	Public Sub NewTagDictionary(ByVal NewTagData As Dictionary(Of String, String)) Implements ITaggedObject.NewTagDictionary
+	Public Sub NewTagDictionary(ByVal NewTagData As Dictionary(Of String, String))
 		'***************************************************************
 		'Purpose: Clears this tagged object's tags, then copies all tags from the input dictionary.
 		'Inputs:  NewTagData = dictionary of tags to add to this item.
@@ -206,7 +206,7 @@ Partial Public Class GCATrait
 		Next
 	End Sub
 
-	Public Sub NewTagList(ByVal NewTagData As String) Implements ITaggedObject.NewTagList
+	Public Sub NewTagList(ByVal NewTagData As String)
 		'***************************************************************
 		'Purpose: Clears this tagged object's tags, then copies all key/data pairs from the input string list.
 		'Inputs:  NewTagData = string that is the list of tags to add to this item.
@@ -402,7 +402,7 @@ Partial Public Class GCATrait
 	''' parent key, modifiers, children and bonus links, and resets only names, point values, tags,
 	''' modes, vars and notes.
 	''' </summary>
-	Public Sub InitializeData(Optional ByVal TagDataOnly As Boolean = False) Implements IModifiableObject.InitializeData
+	Public Sub InitializeData(Optional ByVal TagDataOnly As Boolean = False)
 		'***************************************************************
 		'Purpose: Sets all initial values for the object, including values for the GCATrait parent, and all sub objects.
 		'Inputs:  TagDataOnly - a boolean that determines whether the full object is initialized (False) or just the tag data and associated sub-objects (True).
@@ -475,7 +475,7 @@ Partial Public Class GCATrait
 	''' ParentKey, Children, the affects and bonus collections, SymbolNames and HasTargetTagBonuses
 	''' are not copied, so Target keeps its own values for these.
 	''' </summary>
-	Public Sub CopyTo(ByVal Target As GCATrait) Implements IModifiableObject.CopyTo
+	Public Sub CopyTo(ByVal Target As GCATrait)
 		'***************************************************************
 		'Purpose: Provides a copy of all data into a target object of the same type.
 		'Inputs:  Target - the object that should receive the copy.

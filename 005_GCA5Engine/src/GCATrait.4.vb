@@ -88,7 +88,7 @@ Partial Public Class GCATrait
         RemoveChild(cTrait)
     End Sub
 
-    Public Sub Calculate()
+    Public Sub Calculate() Implements IModifiableObject.Calculate
         'a routine for recalculating the trait
 
         Dim I As Integer

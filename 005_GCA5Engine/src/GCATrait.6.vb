@@ -385,7 +385,7 @@ Partial Public Class GCATrait
 	End Function
 
 #Region "IModifiableObject Interface"
-	Private Sub CalcModifiers(Optional ByVal DoNotUpdateBonuses As Boolean = False) Implements IModifiableObject.CalcModifiers
+	Private Sub CalcModifiers(Optional ByVal DoNotUpdateBonuses As Boolean = False)
 		''  All the public calculation routines defer to this one routine
 		''  This routine calculates ALL the modifiers due to ranks and/or mods. THIS IS NOT A CrIT's BASE COST!!!!
 		''  This _includes_ mods and it includes rank-based modifiers (Talent modifiers for example)

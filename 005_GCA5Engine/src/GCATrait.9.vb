@@ -44,7 +44,7 @@ Partial Public Class GCATrait
         TempBase = 0
         PointsType = 0
         'Get Max Level
-        stmp = get_TagItem("upto")
+        stmp = TagItem("upto")
         ' InStr is 1-based and returns 0 when the text is absent. The text before "limitingtotal"
         ' is kept as the cap, and PointsType -1 makes it cap base plus user plus system levels
         ' instead of the base level only.
@@ -54,7 +54,7 @@ Partial Public Class GCATrait
             PointsType = -1
         End If
         MaxLevel = Solver(stmp, Me)
-        stmp = get_TagItem("control_upto")
+        stmp = TagItem("control_upto")
         BaseMaxLevel = Solver(stmp, Me)
         ' A control cap only tightens: the smaller of two positive caps wins, and 0 on either side
         ' means no cap.
@@ -66,9 +66,9 @@ Partial Public Class GCATrait
             End If
         End If
         'Get min Level
-        stmp = get_TagItem("downto")
+        stmp = TagItem("downto")
         MinLevel = Solver(stmp, Me)
-        stmp = get_TagItem("control_downto")
+        stmp = TagItem("control_downto")
         BaseMinLevel = Solver(stmp, Me)
         ' A control minimum only raises: the larger of two positive minimums wins.
         If BaseMinLevel > 0 Then
@@ -82,14 +82,14 @@ Partial Public Class GCATrait
         TempUser = GetUserBonusLevels()
         'System bonus levels
         TempSys = CalcApplicableSysBonus()
-        set_TagItem("syslevels", CStr(TempSys))
+        TagItem("syslevels") = CStr(TempSys)
         'Level is extra levels + base system/user levels
         TempLev = BaseLevel
-        stmp = get_TagItem("keep")
+        stmp = TagItem("keep")
         If stmp <> "" Then
             stmp = "k" & stmp
             If MyOwner.Items(stmp) IsNot Nothing Then
-                If MyOwner.Items(stmp).get_TagItem("lockstep") <> "" Then
+                If MyOwner.Items(stmp).TagItem("lockstep") <> "" Then
                     'this is a LockStep item
                     TempLev = MyOwner.Items(stmp).Level
                 End If
@@ -121,7 +121,7 @@ Partial Public Class GCATrait
         SysPoints = CalcApplicableSysPoints()
         ExtraPoints = BonusPoints + SysPoints
         'Calculate costs for each level up to max level
-        stmp = get_TagItem("cost")
+        stmp = TagItem("cost")
         VS.ParseWithMatching(stmp, "/", ParserMatch.None) 'Splits stmp using the separation character "/"
         TempMax = VS.NumFields()
         ' ReDim makes indices 0 to TempMax, and the fields fill 1 to TempMax. Index 0 stays 0, so
@@ -137,7 +137,7 @@ Partial Public Class GCATrait
         If TempMax = 1 And TempLev > 1 Then TempLev = 1
 
         'Calculate cost for level BaseLevel, maybe solve formula
-        stmp = get_TagItem("formula")
+        stmp = TagItem("formula")
         If stmp <> "" Then
             ' Str puts a leading space before a non-negative number, so the formula sees " 3"
             ' rather than "3".
@@ -152,7 +152,7 @@ Partial Public Class GCATrait
         TempPts = TempSolve
         'Add in base system/user bonus levels
         TempTot = TempLev + TempUser + TempSys
-        stmp = get_TagItem("base")
+        stmp = TagItem("base")
         If stmp <> "" Then
             TempBase = Solver(stmp, Me)
             TempTot = TempTot + TempBase
@@ -168,7 +168,7 @@ Partial Public Class GCATrait
         CalcModifiers(False)
         TempPts = Points
         'Children "Capacity, points"
-        stmp = get_TagItem("childcapacity")
+        stmp = TagItem("childcapacity")
         If stmp <> "" Then
             TempMax = Solver(stmp, Me)
         Else
@@ -180,14 +180,14 @@ Partial Public Class GCATrait
         MyOwner.FindLostChildren(Me)
 
         If Children.Count > 0 Then
-            stmp = get_TagItem("childcapacity")
+            stmp = TagItem("childcapacity")
             'Check capacity of children
             If stmp <> "" Then
                 ' Capacity use as a percentage: 3 children with capacity 4 give 75.
-                set_TagItem("childcapacitylevel", OutNumber(CDbl(Children.Count()) / CDbl(TempMax) * 100.0#))
+                TagItem("childcapacitylevel") = OutNumber(CDbl(Children.Count()) / CDbl(TempMax) * 100.0#)
                 If Children.Count() > TempMax Then
-                    set_TagItem("overchildcapacity", "yes")
-                    set_TagItem("overchildcapacityby", CStr(Children.Count() - TempMax))
+                    TagItem("overchildcapacity") = "yes"
+                    TagItem("overchildcapacityby") = CStr(Children.Count() - TempMax)
                 Else
                     DeleteTag("overchildcapacity")
                     DeleteTag("overchildcapacityby")
@@ -197,12 +197,12 @@ Partial Public Class GCATrait
             TCM = CalcApplicableTargetTagMult("childpoints")
             TCB = CalcApplicableTargetTagBonus("childpoints")
             'Calculate points for child items
-            chprof = Val(get_TagItem("childprofile"))
+            chprof = Val(TagItem("childprofile"))
             cap = False
             If Me.ItemType = TraitTypes.Ads Then
                 If chprof = 1 Then cap = True
             End If
-            altslots = Val(get_TagItem("altabilityslots"))
+            altslots = Val(TagItem("altabilityslots"))
             If altslots = 0 Then altslots = 1
             ' At least one slot always stays a base slot. With 4 children and no altabilityslots
             ' tag, 1 is alternate and 3 are base. With one child there are no alternate slots and
@@ -247,7 +247,7 @@ Partial Public Class GCATrait
             ' The bonus is added before the multiplier: 10 points, bonus 2 and multiplier 1.5 give
             ' 18.
             tcost = (tcost + TCB) * TCM
-            set_TagItem("childpoints", CStr(tcost))
+            TagItem("childpoints") = CStr(tcost)
             ' Child points are added after CalcModifiers, so this trait's modifiers never scale
             ' them.
             TempPts = TempPts + tcost
@@ -257,8 +257,8 @@ Partial Public Class GCATrait
             DeleteTag("overchildcapacity")
             DeleteTag("overchildcapacityby")
         End If
-        If get_TagItem("owns") = "yes" Then 'owns another item (skill for a perk) and gets the points from there
-            VS.ParseWithMatching(get_TagItem("pkids"), ",", ParserMatch.None) 'separDes pkids by comma
+        If TagItem("owns") = "yes" Then 'owns another item (skill for a perk) and gets the points from there
+            VS.ParseWithMatching(TagItem("pkids"), ",", ParserMatch.None) 'separDes pkids by comma
             c = VS.NumFields()
             ReDim PList(c)
             For c2 = 1 To c
@@ -270,7 +270,7 @@ Partial Public Class GCATrait
             tcost = 0
             For c2 = 1 To c
                 ' Only items whose "owned" tag is set add their points.
-                If PList(c2) <> "k" AndAlso MyOwner.Items.Contains(PList(c2)) AndAlso MyOwner.Items(PList(c2)).get_TagItem("owned") <> "" Then
+                If PList(c2) <> "k" AndAlso MyOwner.Items.Contains(PList(c2)) AndAlso MyOwner.Items(PList(c2)).TagItem("owned") <> "" Then
                     tcost += MyOwner.Items(PList(c2)).Points
                 End If
             Next c2
@@ -317,14 +317,14 @@ Partial Public Class GCATrait
         'Get Max Level
         PointsType = 0
         Dim capindex As Integer = -1
-        stmp = get_TagItem("upto")
+        stmp = TagItem("upto")
         capindex = InStr(1, LCase(stmp), "limitingtotal")
         If capindex > 0 Then
             stmp = Trim(Left(stmp, capindex - 1))
             PointsType = -1
         End If
         MaxLevel = Solver(stmp, Me)
-        stmp = get_TagItem("control_upto")
+        stmp = TagItem("control_upto")
         x = Solver(stmp, Me)
         If x > 0 Then
             If MaxLevel > 0 Then
@@ -334,13 +334,13 @@ Partial Public Class GCATrait
             End If
         End If
         'Get min Level
-        stmp = get_TagItem("control_downto")
+        stmp = TagItem("control_downto")
         MinLevel = Solver(stmp, Me)
         'User bonus levels (from character sheet)
         TempUser = GetUserBonusLevels()
         'System bonus levels
         TempSys = CalcApplicableSysBonus()
-        set_TagItem("syslevels", CStr(TempSys))
+        TagItem("syslevels") = CStr(TempSys)
         'Level is extra levels + base system/user levels
         TempLev = BaseLevel
         If MaxLevel <> 0 Then
@@ -365,7 +365,7 @@ Partial Public Class GCATrait
         SysPoints = CalcApplicableSysPoints()
         ExtraPoints = BonusPoints + SysPoints
         'Calculate costs for each level up to max level
-        stmp = get_TagItem("cost")
+        stmp = TagItem("cost")
         VS.ParseWithMatching(stmp, "/", ParserMatch.None)
         TempMax = VS.NumFields()
         ReDim TempCosts(TempMax)
@@ -375,7 +375,7 @@ Partial Public Class GCATrait
         steptmp = TempCosts(TempMax) - TempCosts(TempMax - 1)
         If TempMax = 1 And TempLev > 1 Then TempLev = 1
         'Calculate cost for level BaseLevel, maybe solve the formula
-        stmp = get_TagItem("formula")
+        stmp = TagItem("formula")
         If stmp <> "" Then
             ReplaceAll(stmp, "%level", Str(TempLev))
             TempSolve = Solver(stmp, Me)
@@ -407,15 +407,15 @@ Partial Public Class GCATrait
                 TempChildPts += TempTrait.Points
             Next
             TempChildPts = (TempChildPts + TCB) * TCM
-            set_TagItem("childpoints", CStr(TempChildPts))
+            TagItem("childpoints") = CStr(TempChildPts)
             TempPts = TempPts + TempChildPts
         Else
             DeleteTag("childpoints")
         End If
-        If get_TagItem("owns") = "yes" Then 'owns another item and gets the points from there
+        If TagItem("owns") = "yes" Then 'owns another item and gets the points from there
             ' An empty pkids list adds nothing.
-            If get_TagItem("pkids") <> "" Then
-                VS.ParseWithMatching(get_TagItem("pkids"), ",", ParserMatch.None) 'separDes pkids by comma
+            If TagItem("pkids") <> "" Then
+                VS.ParseWithMatching(TagItem("pkids"), ",", ParserMatch.None) 'separDes pkids by comma
                 c = VS.NumFields()
                 ReDim PList(c)
                 For c2 = 1 To c
@@ -424,7 +424,7 @@ Partial Public Class GCATrait
                 TempChildPts = 0
                 For c2 = 1 To c
                     If MyOwner.Items(PList(c2)) IsNot Nothing Then
-                        If MyOwner.Items(PList(c2)).get_TagItem("owned") <> "" Then
+                        If MyOwner.Items(PList(c2)).TagItem("owned") <> "" Then
                             TempChildPts += MyOwner.Items(PList(c2)).Points
                         End If
                     End If
@@ -483,7 +483,7 @@ Partial Public Class GCATrait
         'Find Maximum limit for points and levels
         'Get max level in points or as levels?
         UpToIsForced = False
-        stmp = get_TagItem("upto")
+        stmp = TagItem("upto")
         ' Echo solving is on only while the upto tag is solved.
         EngineConfig.EchoSolver = True
         ' A "pts" or "points" suffix makes the limit a point cap instead of a level cap. The match
@@ -501,7 +501,7 @@ Partial Public Class GCATrait
         End If
         EngineConfig.EchoSolver = False
         FoundDef = False
-        stmp = get_TagItem("control_upto")
+        stmp = TagItem("control_upto")
         If Right(stmp, 3) = "pts" Then
             stmp = Trim(Left(stmp, Len(stmp) - 3))
             FoundDef = True
@@ -536,7 +536,7 @@ Partial Public Class GCATrait
         End If
         'Get min Level or min points to spend
         FoundDef = False
-        stmp = get_TagItem("downto")
+        stmp = TagItem("downto")
         If Right(stmp, 3) = "pts" Then
             stmp = Trim(Left(stmp, Len(stmp) - 3))
             FoundDef = True
@@ -550,7 +550,7 @@ Partial Public Class GCATrait
         End If
 
         useteclev = False
-        stmp = get_TagItem("control_downto")
+        stmp = TagItem("control_downto")
         ' When control_downto is present it replaces both minimums. A level form sets the point
         ' minimum to 0, and a points form sets the level minimum to 0.
         If stmp <> "" Then
@@ -568,7 +568,7 @@ Partial Public Class GCATrait
             MinPointsSpent = AbsMaxPoints
             MinLevel = BaseMinLevel
         End If
-        stmp = get_TagItem("type")
+        stmp = TagItem("type")
         SpPts = ReturnSkillTypeFromName(stmp)
         ' An unknown type stops here with Level, BaseLevel and Points left at 0.
         If SpPts Is Nothing Then
@@ -622,32 +622,32 @@ Partial Public Class GCATrait
             If PtsForDefLevel < 0 Then PtsForDefLevel = 0
             If EchoMode <> 0 OrElse SubZeroAdjust Then
                 'set tmp tags for default
-                set_TagItem("deffrom", DefPriority)
-                set_TagItem("deffromid", CStr(deffromid))
-                set_TagItem("deflevel", CStr(DefLevel))
+                TagItem("deffrom") = DefPriority
+                TagItem("deffromid") = CStr(deffromid)
+                TagItem("deflevel") = CStr(DefLevel)
             End If
         End If
         If EchoMode = 0 Then
             'need to check if the default level does not exceed uptos
             If AppPts > 0 AndAlso MyOwner.Settings.NoDefaultLevelDiscount Then
-                set_TagItem("defpoints", CStr(0))
-                set_TagItem("deflevel", CStr(0))
-                set_TagItem("deffrom", "")
-                set_TagItem("deffromid", "")
+                TagItem("defpoints") = CStr(0)
+                TagItem("deflevel") = CStr(0)
+                TagItem("deffrom") = ""
+                TagItem("deffromid") = ""
                 PtsForDefLevel = 0
                 DefLevel = 0
                 TempTotal = DefLevel
             ElseIf PtsForDefLevel > 0 Then
                 'Control points and level for default
-                set_TagItem("defpoints", CStr(PtsForDefLevel))
-                set_TagItem("deflevel", CStr(DefLevel))
-                set_TagItem("deffrom", DefPriority)
-                set_TagItem("deffromid", CStr(deffromid))
+                TagItem("defpoints") = CStr(PtsForDefLevel)
+                TagItem("deflevel") = CStr(DefLevel)
+                TagItem("deffrom") = DefPriority
+                TagItem("deffromid") = CStr(deffromid)
             Else
-                set_TagItem("defpoints", CStr(0))
-                set_TagItem("deflevel", CStr(0))
-                set_TagItem("deffrom", "")
-                set_TagItem("deffromid", "")
+                TagItem("defpoints") = CStr(0)
+                TagItem("deflevel") = CStr(0)
+                TagItem("deffrom") = ""
+                TagItem("deffromid") = ""
                 TempTotal = privGetLevel(DefLevel, AppPts + PtsForDefLevel)
                 ' If the points buy no level, the default level itself is used.
                 If TempTotal <= 0 And DefLevel > 0 Then TempTotal = DefLevel
@@ -665,9 +665,9 @@ Partial Public Class GCATrait
             'default level won over this formula
             FinalLevel = TempTotal
             'indicate this is the default we used
-            set_TagItem("deffrom", DefPriority)
-            set_TagItem("deffromid", CStr(deffromid))
-            set_TagItem("deflevel", CStr(TempTotal))
+            TagItem("deffrom") = DefPriority
+            TagItem("deffromid") = CStr(deffromid)
+            TagItem("deflevel") = CStr(TempTotal)
         End If
 
         'Now uptos >> again
@@ -735,9 +735,9 @@ Partial Public Class GCATrait
         BaseLevel = FinalLevel
         TotalLevel = FinalLevel
 
-        set_TagItem("pointmult", CStr(PointMult))
+        TagItem("pointmult") = CStr(PointMult)
         If TempMult <> 0 Then
-            set_TagItem("bonusbasepoints", CStr(TempMult))
+            TagItem("bonusbasepoints") = CStr(TempMult)
         Else
             DeleteTag("bonusbasepoints")
         End If
@@ -764,7 +764,7 @@ Partial Public Class GCATrait
         MultLevels = CInt(TempLevelMult * FinalLevel)
         TotalLevel = MultLevels + BonusLevels
         'Set steplevel or STEP item according to step field on GCS files
-        stmp = get_TagItem("stat")
+        stmp = TagItem("stat")
         If stmp = "" Then
             stmp = SpPts.DefaultStat
             stname = SpPts.RelName
@@ -774,7 +774,7 @@ Partial Public Class GCATrait
         Else
             SepNameAndPrefix(stmp, stpref, stname)
         End If
-        set_TagItem("stepoff", stname)
+        TagItem("stepoff") = stname
         ' Step is counted from the default level when EchoMode is nonzero, otherwise from the stat
         ' value. A total of 12 against stat 10 gives "+2".
         If EchoMode <> 0 Then
@@ -785,15 +785,15 @@ Partial Public Class GCATrait
 
         If StepLevels >= 0 Then
             ' Zero and positive steps carry a "+" sign.
-            set_TagItem("step", "+" & CStr(StepLevels))
+            TagItem("step") = "+" & CStr(StepLevels)
         Else
-            set_TagItem("step", CStr(StepLevels))
+            TagItem("step") = CStr(StepLevels)
         End If
 
-        set_TagItem("levelmult", CStr(TempLevelMult))
+        TagItem("levelmult") = CStr(TempLevelMult)
         BaseLevel = FinalLevel
-        set_TagItem("syslevels", CStr(TempSys))
-        set_TagItem("extralevels", CStr(BonusLevels))
+        TagItem("syslevels") = CStr(TempSys)
+        TagItem("extralevels") = CStr(BonusLevels)
         Level = TotalLevel
         ' PreModsPoints holds the spent points before modifiers.
         PreModsPoints = Pts
@@ -809,7 +809,7 @@ Partial Public Class GCATrait
             For Each TempTrt1 In Children
                 ChildPts += TempTrt1.Points
             Next
-            set_TagItem("childpoints", CStr(ChildPts))
+            TagItem("childpoints") = CStr(ChildPts)
             ' Child points are added after CalcModifiers, so they are not in PreModsPoints and no
             ' modifier scales them.
             Pts = Pts + ChildPts

@@ -35,7 +35,7 @@ Imports System.Windows.Forms
 	Private pIDKey As Long
 	Private pCollectionKey As String
 
-	Public Property IDKey() As Long
+	Public Property IDKey() As Long Implements ICollectibleObject.IDKey, IModifiableObject.IDKey
 		Get
 			Return pIDKey
 		End Get
@@ -47,14 +47,14 @@ Imports System.Windows.Forms
 		End Set
 	End Property
 
-	Public ReadOnly Property CollectionKey() As String
+	Public ReadOnly Property CollectionKey() As String Implements IModifiableObject.CollectionKey
 		Get
 			'return the id value
 			Return pCollectionKey
 		End Get
 	End Property
 
-	Public Property Name() As String Implements ITaggedObject.Name, ICollectibleObject.Name
+	Public Property Name() As String
 		Get
 			Return pName
 		End Get
@@ -76,7 +76,7 @@ Imports System.Windows.Forms
 		End Set
 	End Property
 
-	Public ReadOnly Property LCaseName() As String Implements ITaggedObject.LCaseName, ICollectibleObject.LCaseName
+	Public ReadOnly Property LCaseName() As String
 		Get
 			'return the lcase name
 			LCaseName = plCaseName
@@ -107,7 +107,7 @@ Imports System.Windows.Forms
 	''' <summary>
 	''' This is the same value as ItemType, not separate storage.
 	''' </summary>
-	Public Property TraitType() As TraitTypes Implements ICollectibleObject.TraitType
+	Public Property TraitType() As TraitTypes
 		Get
 			'get the listtype
 			TraitType = ItemType
@@ -118,7 +118,7 @@ Imports System.Windows.Forms
 		End Set
 	End Property
 
-	Public Property Mods() As MultiSortedModCollection
+	Public Property Mods() As MultiSortedModCollection Implements IModifiableObject.Mods
 
 	Public Property ParentKey() As String
 
@@ -232,7 +232,7 @@ Imports System.Windows.Forms
 		End Set
 	End Property
 
-	Public ReadOnly Property OwnerObject() As Object
+	Public ReadOnly Property OwnerObject() As Object Implements IModifiableObject.OwnerObject
 		'return the Engine owner object
 		Get
 			Return Me.MyOwner
@@ -250,7 +250,7 @@ Imports System.Windows.Forms
 			Return CStr(T)
 		End Get
 	End Property
-	Public ReadOnly Property FullNameTL() As String
+	Public ReadOnly Property FullNameTL() As String Implements IModifiableObject.FullNameTL
 		Get
 			Dim T As String
 			Dim L As String
@@ -561,10 +561,10 @@ Imports System.Windows.Forms
 	End Property
 	''' <summary>
 	''' Built-in names are answered from properties and shadow any stored tag with the same
-	''' name. The setter always writes into Tags, so TagItem("level") = "5" is stored but never
-	''' read back.
+	''' name. The setter (TagItemSet) writes built-in names to their properties and the rest
+	''' into Tags or the modes.
 	''' </summary>
-	Public Property TagItem(ByVal Tag As String) As String Implements ITaggedObject.TagItem
+	Public Property TagItem(ByVal Tag As String) As String Implements ITaggedObject.TagItem, IModifiableObject.TagItem
 
 		Get
 			'Return the value of the taglist
@@ -743,10 +743,7 @@ Imports System.Windows.Forms
 
 		End Get
 		Set(ByVal value As String)
-			' Stores the raw text under the lower-cased key, replacing any earlier value.
-			' Alias names are not mapped here, so setting "reskin" stores under "reskin", not
-			' "displaynameformula".
-			Tags.Item(Tag.ToLower) = value
+			TagItemSet(Tag) = value
 		End Set
 
 	End Property

@@ -506,7 +506,7 @@ Public Class GMConsoleContainer
         ' Duplicates never write back, so only the original panel's state is stored in the
         ' character. A character must be attached.
         If IsDuplicate Then Exit Sub
-        Dim sb As New Text.StringBuilder(512)
+        Dim sb As New System.Text.StringBuilder(512)
         Dim xmlw As Xml.XmlWriter
         Dim xws As New XmlWriterSettings
         xws.Indent = True

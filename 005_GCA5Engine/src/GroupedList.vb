@@ -3,7 +3,7 @@ Imports System.Xml
 <Serializable()> _
 Public Class Group
 
-    Private Items As Collection
+    Friend Items As Collection
     Private pError As Integer
     Public Property Name As String
     ''' <summary>
@@ -360,7 +360,7 @@ Public Class GroupedListManager
     ''' Unlike Group and GroupedList, this index is 0-based and follows the dictionary's enumeration
     ''' order.
     ''' </summary>
-    Public ReadOnly Property Item(ByVal Index As Integer) As GroupedList
+    Default Public ReadOnly Property Item(ByVal Index As Integer) As GroupedList
         Get
             If Index >= 0 AndAlso Index < Items.Count Then
                 Return Items.ElementAt(Index).Value
@@ -369,7 +369,7 @@ Public Class GroupedListManager
         End Get
     End Property
 
-    Public ReadOnly Property Item(ByVal Index As String) As GroupedList
+    Default Public ReadOnly Property Item(ByVal Index As String) As GroupedList
         Get
             Dim key As String = Index.ToLower
             If Items.ContainsKey(key) Then

@@ -1492,7 +1492,7 @@ Public Class LoadOut
     End If
 
     ' handle children.
-    Dim strChildList As String = Trim(curItem.Children(False))
+    Dim strChildList As String = Trim(curItem.ChildKeys(False))
     If strChildList <> "" Then
 
       Dim strings() As String
@@ -1520,7 +1520,7 @@ Public Class LoadOut
     If Me.ArmorItems.Contains(curItem.CollectionKey) Then Return True
 
     ' handle children.
-    Dim strChildList As String = Trim(curItem.Children(False))
+    Dim strChildList As String = Trim(curItem.ChildKeys(False))
     If strChildList <> "" Then
 
       Dim strings() As String

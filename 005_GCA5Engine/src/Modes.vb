@@ -45,7 +45,7 @@ Public Class Mode
     ''' Name of the Mode (("name") tag) and this type is a Mode
     ''' </summary>
     ''' 
-    Public Property Name() As String Implements ITaggedObject.Name
+    Public Property Name() As String
         'optional name tag (Name tag is normally an Item tag, type does not use names)
         Get
             Return pName
@@ -161,7 +161,7 @@ Public Class Mode
     ''' <value></value>
     ''' <returns>Text: ",nametag(name),damagetag(allinfo)"</returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property TagList() As String Implements ITaggedObject.TagList
+    Public ReadOnly Property TagList() As String
         Get
             Dim tmpSB As New System.Text.StringBuilder(512)
             ' The output always starts with the mode name, followed by ",key(value)" for each tag.
@@ -196,7 +196,7 @@ Public Class Mode
         End Get
     End Property
 
-    Public ReadOnly Property TagDictionaryExpanded() As Dictionary(Of String, String)
+    Public ReadOnly Property TagDictionaryExpanded() As Dictionary(Of String, String) Implements ITaggedObject.TagDictionaryExpanded
         Get
             Dim rv As New Dictionary(Of String, String)
             Dim aTag As KeyValuePair(Of String, String)

@@ -43,7 +43,7 @@ Public Class Parser
         NumFields = UBound(parserFields)
     End Function
 
-    Public Sub ParseWithMatching(ByVal Source As String, ByVal sep As String, ByVal MatchUp As ParserMatch)
+    Public Sub ParseWithMatching(ByVal Source As String, ByVal sep As String, Optional ByVal MatchUp As ParserMatch = ParserMatch.None)
         'Matchup is a flags-style variable dictating what characters should be matched up with what.
         Dim ParenCount As Integer = 0
         Dim BracketCount As Integer = 0

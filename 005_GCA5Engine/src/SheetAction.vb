@@ -188,7 +188,7 @@ Public Class SheetOption
 	'___________________________________________________________________________________
 
 	Public Function StringFromList() As String
-		Dim StrB As New Text.StringBuilder
+		Dim StrB As New System.Text.StringBuilder
 		StrB.Append(List(0))
 		For Cnt As Integer = 1 To UBound(List)
 			StrB.Append("|" & List(Cnt))
@@ -267,7 +267,7 @@ Public Class SheetOption
 	''' which SetListValueFromString reads back the same way.
 	''' </summary>
 	Public Function StringFromListValue(Optional ByVal Separator As String = "|") As String
-		Dim StrB As New Text.StringBuilder
+		Dim StrB As New System.Text.StringBuilder
 		If TypeOf Value Is Array Then
 			Select Case Type
 				Case OptionType.ListArray

@@ -466,7 +466,7 @@ Imports System.Text
         Return ""
     End Function
 
-    Public Function StringFromListValue(Index, Optional Separator As String = "|") As String
+    Public Function StringFromListValue(Index As Object, Optional Separator As String = "|") As String
         Try
             Dim oOption As SheetOption
             oOption = CType(MyOptions.Item(Index), SheetOption)
@@ -492,7 +492,7 @@ Imports System.Text
     ''' True only means the option was found. The parse itself runs outside the Try, so its
     ''' exceptions reach the caller.
     ''' </summary>
-    Public Function SetListValueFromString(Index, InitString As String, Optional Separator As String = "|") As Boolean
+    Public Function SetListValueFromString(Index As Object, InitString As String, Optional Separator As String = "|") As Boolean
         Dim oOption As SheetOption
         Try
             oOption = CType(MyOptions.Item(Index), SheetOption)
@@ -504,7 +504,7 @@ Imports System.Text
         Return True
     End Function
 
-    Public Function SetListValueFromString(Index, InitString As String, Separator As String, Matching As ParserMatch) As Boolean
+    Public Function SetListValueFromString(Index As Object, InitString As String, Separator As String, Matching As ParserMatch) As Boolean
         Dim oOption As SheetOption
         Try
             oOption = CType(MyOptions.Item(Index), SheetOption)
@@ -516,7 +516,7 @@ Imports System.Text
         Return True
     End Function
 
-    Public Function SetBooleanValueFromString(Index, InitString As String) As Boolean
+    Public Function SetBooleanValueFromString(Index As Object, InitString As String) As Boolean
         Dim oOption As SheetOption
         Try
             oOption = CType(MyOptions.Item(Index), SheetOption)
@@ -528,7 +528,7 @@ Imports System.Text
         Return True
     End Function
 
-    Public Function SetListFromString(Index, InitString As String, Optional Separator As String = "|") As Boolean
+    Public Function SetListFromString(Index As Object, InitString As String, Optional Separator As String = "|") As Boolean
         Dim oOption As SheetOption
         Try
             oOption = CType(MyOptions.Item(Index), SheetOption)
@@ -540,7 +540,7 @@ Imports System.Text
         Return True
     End Function
 
-    Public Function SetListFromString(Index, InitString As String, Separator As String, Matching As ParserMatch) As Boolean
+    Public Function SetListFromString(Index As Object, InitString As String, Separator As String, Matching As ParserMatch) As Boolean
         Dim oOption As SheetOption
         Try
             oOption = CType(MyOptions.Item(Index), SheetOption)
@@ -904,7 +904,7 @@ Imports System.Text
         Return ReturnValue
     End Function
 
-    Public Function FileGetListArray(ByVal OptionName As String, ByVal OptionDefault) As Boolean()
+    Public Function FileGetListArray(ByVal OptionName As String, ByVal OptionDefault As Object) As Boolean()
         Dim iSettings As New SettingsManager(MySettingsFilePath & MySettingsFileName)
 
         Dim MyString As String
@@ -931,7 +931,7 @@ Imports System.Text
         Return ReturnValue
     End Function
 
-    Public Sub FileSetListArray(ByVal OptionName As String, ByVal OptionValue)
+    Public Sub FileSetListArray(ByVal OptionName As String, ByVal OptionValue As Object)
         Dim iSettings As New SettingsManager(MySettingsFilePath & MySettingsFileName)
 
         Dim MyString As String = ""

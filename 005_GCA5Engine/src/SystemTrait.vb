@@ -67,7 +67,7 @@ Imports System.Text
     End Property
 
     Public Property ItemType As Integer = 0
-    Public Property IDKey As Long = 0
+    Public Property IDKey As Long = 0 Implements ICollectibleObject.IDKey
     Public Property Flag As Integer = 0
     Public Property BuildIcon As Integer = 0
     Public Property Category As String = ""
@@ -138,7 +138,7 @@ Imports System.Text
     ''' everything else comes from Tags. The lookup lowercases the tag, and a missing tag returns ""
     ''' rather than Nothing.
     ''' </summary>
-    Public Property TagItem(ByVal Tag As String) As String Implements ITaggedObject.TagItem
+    Default Public Property TagItem(ByVal Tag As String) As String Implements ITaggedObject.TagItem
         Get
             Dim workingString As String
             Dim lTag As String = Tag.ToLower
@@ -226,7 +226,7 @@ Imports System.Text
     ''' <summary>
     ''' Name is always included, and nameext only when it is not blank. Category is not included.
     ''' </summary>
-    Public ReadOnly Property TagDictionaryExpanded As Dictionary(Of String, String)
+    Public ReadOnly Property TagDictionaryExpanded As Dictionary(Of String, String) Implements ITaggedObject.TagDictionaryExpanded
         Get
             Dim workingDictionary As New Dictionary(Of String, String)
             workingDictionary.Add("name", Name)
@@ -246,7 +246,7 @@ Imports System.Text
     ''' reads the touchlist part back in this exact shape, including the trailing comma inside the
     ''' parentheses.
     ''' </summary>
-    Public ReadOnly Property TagList As String Implements ITaggedObject.TagList
+    Public ReadOnly Property TagList As String
         Get
             Dim resultString As String
             Dim Output As New StringBuilder(512)

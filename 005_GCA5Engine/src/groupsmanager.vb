@@ -26,7 +26,7 @@ Public Class GroupsManager
 		Return Groups.Count
 	End Function
 
- Public ReadOnly Property Item(Index As Object) As Group
+ Default Public ReadOnly Property Item(Index As Object) As Group
 		Get
       ' An Integer is a 0-based position in dictionary enumeration order, and a String is a
       ' case-insensitive name. Anything else, an out-of-range index or an unknown name, returns

@@ -4,11 +4,8 @@ Option Explicit On
 Imports System.Text
 
 Partial Public Module modSolver
-    ''' <summary>
-    ''' Set to True by every result that is resolved relative to CalcItem or picked from a list
-    ''' scan. None of those results are added to CachedTokens.
-    ''' </summary>
-    Private NoCache As Boolean
+    ' NoCache (declared in modSolver.vb) is set to True by every result that is resolved relative
+    ' to CalcItem or picked from a list scan. None of those results are added to CachedTokens.
 
     ''' <summary>
     ''' Turns one formula term into a number. Plain numbers are returned as is. Otherwise the

@@ -143,10 +143,11 @@ Partial Public Module modSolver
         Next
         ' The result is 1-based with element 0 unused; an empty group gives a one-element array,
         ' and callers looping from 1 then do nothing. Keys come out in the character's item order.
-        ReDim ReturnGroupItemsList(WorkCollection.Count)
+        ReDim DefaultGroup(WorkCollection.Count)
         For CheckCount = 1 To WorkCollection.Count
-            ReturnGroupItemsList(CheckCount) = WorkCollection(CheckCount)
+            DefaultGroup(CheckCount) = WorkCollection(CheckCount)
         Next
+        ReturnGroupItemsList = DefaultGroup
     End Function
 
 #Region "Solver Function Calls"

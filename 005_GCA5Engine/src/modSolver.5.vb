@@ -1,7 +1,5 @@
 Partial Public Module modSolver
 
-    Private LastRandom As Integer
-
 #Region "Partial Getters..."
     Public Function SolverReturnIfExpanded(Statement As String, CalcItem As Object) As Double
         'if((num = 5) then 'true' elseif (num = 10) then 'maybe' else 'false')

@@ -5,13 +5,9 @@ Imports System.Xml.XPath
 
 Partial Public Module modSolver
 #Region "Global Variables"
-    Private LastRoll As Integer
-    ''' <summary>
-    ''' Both dictionaries are keyed by the trimmed, lowercased name. A later call with the same name
-    ''' replaces the earlier value.
-    ''' </summary>
-    Private NamedRollResults As Dictionary(Of String, Integer)
-    Private NamedRandomResults As Dictionary(Of String, Integer)
+    ' LastRoll, NamedRollResults and NamedRandomResults are declared in modSolver.vb. Both
+    ' dictionaries are keyed by the trimmed, lowercased name; a later call with the same name
+    ' replaces the earlier value.
 #End Region
 
 #Region "Special Handling For Especially Constructed Solver Replacements"

@@ -2,7 +2,7 @@ Module modTools
     Public Const vbQuote As String = """"
 
     'Parsing functions
-    Public Function ParseArray(ByVal Source As String, ByVal Sep As String, ByVal MatchUp As ParserMatch) As String()
+    Public Function ParseArray(ByVal Source As String, ByVal Sep As String, Optional ByVal MatchUp As ParserMatch = ParserMatch.None) As String()
         Dim FP As New Parser
         Dim X, Num As Integer
         Dim Work(0) As String
@@ -926,10 +926,10 @@ Module modTools
     ''' </summary>
     Public Function UniqueFilename(ByVal PathToFile As String, Optional ByVal Extension As String = ".tmp") As String
         Dim PossibleName As String
-        Randomize(Timer)
+        Randomize(DateAndTime.Timer)
         If Right(PathToFile, 1) <> "\" Then PathToFile = PathToFile & "\"
         Do '   find an unused filename
-            PossibleName = PathToFile & "~" & CStr(Timer + 10000 * Rnd()) & Extension
+            PossibleName = PathToFile & "~" & CStr(DateAndTime.Timer + 10000 * Rnd()) & Extension
         Loop Until Not FileExists(PossibleName)
         Return PossibleName
     End Function

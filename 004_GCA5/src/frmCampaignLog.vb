@@ -1,0 +1,100 @@
+Imports GCA5Engine
+''' <summary>
+''' Edits the character's campaign log: one row per entry (entry date, campaign date, caption,
+''' points, money, notes). On OK the log is replaced and the campaign totals recalculated; the
+''' totals are shown as the rows change.
+''' </summary>
+Public Class frmCampaignLog
+    Inherits Form
+
+    Private MyCampaign As CampaignInfo
+    Public Property Canceled As Boolean = True
+
+    Friend WithEvents gridLog As New DataGridView With {.Dock = DockStyle.Fill, .AllowUserToAddRows = True, .AllowUserToDeleteRows = True, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill, .RowHeadersWidth = 24}
+    Friend WithEvents lblTotals As New Label With {.Dock = DockStyle.Bottom, .Height = 24, .TextAlign = ContentAlignment.MiddleLeft}
+    Friend WithEvents pnlButtons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .AutoSize = True}
+    Friend WithEvents btnCancel As New Button With {.Text = "&Cancel", .DialogResult = DialogResult.Cancel}
+    Friend WithEvents btnOK As New Button With {.Text = "&OK"}
+
+    Public Sub New()
+        Me.Text = "Campaign Log"
+        Me.ClientSize = New Size(700, 380)
+        Me.StartPosition = FormStartPosition.CenterParent
+        Me.ShowInTaskbar = False
+        Me.MinimizeBox = False
+        gridLog.Columns.Add("EntryDate", "Entry Date")
+        gridLog.Columns.Add("CampaignDate", "Campaign Date")
+        gridLog.Columns.Add("Caption", "Caption")
+        gridLog.Columns.Add("CharPoints", "Points")
+        gridLog.Columns.Add("CharMoney", "Money")
+        gridLog.Columns.Add("Notes", "Notes")
+        pnlButtons.Controls.AddRange(New Control() {btnCancel, btnOK})
+        Me.Controls.Add(gridLog)
+        Me.Controls.Add(lblTotals)
+        Me.Controls.Add(pnlButtons)
+        Me.CancelButton = btnCancel
+    End Sub
+
+    Public Property CampaignInfo() As CampaignInfo
+        Get
+            Return MyCampaign
+        End Get
+        Set(ByVal value As CampaignInfo)
+            MyCampaign = value
+            gridLog.Rows.Clear()
+            If MyCampaign Is Nothing Then Exit Property
+            For Each e As LogEntry In MyCampaign.Log
+                gridLog.Rows.Add(e.EntryDate, e.CampaignDate, e.Caption, e.CharPoints, e.CharMoney, e.Notes)
+            Next
+            ShowTotals()
+        End Set
+    End Property
+
+    Private Function ReadLog() As Collection
+        Dim log As New Collection
+        For Each row As DataGridViewRow In gridLog.Rows
+            If row.IsNewRow Then Continue For
+            Dim e As New LogEntry
+            e.EntryDate = CStr(If(row.Cells(0).Value, Now.ToShortDateString))
+            e.CampaignDate = CStr(If(row.Cells(1).Value, ""))
+            e.Caption = CStr(If(row.Cells(2).Value, ""))
+            e.CharPoints = Val(If(row.Cells(3).Value, 0))
+            e.CharMoney = Val(If(row.Cells(4).Value, 0))
+            e.Notes = CStr(If(row.Cells(5).Value, ""))
+            log.Add(e)
+        Next
+        Return log
+    End Function
+
+    Private Sub ShowTotals()
+        Dim points, money As Double
+        For Each e As LogEntry In ReadLog()
+            points += e.CharPoints
+            money += e.CharMoney
+        Next
+        lblTotals.Text = "  Logged points: " & points & "    Logged money: " & money
+    End Sub
+
+    Private Sub gridLog_CellValueChanged(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles gridLog.CellValueChanged, gridLog.RowsRemoved
+        If MyCampaign IsNot Nothing Then ShowTotals()
+    End Sub
+
+    Private Sub gridLog_DefaultValuesNeeded(ByVal sender As Object, ByVal e As DataGridViewRowEventArgs) Handles gridLog.DefaultValuesNeeded
+        e.Row.Cells(0).Value = Now.ToShortDateString
+        e.Row.Cells(3).Value = 0
+        e.Row.Cells(4).Value = 0
+    End Sub
+
+    Private Sub btnOK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnOK.Click
+        gridLog.EndEdit()
+        MyCampaign.Log = ReadLog()
+        MyCampaign.Calculate()
+        Canceled = False
+        Me.Hide()
+    End Sub
+
+    Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCancel.Click
+        Canceled = True
+        Me.Hide()
+    End Sub
+End Class

@@ -1,0 +1,109 @@
+Imports GCA5Engine
+''' <summary>
+''' Edits the character's campaign settings: campaign name, base points, disadvantage and quirk
+''' limits, other points and money, and the tech level. Items holds the character's Tech Level trait
+''' (or a stand-in built from BaseTL) and its Money trait; a changed TL is set on the Tech Level trait.
+''' </summary>
+Public Class frmCampaignSettings
+    Inherits Form
+
+    Private MyCampaign As CampaignInfo
+    Private MyItems As Collection
+    Public Property Canceled As Boolean = True
+
+    Friend WithEvents tblFields As New TableLayoutPanel With {.Dock = DockStyle.Fill, .ColumnCount = 2, .Padding = New Padding(6), .AutoScroll = True}
+    Friend WithEvents txtName As New TextBox With {.Width = 220}
+    Friend WithEvents txtBasePoints As New TextBox With {.Width = 80}
+    Friend WithEvents chkDisadLimit As New CheckBox With {.Text = "Disadvantage limit", .AutoSize = True}
+    Friend WithEvents txtDisadLimit As New TextBox With {.Width = 80}
+    Friend WithEvents chkQuirkLimit As New CheckBox With {.Text = "Quirk limit", .AutoSize = True}
+    Friend WithEvents txtQuirkLimit As New TextBox With {.Width = 80}
+    Friend WithEvents txtOtherPoints As New TextBox With {.Width = 80}
+    Friend WithEvents txtOtherMoney As New TextBox With {.Width = 80}
+    Friend WithEvents txtTL As New TextBox With {.Width = 80}
+    Friend WithEvents lblTotals As New Label With {.AutoSize = True}
+    Friend WithEvents pnlButtons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .AutoSize = True}
+    Friend WithEvents btnCancel As New Button With {.Text = "&Cancel", .DialogResult = DialogResult.Cancel}
+    Friend WithEvents btnOK As New Button With {.Text = "&OK"}
+
+    Public Sub New()
+        Me.Text = "Campaign Settings"
+        Me.ClientSize = New Size(400, 330)
+        Me.StartPosition = FormStartPosition.CenterParent
+        Me.ShowInTaskbar = False
+        Me.MinimizeBox = False
+        AddRow(New Label With {.Text = "Campaign name", .AutoSize = True}, txtName)
+        AddRow(New Label With {.Text = "Base points", .AutoSize = True}, txtBasePoints)
+        AddRow(chkDisadLimit, txtDisadLimit)
+        AddRow(chkQuirkLimit, txtQuirkLimit)
+        AddRow(New Label With {.Text = "Other points", .AutoSize = True}, txtOtherPoints)
+        AddRow(New Label With {.Text = "Other money", .AutoSize = True}, txtOtherMoney)
+        AddRow(New Label With {.Text = "Tech level", .AutoSize = True}, txtTL)
+        AddRow(New Label With {.Text = "", .AutoSize = True}, lblTotals)
+        pnlButtons.Controls.AddRange(New Control() {btnCancel, btnOK})
+        Me.Controls.Add(tblFields)
+        Me.Controls.Add(pnlButtons)
+        Me.CancelButton = btnCancel
+    End Sub
+
+    Private Sub AddRow(ByVal caption As Control, ByVal box As Control)
+        caption.Margin = New Padding(3, 6, 3, 3)
+        tblFields.Controls.Add(caption)
+        tblFields.Controls.Add(box)
+    End Sub
+
+    Public Property CampaignInfo() As CampaignInfo
+        Get
+            Return MyCampaign
+        End Get
+        Set(ByVal value As CampaignInfo)
+            MyCampaign = value
+            If MyCampaign Is Nothing Then Exit Property
+            txtName.Text = MyCampaign.Name
+            txtBasePoints.Text = MyCampaign.BasePoints.ToString
+            chkDisadLimit.Checked = MyCampaign.HasDisadLimit
+            txtDisadLimit.Text = MyCampaign.DisadLimit.ToString
+            chkQuirkLimit.Checked = MyCampaign.HasQuirkLimit
+            txtQuirkLimit.Text = MyCampaign.QuirkLimit.ToString
+            txtOtherPoints.Text = MyCampaign.OtherPoints.ToString
+            txtOtherMoney.Text = MyCampaign.OtherMoney.ToString
+            txtTL.Text = MyCampaign.BaseTL
+            lblTotals.Text = "Total points: " & MyCampaign.TotalPoints & ", total money: " & MyCampaign.TotalMoney
+        End Set
+    End Property
+
+    ''' <summary>The Tech Level trait first, then the Money trait when the character has one.</summary>
+    Public Property Items() As Collection
+        Get
+            Return MyItems
+        End Get
+        Set(ByVal value As Collection)
+            MyItems = value
+            If MyItems IsNot Nothing AndAlso MyItems.Count > 0 Then txtTL.Text = CType(MyItems(1), GCATrait).DisplayScore
+        End Set
+    End Property
+
+    Private Sub btnOK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnOK.Click
+        MyCampaign.Name = txtName.Text
+        MyCampaign.BasePoints = Val(txtBasePoints.Text)
+        MyCampaign.HasDisadLimit = chkDisadLimit.Checked
+        MyCampaign.DisadLimit = Val(txtDisadLimit.Text)
+        MyCampaign.HasQuirkLimit = chkQuirkLimit.Checked
+        MyCampaign.QuirkLimit = Val(txtQuirkLimit.Text)
+        MyCampaign.OtherPoints = Val(txtOtherPoints.Text)
+        MyCampaign.OtherMoney = Val(txtOtherMoney.Text)
+        MyCampaign.BaseTL = txtTL.Text.Trim
+        If MyItems IsNot Nothing AndAlso MyItems.Count > 0 Then
+            Dim tl As GCATrait = CType(MyItems(1), GCATrait)
+            If tl.Owner IsNot Nothing AndAlso tl.DisplayScore <> txtTL.Text.Trim Then tl.SetScoreTo(Val(txtTL.Text))
+        End If
+        MyCampaign.Calculate()
+        Canceled = False
+        Me.Hide()
+    End Sub
+
+    Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCancel.Click
+        Canceled = True
+        Me.Hide()
+    End Sub
+End Class

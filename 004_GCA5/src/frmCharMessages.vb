@@ -1,0 +1,64 @@
+Imports GCA5Engine
+''' <summary>
+''' Edits the messages the character carries (caption and text, one row each): rows can be added,
+''' changed and deleted. The character's Messages are replaced on OK; Canceled is True otherwise.
+''' </summary>
+Public Class frmCharMessages
+    Inherits Form
+
+    Private MyChar As GCACharacter
+    Public Property Canceled As Boolean = True
+
+    Friend WithEvents gridMessages As New DataGridView With {.Dock = DockStyle.Fill, .AllowUserToAddRows = True, .AllowUserToDeleteRows = True, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill, .RowHeadersWidth = 24}
+    Friend WithEvents pnlButtons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .AutoSize = True}
+    Friend WithEvents btnCancel As New Button With {.Text = "&Cancel", .DialogResult = DialogResult.Cancel}
+    Friend WithEvents btnOK As New Button With {.Text = "&OK"}
+
+    Public Sub New()
+        Me.Text = "Character Messages"
+        Me.ClientSize = New Size(520, 340)
+        Me.StartPosition = FormStartPosition.CenterParent
+        Me.ShowInTaskbar = False
+        Me.MinimizeBox = False
+        gridMessages.Columns.Add("Caption", "Caption")
+        gridMessages.Columns.Add("Text", "Message")
+        gridMessages.Columns(0).FillWeight = 35
+        pnlButtons.Controls.AddRange(New Control() {btnCancel, btnOK})
+        Me.Controls.Add(gridMessages)
+        Me.Controls.Add(pnlButtons)
+        Me.CancelButton = btnCancel
+    End Sub
+
+    Public Property Character() As GCACharacter
+        Get
+            Return MyChar
+        End Get
+        Set(ByVal value As GCACharacter)
+            MyChar = value
+            gridMessages.Rows.Clear()
+            If MyChar Is Nothing Then Exit Property
+            For Each m As Message In MyChar.Messages
+                gridMessages.Rows.Add(m.Caption, m.Text)
+            Next
+        End Set
+    End Property
+
+    Private Sub btnOK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnOK.Click
+        gridMessages.EndEdit()
+        Dim newMessages As New Collection
+        For Each row As DataGridViewRow In gridMessages.Rows
+            If row.IsNewRow Then Continue For
+            Dim m As New Message With {.Caption = CStr(If(row.Cells(0).Value, "")), .Text = CStr(If(row.Cells(1).Value, ""))}
+            If m.Caption = "" AndAlso m.Text = "" Then Continue For
+            If Not newMessages.Contains(m.CollectionKey) Then newMessages.Add(m, m.CollectionKey)
+        Next
+        MyChar.Messages = newMessages
+        Canceled = False
+        Me.Hide()
+    End Sub
+
+    Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCancel.Click
+        Canceled = True
+        Me.Hide()
+    End Sub
+End Class

@@ -1,0 +1,72 @@
+''' <summary>
+''' The floating tool window of frmMain: Edit, Modifiers, Increment and Decrement for the traits
+''' selected in the trait lists, which hand their selection over through SetSelectedItems.
+''' </summary>
+Public Class frmFloater
+    Inherits System.Windows.Forms.Form
+
+    Private WithEvents EditTools As New usrCharacterEditTools
+    Private MySelectedItems As GCA5Engine.SortedTraitCollection
+
+    Public Sub New()
+        FormBorderStyle = FormBorderStyle.SizableToolWindow
+        ShowInTaskbar = False
+        StartPosition = FormStartPosition.Manual
+        Text = "Selected Traits"
+        EditTools.Dock = DockStyle.Fill
+        Controls.Add(EditTools)
+        ClientSize = EditTools.PreferredSize
+        EnableTools(False)
+    End Sub
+
+    ''' <summary>
+    ''' Takes the new selection; the tools are enabled while it holds any trait, and the window is
+    ''' shown unless the user closed it.
+    ''' </summary>
+    Public Sub SetSelectedItems(ByVal SelectedItems As GCA5Engine.SortedTraitCollection)
+        MySelectedItems = SelectedItems
+        EnableTools(MySelectedItems IsNot Nothing AndAlso MySelectedItems.Count > 0)
+        If MySelectedItems IsNot Nothing AndAlso MySelectedItems.Count > 0 AndAlso Not frmMain.WindowsConfig.FloaterClosed Then Show()
+    End Sub
+
+    Private Sub EnableTools(ByVal Enabled As Boolean)
+        EditTools.ButtonEditEnabled = Enabled
+        EditTools.ButtonModifiersEnabled = Enabled
+        EditTools.ButtonIncrementEnabled = Enabled
+        EditTools.ButtonDecrementEnabled = Enabled
+    End Sub
+
+    Private Sub EditTools_EditButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles EditTools.EditButtonClick
+        frmMain.EditItems(MySelectedItems)
+    End Sub
+
+    Private Sub EditTools_ModifiersButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles EditTools.ModifiersButtonClick
+        frmMain.EditMods(MySelectedItems)
+    End Sub
+
+    Private Sub EditTools_IncrementButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles EditTools.IncrementButtonClick
+        ChangeLevels(True)
+    End Sub
+
+    Private Sub EditTools_DecrementButtonClick(ByVal sender As Object, ByVal e As EventArgs) Handles EditTools.DecrementButtonClick
+        ChangeLevels(False)
+    End Sub
+
+    Private Sub ChangeLevels(ByVal Up As Boolean)
+        If MySelectedItems Is Nothing Then Exit Sub
+        For Each Trait As GCA5Engine.GCATrait In MySelectedItems
+            If Up Then Trait.Increment() Else Trait.Decrement()
+        Next
+        frmMain.RefreshCharDisplay()
+    End Sub
+
+    ''' <summary>Closing only hides the window and remembers that the user closed it.</summary>
+    Private Sub frmFloater_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+        If e.CloseReason = CloseReason.UserClosing Then
+            e.Cancel = True
+            frmMain.WindowsConfig.FloaterClosed = True
+            Hide()
+        End If
+    End Sub
+
+End Class

@@ -1,0 +1,85 @@
+Imports GCA5Engine
+''' <summary>
+''' Edits the modifiers of one or more traits: one page per trait, each holding the library's
+''' modifiers and the trait's applied ones (usrClassicModLists), with the trait's cost shown below.
+''' Modifiers are added and removed on the trait as the user works; Canceled tells whether the
+''' dialog was closed with Done.
+''' </summary>
+Public Class frmMods
+    Inherits Form
+
+    Private MyItems As Collection
+    Public Property Canceled As Boolean = True
+
+    Friend WithEvents tabItems As New TabControl With {.Dock = DockStyle.Fill}
+    Friend WithEvents pnlBottom As New Panel With {.Dock = DockStyle.Bottom, .Height = 36}
+    Friend WithEvents lblCost As New Label With {.AutoSize = True, .Location = New Point(8, 10)}
+    Friend WithEvents btnOK As New Button With {.Text = "&Done", .Anchor = AnchorStyles.Right Or AnchorStyles.Top, .DialogResult = DialogResult.OK}
+
+    Public Sub New()
+        Me.Text = "Modifiers"
+        Me.ClientSize = New Size(760, 520)
+        Me.StartPosition = FormStartPosition.CenterParent
+        Me.ShowInTaskbar = False
+        Me.MinimizeBox = False
+        btnOK.Location = New Point(pnlBottom.Width - btnOK.Width - 8, 6)
+        pnlBottom.Controls.Add(lblCost)
+        pnlBottom.Controls.Add(btnOK)
+        Me.Controls.Add(tabItems)
+        Me.Controls.Add(pnlBottom)
+        Me.AcceptButton = btnOK
+    End Sub
+
+    ''' <summary>The traits (GCATrait) whose modifiers are edited.</summary>
+    Public Property Items() As Collection
+        Get
+            Return MyItems
+        End Get
+        Set(ByVal value As Collection)
+            MyItems = value
+            tabItems.TabPages.Clear()
+            If MyItems Is Nothing Then Exit Property
+            For Each itm As GCATrait In MyItems
+                Dim page As New TabPage(itm.FullNameTL) With {.Tag = itm}
+                Dim lists As New usrClassicModLists With {.Dock = DockStyle.Fill}
+                page.Controls.Add(lists)
+                tabItems.TabPages.Add(page)
+                lists.Character = itm.Owner
+                lists.Owner = itm
+                AddHandler lists.ItemsSelected, AddressOf Lists_Changed
+                AddHandler lists.Leave, AddressOf Lists_Changed
+            Next
+            ShowCost()
+        End Set
+    End Property
+
+    Private Sub ShowCost()
+        If tabItems.SelectedTab Is Nothing Then
+            lblCost.Text = ""
+        Else
+            Dim itm As GCATrait = DirectCast(tabItems.SelectedTab.Tag, GCATrait)
+            lblCost.Text = itm.FullNameTL & ": " & itm.TagItem("points") & " points"
+        End If
+    End Sub
+
+    Private Sub Lists_Changed(ByVal sender As Object, ByVal e As EventArgs)
+        ShowCost()
+    End Sub
+
+    Private Sub Lists_Changed(ByVal sender As Object)
+        ShowCost()
+    End Sub
+
+    Private Sub tabItems_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles tabItems.SelectedIndexChanged
+        ShowCost()
+    End Sub
+
+    Private Sub btnOK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnOK.Click
+        Canceled = False
+        Me.Hide()
+    End Sub
+
+    Private Sub frmMods_Resize(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Resize
+        btnOK.Left = pnlBottom.ClientSize.Width - btnOK.Width - 8
+    End Sub
+End Class
