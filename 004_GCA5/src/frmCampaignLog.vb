@@ -75,7 +75,7 @@ Public Class frmCampaignLog
         lblTotals.Text = "  Logged points: " & points & "    Logged money: " & money
     End Sub
 
-    Private Sub gridLog_CellValueChanged(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles gridLog.CellValueChanged, gridLog.RowsRemoved
+    Private Sub gridLog_CellValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles gridLog.CellValueChanged, gridLog.RowsRemoved
         If MyCampaign IsNot Nothing Then ShowTotals()
     End Sub
 

@@ -49,9 +49,9 @@ Public Class frmRandomChar
         pnlCount.Visible = CreateNew
         Dim chr As GCACharacter = My.Forms.frmMain.Sys.CurChar
         If chr Is Nothing Then Exit Sub
-        Dim lib As SortedSystemTraitCollection = chr.Library.Items
-        For i As Integer = 1 To lib.Count
-            If lib.Item(i).ItemType = TraitTypes.Templates Then lstTemplates.Items.Add(New TemplateLine(lib.Item(i)))
+        Dim libItems As SortedSystemTraitCollection = chr.Library.Items
+        For i As Integer = 1 To libItems.Count
+            If libItems.Item(i).ItemType = TraitTypes.Templates Then lstTemplates.Items.Add(New TemplateLine(libItems.Item(i)))
         Next
         If lstTemplates.Items.Count > 0 Then lstTemplates.SelectedIndex = 0
     End Sub

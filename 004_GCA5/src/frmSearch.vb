@@ -49,9 +49,9 @@ Public Class frmSearch
             For Each t As GCATrait In MyChar.Items
                 If t.FullNameTL.ToLower.Contains(wanted) Then lstResults.Items.Add("Character: " & ReturnListPrefix(t.ItemType) & ":" & t.FullNameTL)
             Next
-            Dim lib As SortedSystemTraitCollection = MyChar.Library.Items
-            For i As Integer = 1 To lib.Count
-                Dim s As SystemTrait = lib.Item(i)
+            Dim libItems As SortedSystemTraitCollection = MyChar.Library.Items
+            For i As Integer = 1 To libItems.Count
+                Dim s As SystemTrait = libItems.Item(i)
                 If s.FullNameTL.ToLower.Contains(wanted) Then lstResults.Items.Add("Library: " & ReturnListPrefix(s.ItemType) & ":" & s.FullNameTL)
             Next
         End If

@@ -98,6 +98,7 @@ Partial Public Class GCATrait
                 TraitName = Left(TraitName, InStr(TraitName, "::") - 1)
             End If
             Dim ListNum As Integer = ReturnListForPrefix(Prefix)
+            If ListNum = 0 AndAlso Prefix = "" AndAlso MyOwner.ItemPositionByNameAndExt(Trim(TraitName), Stats, 0) > 0 Then ListNum = Stats
             Dim Value As Double
             Dim FromName As String = Entry
             Dim FromKey As Long = 0

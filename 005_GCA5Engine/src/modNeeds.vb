@@ -1,6 +1,6 @@
 Option Explicit On
 
-Module modNeeds
+Public Module modNeeds
     ''' <summary>
     ''' Codes: 1 and 7 "&gt;=", 2 "&lt;=", 3 "&lt;&gt;", 4 "=", 5 "&gt;", 6 "&lt;". Any other
     ''' code returns False. curLevel is the character's value and NeededLevel the requirement,

@@ -1,4 +1,4 @@
-Module modTools
+Public Module modTools
     Public Const vbQuote As String = """"
 
     'Parsing functions
