@@ -2180,7 +2180,7 @@ Public Class BoxTraitList_Plugin
 
             Dim CurrentGroupingOption As TraitListGroupingOptions = MyChar.TraitGrouping(MyItemType)
             Select Case CurrentGroupingOption.GroupingType
-                Case TraitGroupingType.Category
+                Case TraitGroupingType.ByCategory
                     GroupByCat = True
                     If CurrentGroupingOption.SpecifiedValuesOnly Then
                         SpecifiedCatsOnly = True
@@ -2189,7 +2189,7 @@ Public Class BoxTraitList_Plugin
                             GroupsAtEnd = True
                         End If
                     End If
-                Case TraitGroupingType.Tag
+                Case TraitGroupingType.ByTag
                     GroupByTag = True
                     If CurrentGroupingOption.SpecifiedValuesOnly Then
                         SpecifiedCatsOnly = True

@@ -18,7 +18,7 @@ Public Class ConfigUI
     ''' Default indexer, so code can write config(i) for the template in slot i. Valid indexes are 0
     ''' to 12. Any other index throws IndexOutOfRangeException.
     ''' </summary>
-    Default Public Property ViewInfoTemplate(ByVal Index As Integer) As ViewInfoTemplate
+    Default Public Property Item(ByVal Index As Integer) As ViewInfoTemplate
         Get
             Return pViewInfoTemplates(Index)
         End Get

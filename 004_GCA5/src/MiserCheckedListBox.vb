@@ -58,7 +58,7 @@ Public Class MiserCheckedListbox 'a bit like the bult-in version, but allows dis
     Property UseRoundBoxes As Boolean = False
     Property AllowSingleClickChecking As Boolean = True
 
-    Property ItemChecked(ByVal ItemIndex As Integer) As Boolean
+    Default Property ItemChecked(ByVal ItemIndex As Integer) As Boolean
         Get
             Return MyRowItems(ItemIndex).Checked
         End Get

@@ -304,7 +304,7 @@ Partial Public Class frmMain
 
         ' Each strip gets its own saved location read again from settings, not the reordered
         ' array. Only the order of assignment follows reading order.
-        For Each lock In Locks
+        For Each lock As String In Locks
             Select Case lock
                 Case Is = "file"
                     FileToolStrip.Location = MyUserSettings.PointValue("DisplayConfig", "FileToolStripLocation")

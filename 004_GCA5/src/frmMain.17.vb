@@ -606,7 +606,7 @@ Partial Public Class frmMain
         With Sys.CurChar.Library.Wizards
             If .Count > 0 Then
                 For Each Wizard As SystemTrait In Sys.CurChar.Library.Wizards
-                    If Wizard.ItemType = DBTypes.Attribute Then
+                    If Wizard.ItemType = TraitTypes.Attribute Then
                         TagList = Wizard.TagList
                         Exit For
                     End If
@@ -651,7 +651,7 @@ Partial Public Class frmMain
             ReplaceAll(TagList, "  ", " ")
             ReplaceAll(TagList, "  ", " ")
         End If
-        Sys.CurChar.CreateNewItem(DBTypes.Attribute, TagList, "", "", False, False, False)
+        Sys.CurChar.CreateNewItem(TraitTypes.Attribute, TagList, "", "", False, False, False)
     End Sub
 
     ''' <summary>

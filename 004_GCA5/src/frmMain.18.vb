@@ -69,7 +69,7 @@ Partial Public Class frmMain
             'because a library was updated!
             Message = "Currently loaded libraries make use of the book you just updated. Would you like to reload those libraries so that the changes you made will be available" & _
                 " to characters immediately?"
-            UserResponse = MsgBox(Message, MsgBoxStyle.Critical + MsgBoxStyle.YesNo + MsgBoxStyle.Question, "Reload Affected Libraries?")
+            UserResponse = MsgBox(Message, MsgBoxStyle.Critical Or MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Reload Affected Libraries?")
             If UserResponse = MsgBoxResult.Yes Then
                 'reload the libraries!  Audible warning!
                 TooBusyForLoadingCharacters = True

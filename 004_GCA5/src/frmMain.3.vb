@@ -662,10 +662,10 @@ Partial Public Class frmMain
             ' Written to both the main log and the info log, so it is visible wherever the user
             ' looks.
             LogPrint(" ")
-            LogPrint("Safe Mode. Your preferences were not loaded.", LOGLEVEL.DETAILS)
-            InfoLogPrint(" ", LOGLEVEL.DETAILS)
-            InfoLogPrint("Safe Mode. Your preferences were not loaded.", LOGLEVEL.DETAILS)
-            InfoLogPrint(" ", LOGLEVEL.DETAILS)
+            LogPrint("Safe Mode. Your preferences were not loaded.", Priority.Informational)
+            InfoLogPrint(" ", Priority.Informational)
+            InfoLogPrint("Safe Mode. Your preferences were not loaded.", Priority.Informational)
+            InfoLogPrint(" ", Priority.Informational)
 
         End If
 

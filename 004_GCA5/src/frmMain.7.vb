@@ -160,14 +160,14 @@ Partial Public Class frmMain
                             tempPlugin = DirectCast(GetVirtualPlugin(newplugin), IBasicPlugin)
                         Catch
                             ' If there's an error, it's probably a renamed/deleted/missing class.
-                            Notify("Bad plugin, not loaded: " + newplugin.PluginName, PRIORITY_CRITICAL)
+                            Notify("Bad plugin, not loaded: " + newplugin.PluginName, Priority.Critical)
                         End Try
 
                         ' Set the info about the plugin.
 
                         If tempPlugin Is Nothing Then
 
-                            Notify("Bad plugin, not loaded: " + newplugin.PluginName, PRIORITY_CRITICAL)
+                            Notify("Bad plugin, not loaded: " + newplugin.PluginName, Priority.Critical)
 
                         Else
 
@@ -187,14 +187,14 @@ Partial Public Class frmMain
                             tempPlugin = DirectCast(CreateInstance(newplugin.PluginClassInfo), IBasicPlugin)
                         Catch
                             ' If there's an error, it's probably a renamed/deleted/missing class.
-                            Notify("Bad plugin, not loaded: " + newplugin.PluginName, PRIORITY_CRITICAL)
+                            Notify("Bad plugin, not loaded: " + newplugin.PluginName, Priority.Critical)
                         End Try
 
 
                         ' Set the info about the plugin.
 
                         If tempPlugin Is Nothing Then
-                            Notify("Bad plugin, not loaded: " + newplugin.PluginName, PRIORITY_CRITICAL)
+                            Notify("Bad plugin, not loaded: " + newplugin.PluginName, Priority.Critical)
                         Else
                             newplugin.PlugInObject = tempPlugin
                             newplugin.PluginName = tempPlugin.PluginName
@@ -212,7 +212,7 @@ Partial Public Class frmMain
 
                     ' The plugin is flagged disabled but not added to DisabledPlugins in this
                     ' pass. It ends up in neither Plugins nor any disabled list.
-                    Notify("Unable to activate plugin: " + newplugin.PluginName, PRIORITY_CRITICAL)
+                    Notify("Unable to activate plugin: " + newplugin.PluginName, Priority.Critical)
                     newplugin.IsDisabled = True
 
                 Else ' If we activated successfully, then we do something with the plugin
@@ -360,7 +360,7 @@ Partial Public Class frmMain
     ''' Shows the options dialog for a plugin that asks for one. The dialog's cancel state is passed
     ''' back through e.Canceled.
     ''' </summary>
-    Public Sub HandleOptionsRequest(ByVal sender As IBasicPlugin, _
+    Public Sub HandleOptionsRequest(ByVal sender As Object, _
                             ByVal e As DialogOptions_RequestedOptions) _
                                 Implements INotify.HandleOptionsRequest
 
@@ -797,7 +797,7 @@ Partial Public Class frmMain
             End If
         Catch ex As Exception
             MsgBox("UpdateUIColors: " + CStr(Err.Number) + ": " + ex.Message + vbCrLf + "Stack Trace: " + vbCrLf + ex.StackTrace)
-            Notify("UpdateUIColors: " + CStr(Err.Number) + ": " + ex.Message + vbCrLf + "Stack Trace: " + vbCrLf + ex.StackTrace, PRIORITY_NORMAL)
+            Notify("UpdateUIColors: " + CStr(Err.Number) + ": " + ex.Message + vbCrLf + "Stack Trace: " + vbCrLf + ex.StackTrace, Priority.Normal)
         End Try
 
         ' Party mode has no case here, so nothing further is recoloured in that mode.

@@ -202,29 +202,29 @@ Partial Public Class frmMain
         statusEquipment.ForeColor = SystemColors.ControlText
         statusMoney.ForeColor = SystemColors.ControlText
         If CurChar Is Nothing Then Exit Sub
-        statusStats.Text = "Attributes: " & CurChar.Cost(AttributeCat)
-        statusLanguages.Text = "Languages: " & CurChar.Cost(LanguageCat)
-        statusCultures.Text = "Cultural Familiarities: " & CurChar.Cost(CulturalFamiliarityCat)
-        statusAds.Text = "Advantages: " & CurChar.Cost(AdvantageCat)
-        statusPerks.Text = "Perks: " & CurChar.Cost(PerkCat)
+        statusStats.Text = "Attributes: " & CurChar.Cost(GCAModifier.modSources.Stats)
+        statusLanguages.Text = "Languages: " & CurChar.Cost(GCAModifier.modSources.Languages)
+        statusCultures.Text = "Cultural Familiarities: " & CurChar.Cost(GCAModifier.modSources.Cultures)
+        statusAds.Text = "Advantages: " & CurChar.Cost(GCAModifier.modSources.Ads)
+        statusPerks.Text = "Perks: " & CurChar.Cost(GCAModifier.modSources.Perks)
         If CurChar.Campaign.HasDisadLimit Then
-            statusDisads.Text = "Disadvantages: " & CurChar.Cost(DisadvantageCat) & " (" & CurChar.AgainstDisadLimit & ")"
+            statusDisads.Text = "Disadvantages: " & CurChar.Cost(GCAModifier.modSources.Disads) & " (" & CurChar.AgainstDisadLimit & ")"
             ' Disadvantage limits are compared as negative numbers, so going past the limit means
             ' a lower value. For example, -60 against a limit of -50 turns the label red.
             If CurChar.AgainstDisadLimit < CurChar.Campaign.DisadLimit Then
                 statusDisads.ForeColor = Color.Red
             End If
         Else
-            statusDisads.Text = "Disadvantages: " & CurChar.Cost(DisadvantageCat)
+            statusDisads.Text = "Disadvantages: " & CurChar.Cost(GCAModifier.modSources.Disads)
         End If
-        statusQuirks.Text = "Quirks: " & CurChar.Cost(QuirkCat)
+        statusQuirks.Text = "Quirks: " & CurChar.Cost(GCAModifier.modSources.Quirks)
         ' The same negative comparison applies to quirks, e.g. -6 against a limit of -5 is
         ' flagged.
-        If CurChar.Campaign.HasQuirkLimit AndAlso CurChar.Cost(QuirkCat) < CurChar.Campaign.QuirkLimit Then
+        If CurChar.Campaign.HasQuirkLimit AndAlso CurChar.Cost(GCAModifier.modSources.Quirks) < CurChar.Campaign.QuirkLimit Then
             statusQuirks.ForeColor = Color.Red
         End If
-        statusSkills.Text = "Skills: " & CurChar.Cost(SkillCat)
-        statusSpells.Text = "Spells: " & CurChar.Cost(SpellCat)
+        statusSkills.Text = "Skills: " & CurChar.Cost(GCAModifier.modSources.Skills)
+        statusSpells.Text = "Spells: " & CurChar.Cost(GCAModifier.modSources.Spells)
         statusTotal.Text = "Total: " & CurChar.TotalCost
         ' The total turns red when it exceeds the campaign's base points plus its total points.
         If CurChar.TotalCost > CurChar.Campaign.BasePoints + CurChar.Campaign.TotalPoints Then
@@ -233,7 +233,7 @@ Partial Public Class frmMain
             statusTotal.ForeColor = SystemColors.ControlText
         End If
         statusUnspent.Text = "Unspent: " & CurChar.UnspentPoints
-        statusEquipment.Text = "Equipment: $" & Format(CurChar.Cost(CashCat), MoneyFormat)
+        statusEquipment.Text = "Equipment: $" & Format(CurChar.Cost(GCAModifier.modSources.DollarCost), MoneyFormat)
 
         TotalMoney = 0
         I = CurChar.ItemPositionByNameAndExt("Remaining Funds", 1, 0)

@@ -417,7 +417,7 @@ Partial Public Class frmOptions
 		NewSettings.FormTitle = "Select the PDF reader to use"
 		NewSettings.FormExplainer = "Select the PDF reader you want to use when launching PDFs from page numbers."
 		NewSettings.ListItems = MyItems
-		NewSettings.SelectByNumberOrByCost = SelectType.SelectByPosition
+		NewSettings.SelectByNumberOrByCost = DialogOptions_Choose.SelectBy.Number
 		' With MinNumber and MaxNumber both 1, the user must pick exactly one reader.
 		NewSettings.MinNumber = 1
 		NewSettings.MaxNumber = 1

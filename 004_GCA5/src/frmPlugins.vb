@@ -8,7 +8,7 @@ Public Class frmPlugins
     Private MyPlugins As Collection
     Public Property Canceled As Boolean = True
 
-    Friend WithEvents lstPlugins As New CheckedListBox With {.Dock = DockStyle.Fill, .CheckOnClick = True, .IntegralHeight = False}
+    Friend WithEvents lstPlugins As New CheckedListBox With {.Dock = DockStyle.Fill, .CheckOnClick = True, .IntegralHeight = False, .DisplayMember = "PluginName"}
     Friend WithEvents lblInfo As New Label With {.Dock = DockStyle.Bottom, .Height = 60, .Padding = New Padding(4)}
     Friend WithEvents pnlButtons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .AutoSize = True}
     Friend WithEvents btnCancel As New Button With {.Text = "&Cancel", .DialogResult = DialogResult.Cancel}

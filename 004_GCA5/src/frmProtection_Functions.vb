@@ -328,7 +328,7 @@ Partial Public Class frmProtection
 
         '20130709 Problem with disappearing unassigned items
         Dim AllMyArmorItems As SortedTraitCollection = New SortedTraitCollection
-        AllMyArmorItems = MyChar.ItemsByType(GCA5Engine.modGlobals.ArmorGroup)
+        AllMyArmorItems = MyChar.ItemsByType(TraitTypes.Armor)
         '20130803 changed to use iterators
         Dim tmpGCATrait As GCA5Engine.GCATrait
         For Iterator = 1 To AllMyArmorItems.Count

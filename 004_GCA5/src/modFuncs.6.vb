@@ -170,7 +170,7 @@ Partial Public Module modFuncs
         ' assignment throws.
         ReDim s(ubnd)
         Select Case ItemType
-            Case TraitTypePointBased
+            Case TraitTypes.Stats
                 s(1) = curTrait.DisplayName
                 s(2) = curTrait.DisplayScore
                 s(3) = curTrait.Points & " pts"
@@ -187,7 +187,7 @@ Partial Public Module modFuncs
                         s(2) = ToStringMegaValue(curTrait.Score)
                     End If
                 End If
-            Case TraitTypeSkill
+            Case TraitTypes.Skills
                 s(1) = curTrait.DisplayName
                 s(2) = curTrait.SkillType
                 s(4) = curTrait.Points & " pts"
@@ -201,7 +201,7 @@ Partial Public Module modFuncs
                 Else
                     s(3) = curTrait.DisplayScore
                 End If
-            Case TraitTypeSpell
+            Case TraitTypes.Spells
                 s(1) = curTrait.DisplayName
                 s(2) = curTrait.SkillType
                 s(3) = curTrait.DisplayScore
@@ -210,7 +210,7 @@ Partial Public Module modFuncs
                     s(4) = curTrait.Points
                 End If
 
-            Case TraitTypeEquipment
+            Case TraitTypes.Equipment
                 If curTrait.ItemType = TraitTypes.Equipment Then
                     ' Weight unit defaults to "lb" unless charunits names another.
                     Dim untName As String = "lb"

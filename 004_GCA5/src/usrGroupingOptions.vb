@@ -62,14 +62,14 @@ Public Class usrGroupingOptions
     Private Sub radGroupByCat_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radGroupByCat.CheckedChanged
         If Refreshing Then Return
         If radGroupByCat.Checked Then
-            MyOptions.GroupingType = TraitGroupingType.Category
+            MyOptions.GroupingType = TraitGroupingType.ByCategory
             RefreshForm()
         End If
     End Sub
     Private Sub radGroupByTag_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radGroupByTag.CheckedChanged
         If Refreshing Then Return
         If radGroupByTag.Checked Then
-            MyOptions.GroupingType = TraitGroupingType.SpecifiedTag
+            MyOptions.GroupingType = TraitGroupingType.ByTag
             RefreshForm()
         End If
     End Sub
@@ -159,9 +159,9 @@ Public Class usrGroupingOptions
         radGroupByTag.Checked = False
         radNoGroup.Checked = False
         Select Case MyOptions.GroupingType
-            Case TraitGroupingType.Category
+            Case TraitGroupingType.ByCategory
                 radGroupByCat.Checked = True
-            Case TraitGroupingType.SpecifiedTag
+            Case TraitGroupingType.ByTag
                 radGroupByTag.Checked = True
             Case Else
                 radNoGroup.Checked = True
@@ -178,7 +178,7 @@ Public Class usrGroupingOptions
 
         ' Options renderings
         Select Case MyOptions.GroupingType
-            Case TraitGroupingType.Category
+            Case TraitGroupingType.ByCategory
                 lblSpecifiedTag.Hide()
                 pnlSpecifiedTag.Hide()
                 chkIncludeTagPartInHeader.Hide()
@@ -201,7 +201,7 @@ Public Class usrGroupingOptions
                     lblGroupsAtEnd.Hide()
                     chkGroupsAtEnd.Hide()
                 End If
-            Case TraitGroupingType.SpecifiedTag
+            Case TraitGroupingType.ByTag
                 lblSpecifiedTag.Show()
                 pnlSpecifiedTag.Show()
                 chkIncludeTagPartInHeader.Show()
@@ -258,7 +258,7 @@ Public Class usrGroupingOptions
     Private Sub CheckTagWarning()
         lblTagWarning.Hide()
         If MyTagRefs Is Nothing Then Return
-        If MyOptions.GroupingType <> TraitGroupingType.SpecifiedTag Then Return
+        If MyOptions.GroupingType <> TraitGroupingType.ByTag Then Return
         ' This means that there is no tag selected yet by the user.
         If MyOptions.SpecifiedTag = "" Then Return
         If MyTagRefs.Contains(MyOptions.SpecifiedTag) Then

@@ -101,7 +101,7 @@ Public Class DamageBreak
 End Class
 
 <Serializable()> _
-Public Class DialogOptions_Choose
+Partial Public Class DialogOptions_Choose
 	Public Sub New()
 	End Sub
 	Private _FormTitle As String = ""

@@ -77,6 +77,7 @@ Partial Public Class GCACharacter
         ProcessPendingChildKeyList()
         RebuildGCA4LoadOuts()
         LoadingSaveData = False
+        Flags = Flags Or CharacterFlags.kJustLoaded
         If Recalculate Then RecalculateAll(True, True)
         Return True
     End Function

@@ -49,12 +49,14 @@ Partial Public Class GCALibrary
     End Sub
 
     ''' <summary>
-    ''' Reads each trait's tag list from the fast file line its index entry points to.
+    ''' Gives each trait read from the fast index that has no tags yet the tag list on the fast
+    ''' file line its entry points to, then files the traits by type.
     ''' </summary>
     Private Sub ReadFastFile()
         Dim Reader As New FileReader
         Reader.FileOpen(FastFile, 0, False)
         For Each Trait As SystemTrait In Items
+            If Trait.TagDictionary.Count > 0 Then Continue For
             Dim TagList As String = Reader.GetLine(Trait.FilePos)
             ReplaceAll(TagList, "<CRLF>", vbCrLf)
             ReplaceAll(TagList, "<CR>", vbCr)
@@ -62,6 +64,7 @@ Partial Public Class GCALibrary
             Trait.NewTagList(TagList, "")
         Next
         Reader.FileClose()
+        RebuildItemsByType()
     End Sub
 
     ''' <summary>

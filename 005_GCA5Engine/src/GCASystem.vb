@@ -5,7 +5,7 @@ Imports System.Xml
 ''' and the current one, the keys handed to new characters and traits, and the character files
 ''' waiting to be opened. Library events are passed on to the program.
 ''' </summary>
-Public Class GCASystem
+Partial Public Class GCASystem
 
     Public Event LibraryFileNotFound As LibraryFileNotFoundEventHandler
     Public Event BookFileNotFound As BookFileNotFoundEventHandler

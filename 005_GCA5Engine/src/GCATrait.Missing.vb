@@ -157,7 +157,9 @@ Partial Public Class GCATrait
         Dim BaseCost As Double = Solver(TagItem("basecost"), Me)
         Dim BaseWeight As Double = Solver(TagItem("baseweight"), Me)
 
+        ' Without modifiers CalcModifiers leaves the cost as it is, so it starts as the base cost.
         TagItem("premodscost") = CStr(BaseCost)
+        TagItem("cost") = CStr(BaseCost)
         CalcModifiers(False)
         Dim Cost As Double = Val(TagItem("cost"))
         TagItem("precountcost") = CStr(Cost)

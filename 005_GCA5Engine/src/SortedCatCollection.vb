@@ -97,7 +97,7 @@ Public Class SortedCatCollection
             ' result still lies between LowRange and HighRange.
             CurPos = (LowRange + HighRange) / 2
             If HighRange < LowRange Then
-                Return HighRange
+                Return HighRange + 1
             Else
                 curName = pItems.Item(CurSortOrder.Item(CurPos)).name.tolower
                 CurType = pItems.Item(CurSortOrder.Item(CurPos)).ItemType

@@ -94,7 +94,7 @@ Public Class SortedModCollection
             ' Integer division, so (1 + 2) \ 2 = 1.
             CurPos = (LowRange + HighRange) \ 2
             If HighRange < LowRange Then
-                Return HighRange
+                Return HighRange + 1
             Else
                 Dim CurrMod As GCAModifier = pItems.Item(CurSortOrder.Item(CurPos))
                 curName = CurrMod.Name.ToLower

@@ -461,22 +461,11 @@ Imports System.Text
 
     ''' <summary>
     ''' Reads this trait's tag text straight from the owner's fast file. It uses the FilePos and
-    ''' TagListLength recorded while indexing, so both must match that file. ReDim with
-    ''' TagListLength as upper bound allocates TagListLength + 1 bytes. The True argument only
-    ''' affects the preamble when encoding, not decoding.
+    ''' TagListLength recorded while writing it: the line the tag list starts on and its number of
+    ''' lines.
     ''' </summary>
     Public Function ReturnFastFileTagList() As String
-        Dim [sByte]() As Byte
-        Dim fsFastFile As System.IO.FileStream = System.IO.File.OpenRead(Me.Owner.FastFile)
-        ReDim [sByte](Me.TagListLength)
-        fsFastFile.Seek(Me.FilePos, IO.SeekOrigin.Begin)
-        fsFastFile.Read([sByte], 0, [sByte].Length)
-
-        Dim Encoding As New System.Text.UTF8Encoding(True)
-        Dim resultTags As String
-        resultTags = Encoding.GetString([sByte])
-        fsFastFile.Close()
-        Return resultTags
+        Return String.Join(vbLf, System.IO.File.ReadLines(Me.Owner.FastFile).Skip(CInt(Me.FilePos)).Take(Me.TagListLength))
     End Function
     Public Sub New()
         InitializeData()

@@ -131,7 +131,7 @@ End Class
 ''' <summary>
 ''' A character's transforms, by name and by safe name (kept in step).
 ''' </summary>
-<Serializable()> Public Class TransformManager
+<Serializable()> Partial Public Class TransformManager
     Implements IEnumerable
 
     Private MyOwner As GCACharacter

@@ -43,7 +43,7 @@ Public Class ViewInfoTemplate
         If i < 0 Then i = Text.Length
         Header = Text.Substring(0, i).TrimEnd(vbCr(0))
         Body = Text.Substring(Math.Min(i + 1, Text.Length)).TrimEnd()
-        If Body.EndsWith("}") Then Body = Body.Substring(0, Body.Length - 1)
+        If Body.EndsWith("}") Then Body = Body.Substring(0, Body.Length - 1).TrimEnd()
         Return True
     End Function
 

@@ -2,7 +2,7 @@ Public Module modTools
     Public Const vbQuote As String = """"
 
     'Parsing functions
-    Public Function ParseArray(ByVal Source As String, ByVal Sep As String, Optional ByVal MatchUp As ParserMatch = ParserMatch.None) As String()
+    Public Function ParseArray(ByVal Source As String, Optional ByVal Sep As String = ",", Optional ByVal MatchUp As ParserMatch = ParserMatch.None) As String()
         Dim FP As New Parser
         Dim X, Num As Integer
         Dim Work(0) As String
