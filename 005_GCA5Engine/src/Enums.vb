@@ -188,7 +188,7 @@ Public Enum OptionType
     oListArray = ListArray
     ArrayList = ListArray
     vbListBoolean_1Based = ListArray
-    vbLongBoolean = ListArray
+    vbLongBoolean = TrueFalse
     oListFlag = ListFlag
     vbULong = ListFlag
     oListNumber = ListNumber
@@ -206,7 +206,7 @@ Public Enum OptionType
     TrueFalseBox = TrueFalse
     [Boolean] = TrueFalse
     Bool = TrueFalse
-    vbBoolean = TrueFalse
+    vbBoolean = YesNo
     oCheckbox = YesNo
     OnOffBox = YesNo
 End Enum

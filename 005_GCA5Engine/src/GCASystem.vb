@@ -40,6 +40,7 @@ Partial Public Class GCASystem
         EngineConfig = Config
         Config.BaseProgramFolder = ProgramFolder
         Config.BaseAppDataFolder = AppDataFolder
+        If Portable Then Config.BaseMyDocsFolder = ProgramFolder
         Config.Sys = Me
     End Sub
 
@@ -136,11 +137,11 @@ Partial Public Class GCASystem
     End Function
 
     ''' <summary>
-    ''' Makes the character at that 0-based position current.
+    ''' Makes the character at that 1-based position current.
     ''' </summary>
     Public Function SetCurCharacter(ByVal Index As Integer) As Boolean
-        If Index < 0 OrElse Index >= Characters.Count Then Return False
-        CurChar = Characters(Index)
+        If Index < 1 OrElse Index > Characters.Count Then Return False
+        CurChar = Characters(Index - 1)
         Return True
     End Function
 

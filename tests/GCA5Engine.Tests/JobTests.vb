@@ -1,19 +1,152 @@
 Imports Xunit
 Imports GCA5Engine
 
+''' <summary>
+''' One test a job of the engine, on the shipped default library.
+''' </summary>
+<Collection("Engine")>
 Public Class JobTests
     <Fact>
     Public Sub LibraryLoadsAndListsTraitsByType()
         Dim L As GCALibrary = Sys().AddLibrary(Folder & "libraries\default.gds")
         Assert.Equal(0, L.ErrorState)
-        Dim Names As New List(Of String)
-        For Each T As SystemTrait In L.ItemsByType(TraitTypes.Skills)
-            Names.Add(T.Name)
-        Next
-        Assert.Contains("Bow", Names)
+        Assert.Contains("Bow", L.ItemsByType(TraitTypes.Skills).Cast(Of SystemTrait).Select(Function(t) t.Name))
         Assert.Contains("Dodge", L.ItemsByType(TraitTypes.Stats).Cast(Of SystemTrait).Select(Function(t) t.Name))
         For Each Type As TraitTypes In {TraitTypes.Ads, TraitTypes.Perks, TraitTypes.Disads, TraitTypes.Quirks, TraitTypes.Spells, TraitTypes.Equipment, TraitTypes.Packages}
             Assert.True(L.ItemsByType(Type).Count > 0, Type.ToString)
         Next
+        Assert.NotNull(L.GetModifier("Extended from Enhancements"))
+    End Sub
+
+    <Fact>
+    Public Sub CharacterTraitsLevelsModifiersAndBonusesComeOutOfTheSolver()
+        Dim C As GCACharacter = NewChar()
+        Dim Start As Double = C.TotalPoints
+        Dim ST As GCATrait = Trait(C, "ST", TraitTypes.Stats)
+        ST.Increment()
+        ST.Increment()
+        Assert.Equal(12.0, ST.Score)
+        Assert.Equal(20.0, ST.Points)
+        Assert.Equal(12.0, Trait(C, "Hit Points", TraitTypes.Stats).Score)
+
+        Dim Alert As GCATrait = Add(C, "Alertness", TraitTypes.Ads)
+        Alert.Increment()
+        Assert.Equal(2, Alert.Level)
+        Assert.Equal(10.0, Alert.Points)
+        Assert.Equal(12.0, Trait(C, "Perception", TraitTypes.Stats).Score)
+
+        C.AddModFromSystem(C.Library.GetModifier("Extended from Enhancements").SysCollectionKey, Alert)
+        Alert.Calculate()
+        Assert.Equal(12.0, Alert.Points)
+        Alert.Decrement()
+        Assert.Equal(1, Alert.Level)
+        Assert.Equal(11.0, Trait(C, "Perception", TraitTypes.Stats).Score)
+
+        Dim Bow As GCATrait = Add(C, "Bow", TraitTypes.Skills)
+        Assert.Equal(9, Bow.Level)
+        Bow.Increment()
+        Assert.Equal(2.0, Bow.Points)
+        Assert.Equal(10, Bow.Level)
+        C.RecalculateAll()
+        Assert.Equal(Start + 20 + 6 + 2, C.TotalPoints)
+    End Sub
+
+    <Fact>
+    Public Sub NeedsCheckReportsUnmetNeeds()
+        Dim C As GCACharacter = NewChar()
+        Dim Perk As GCATrait = Add(C, "Trick Shot", TraitTypes.Perks)
+        Dim Bow As GCATrait = Trait(C, "Bow", TraitTypes.Skills)
+        Dim Still As String = ""
+        Assert.Equal(12, Bow.Level)
+        Assert.True(C.ItemNeedsCheck(Perk, Still, True))
+        Bow.Decrement()
+        Assert.Equal(11, Bow.Level)
+        Assert.False(C.ItemNeedsCheck(Perk, Still, True))
+        Assert.Contains("Bow", Still)
+    End Sub
+
+    <Fact>
+    Public Sub ArmorGivesDRPerLocation()
+        Dim C As GCACharacter = NewChar()
+        Add(C, "Leather Jacket", TraitTypes.Equipment).TagItem("aa") = "1"
+        Add(C, "Helmet", TraitTypes.Equipment).TagItem("aa") = "1"
+        Dim LO As LoadOut = C.LoadOuts.UnassignedItemsAsLoadoutWithProtection(C)
+        Assert.Equal("1", LO.Body("Torso").DR)
+        Assert.Equal("1", LO.Body("Left Arm").DR)
+        Assert.Equal("3", LO.Body("Skull").DR)
+        Assert.Equal("0", LO.Body("Left Leg").DR)
+    End Sub
+
+    <Fact>
+    Public Sub TransformSwitchesItsTraitsAndLogTagsGroupsAreKept()
+        Dim C As GCACharacter = NewChar()
+        Dim Vision As GCATrait = Add(C, "Night Vision", TraitTypes.Ads)
+        Dim Alert As GCATrait = Add(C, "Alertness", TraitTypes.Ads)
+        C.Transforms.CreateTransform("Wolf").AddItem(Vision)
+        C.Transforms.CreateTransform("Human").AddItem(Alert)
+        C.CurrentTransform = "Wolf"
+        C.Calculate()
+        Assert.Equal("", Vision.TagItem("inactive"))
+        Assert.NotEqual("", Alert.TagItem("inactive"))
+
+        C.Campaign.Log.Add(New LogEntry With {.Caption = "Session 1", .CharPoints = 10})
+        C.TagItem("player") = "Ann"
+        C.Groups.NewGroup("Favorites").Add(New RefItem With {.Name = "Bow", .ItemType = TraitTypes.Skills})
+        Assert.Equal(2, C.Campaign.Log.Count)
+        Assert.Equal("Ann", C.TagItem("player"))
+        Assert.True(C.Groups.Contains("Favorites"))
+    End Sub
+
+    <Fact>
+    Public Sub SavedCharacterLoadsBackUnchanged()
+        Dim C As GCACharacter = NewChar()
+        Trait(C, "DX", TraitTypes.Stats).Increment()
+        Dim Alert As GCATrait = Add(C, "Alertness", TraitTypes.Ads)
+        Alert.Increment()
+        C.AddModFromSystem(C.Library.GetModifier("Extended from Enhancements").SysCollectionKey, Alert)
+        Add(C, "Short Blade", TraitTypes.Equipment)
+        Add(C, "Shortsword", TraitTypes.Skills).Increment()
+        C.Transforms.CreateTransform("Wolf").AddItem(Alert)
+        C.Campaign.Log.Add(New LogEntry With {.Caption = "Session 1"})
+        C.TagItem("player") = "Ann"
+        C.Groups.NewGroup("Favorites").Add(New RefItem With {.Name = "Bow", .ItemType = TraitTypes.Skills})
+        C.RecalculateAll()
+        Dim File As String = Folder & "saved.gca5"
+        C.FileWriteGCA5(File)
+
+        Sys().FileOpen(New Collection From {File})
+        Dim R As GCACharacter = Sys().CurChar
+        Assert.NotSame(C, R)
+        Assert.Equal(C.Items.Count, R.Items.Count)
+        For Each T As GCATrait In C.Items
+            Dim T2 As GCATrait = Trait(R, T.FullName, T.ItemType)
+            Assert.NotNull(T2)
+            Assert.Equal(T.Level, T2.Level)
+            Assert.Equal(T.Points, T2.Points)
+            Assert.Equal(T.Score, T2.Score)
+        Next
+        Assert.Equal(1, Trait(R, "Alertness", TraitTypes.Ads).Mods.Count)
+        Assert.Equal(C.TotalPoints, R.TotalPoints)
+        Assert.True(R.Transforms.Contains("Wolf"))
+        Assert.Equal(2, R.Campaign.Log.Count)
+        Assert.Equal("Ann", R.TagItem("player"))
+        Assert.True(R.Groups.Contains("Favorites"))
+    End Sub
+
+    <Fact>
+    Public Sub SettingsAreSavedToPrefsAndReadBack()
+        Dim File As String = Sys().AppDataFolder & "test.prefs"
+        Dim Saved As New ConfigEngine With {.RuleOf = 17, .AutoAddNeeds = True}
+        Dim Prefs As New SettingsManager(File)
+        Saved.SaveSettings("EngineConfig", Prefs)
+        Prefs.StringValue("Folders", "DefaultLibrary") = "x.gds"
+        Prefs.Save()
+
+        Dim Read As New ConfigEngine
+        Dim Prefs2 As New SettingsManager(File)
+        Read.ReadSettings("EngineConfig", Prefs2)
+        Assert.Equal(17, Read.RuleOf)
+        Assert.True(Read.AutoAddNeeds)
+        Assert.Equal("x.gds", Prefs2.StringValue("Folders", "DefaultLibrary"))
     End Sub
 End Class

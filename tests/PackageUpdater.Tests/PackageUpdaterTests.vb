@@ -38,7 +38,7 @@ Public Class PackageUpdaterTests
         For Each Package As String In Packages
             My.Computer.FileSystem.CopyDirectory(Path.Combine(Bin, "packages", Package), Path.Combine(Folder("served"), Package))
         Next
-        For Each Name As String In {"served", "install", "data", "docs"}
+        For Each Name As String In {"served", "program", "data", "docs"}
             Directory.CreateDirectory(Folder(Name))
         Next
         Dim FreePort As New TcpListener(IPAddress.Loopback, 0)
@@ -64,7 +64,7 @@ Public Class PackageUpdaterTests
         Dim Instructions = <listen>
                                <name>Test Package Manager</name>
                                <sourceprojectfolder>http://127.0.0.1:<%= Port %>/</sourceprojectfolder>
-                               <targetinstallfolder><%= Folder("install") %>\</targetinstallfolder>
+                               <targetinstallfolder><%= Folder("program") %>\</targetinstallfolder>
                                <targetprogramdatafolder><%= Folder("data") %>\</targetprogramdatafolder>
                                <targetmydocsfolder><%= Folder("docs") %>\</targetmydocsfolder>
                                <caller><%= Path.Combine(Bin, "PackageUpdaterElevated.exe") %></caller>
@@ -138,7 +138,7 @@ Public Class PackageUpdaterTests
     <Fact>
     Public Sub StartReadsCatalogComparesAndListsPackages()
         Dim Args() As String = {Serve("", "Package Updater", "Core", "Extras")}
-        File.WriteAllText(Path.Combine(Folder("install"), "core.txt"), "core v0" & vbLf)
+        File.WriteAllText(Path.Combine(Folder("program"), "core.txt"), "core v0" & vbLf)
         RunUpdater(Args, {
             Sub(Main)
                 Assert.Equal("There are updates available!", Main.lblUpdateOrNot.Text.Trim)
@@ -148,7 +148,7 @@ Public Class PackageUpdaterTests
                 Assert.Contains("UpdateFilesAlreadyInstalled = 1", Main.rtfLog.Text)
             End Sub,
             AddressOf ClickExit})
-        Assert.Equal("core v0" & vbLf, File.ReadAllText(Path.Combine(Folder("install"), "core.txt")))
+        Assert.Equal("core v0" & vbLf, File.ReadAllText(Path.Combine(Folder("program"), "core.txt")))
     End Sub
 
     <Fact>
@@ -160,7 +160,7 @@ Public Class PackageUpdaterTests
                 Assert.Contains("Hash matches.", Main.rtfLog.Text)
             End Sub,
             AddressOf ClickExit})
-        Assert.Equal("core v1" & vbLf, File.ReadAllText(Path.Combine(Folder("install"), "core.txt")))
+        Assert.Equal("core v1" & vbLf, File.ReadAllText(Path.Combine(Folder("program"), "core.txt")))
         Assert.True(File.Exists(Path.Combine(Folder("data"), "installedpackages", "Core", "manifest.xml")))
     End Sub
 
@@ -178,7 +178,7 @@ Public Class PackageUpdaterTests
             End Sub,
             AddressOf ClickExit},
             Function(Dialog) TypeOf Dialog Is frmMessage AndAlso ReadAndClose(CType(Dialog, frmMessage), Details))
-        Assert.False(File.Exists(Path.Combine(Folder("install"), "core.txt")))
+        Assert.False(File.Exists(Path.Combine(Folder("program"), "core.txt")))
         Assert.Contains("were the wrong files", Details)
     End Sub
 
@@ -190,7 +190,7 @@ Public Class PackageUpdaterTests
 
     <Fact>
     Public Sub OptionalPackageTickedInstallsUntickedRemoves()
-        Dim Extra As String = Path.Combine(Folder("install"), "extras", "extra.txt")
+        Dim Extra As String = Path.Combine(Folder("program"), "extras", "extra.txt")
         RunUpdater({Serve("", "Package Updater", "Core", "Extras")}, {
             Sub(Main)
                 Block(Main.pnlOptional, "Extras").chkInstallPackage.Checked = True
@@ -260,7 +260,7 @@ Public Class PackageUpdaterTests
     <Fact>
     Public Sub SilentModeWithNothingToUpdateRelaunchesTheCallerAndCloses()
         Dim Args() As String = {"/s", Serve("", "Package Updater", "Core")}
-        File.WriteAllText(Path.Combine(Folder("install"), "core.txt"), "core v1" & vbLf)
+        File.WriteAllText(Path.Combine(Folder("program"), "core.txt"), "core v1" & vbLf)
         RunUpdater(Args, {})
         Assert.True(Relaunched(20))
     End Sub

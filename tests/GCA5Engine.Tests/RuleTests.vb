@@ -1,0 +1,148 @@
+Imports Xunit
+Imports GCA5Engine
+
+''' <summary>
+''' The rules the jobs rest on: costs and levels, defaults, modifiers, bonuses and needs.
+''' </summary>
+<Collection("Engine")>
+Public Class RuleTests
+    <Fact>
+    Public Sub StatCostsFollowTheUpAndDownTablesAndDerivedStatsFollowTheirFormulas()
+        Dim C As GCACharacter = NewChar()
+        Dim ST As GCATrait = Trait(C, "ST", TraitTypes.Stats)
+        ST.Decrement()
+        ST.Decrement()
+        Assert.Equal(8.0, ST.Score)
+        Assert.Equal(-20.0, ST.Points)
+        Assert.Equal(8.0, Trait(C, "Hit Points", TraitTypes.Stats).Score)
+        Dim Speed As GCATrait = Trait(C, "Basic Speed", TraitTypes.Stats)
+        For i As Integer = 1 To 3
+            Speed.Increment()
+        Next
+        Assert.Equal(5.75, Speed.Score)
+        Assert.Equal(15.0, Speed.Points)
+        Assert.Equal(5.0, Trait(C, "Basic Move", TraitTypes.Stats).Score)
+        Assert.Equal(8.0, Trait(C, "Dodge", TraitTypes.Stats).Score)
+        C.RecalculateAll()
+        Assert.Equal("1d-3", C.BaseTH)
+        Assert.Equal("1d-2", C.BaseSW)
+        Dim Blade As GCATrait = Add(C, "Short Blade", TraitTypes.Equipment)
+        Assert.Equal(2, Blade.DamageModesCount())
+        Assert.Equal("Thrust", Blade.DamageModeName(2))
+        Assert.Equal("1d-2", Blade.DamageModeTagItem(1, "chardamage"))
+        Assert.Equal("1d-2", Blade.DamageModeTagItem(2, "chardamage"))
+    End Sub
+
+    <Fact>
+    Public Sub LeveledTraitsCostTheirLevelAndStopAtUpto()
+        Dim C As GCACharacter = NewChar()
+        Dim Sturdy As GCATrait = Add(C, "Sturdy", TraitTypes.Ads)
+        For i As Integer = 1 To 4
+            Sturdy.Increment()
+        Next
+        Assert.Equal(3, Sturdy.Level)
+        Assert.Equal(9.0, Sturdy.Points)
+        Dim Frail As GCATrait = Add(C, "Frail", TraitTypes.Disads)
+        Frail.Increment()
+        Assert.Equal(-6.0, Frail.Points)
+        Assert.Equal(11.0, Trait(C, "Hit Points", TraitTypes.Stats).Score)
+    End Sub
+
+    <Fact>
+    Public Sub SkillLevelsComeFromPointsAndTheSkillType()
+        Dim C As GCACharacter = NewChar()
+        Dim Bow As GCATrait = Add(C, "Bow", TraitTypes.Skills)
+        Dim Seen As New List(Of String)
+        For i As Integer = 1 To 5
+            Seen.Add(Bow.Points & ":" & Bow.Level)
+            Bow.Increment()
+        Next
+        Assert.Equal({"1:9", "2:10", "4:11", "8:12", "12:13"}, Seen)
+        Assert.Equal(10, Add(C, "Brawling", TraitTypes.Skills).Level)
+        Assert.Equal(7, Add(C, "Alchemy", TraitTypes.Skills).Level)
+        Trait(C, "DX", TraitTypes.Stats).Increment()
+        Assert.Equal(15, Bow.Level)
+    End Sub
+
+    <Fact>
+    Public Sub UnboughtSkillsUseTheirBestDefault()
+        Dim C As GCACharacter = NewChar()
+        Dim Sword As GCATrait = Add(C, "Shortsword", TraitTypes.Skills)
+        Sword.Decrement()
+        Assert.Equal(0.0, Sword.Points)
+        Assert.Equal(5, Sword.Level)
+        Dim Knife As GCATrait = Add(C, "Knife", TraitTypes.Skills)
+        Knife.Increment()
+        Knife.Increment()
+        Assert.Equal(12, Knife.Level)
+        C.RecalculateAll()
+        Assert.Equal(8, Sword.Level)
+        Assert.Contains("Knife", Sword.TagItem("deffrom"))
+        Dim Survival As GCATrait = Add(C, "Survival", TraitTypes.Skills)
+        Survival.Decrement()
+        Trait(C, "Perception", TraitTypes.Stats).Increment()
+        Trait(C, "Perception", TraitTypes.Stats).Increment()
+        C.RecalculateAll()
+        Assert.Equal(7, Survival.Level)
+    End Sub
+
+    <Fact>
+    Public Sub ModifiersChangeCostsByPercentLevelAndCostFactor()
+        Dim C As GCACharacter = NewChar()
+        Dim L As GCALibrary = C.Library
+        Dim Vision As GCATrait = Add(C, "Night Vision", TraitTypes.Ads)
+        C.AddModFromSystem(L.GetModifier("Extended from Enhancements").SysCollectionKey, Vision)
+        C.AddModFromSystem(L.GetModifier("Noisy from Limitations").SysCollectionKey, Vision)
+        Vision.Calculate()
+        Assert.Equal(6.0, Vision.Points)
+        Dim Tough As GCATrait = Add(C, "Tough Skin", TraitTypes.Ads)
+        Tough.Increment()
+        C.AddModFromSystem(L.GetModifier("Unreliable from Limitations").SysCollectionKey, Tough)
+        Tough.Mods(1).TagItem("level") = "3"
+        Tough.Calculate()
+        Assert.Equal(7.0, Tough.Points)
+        Dim Blade As GCATrait = Add(C, "Short Blade", TraitTypes.Equipment)
+        Assert.Equal(200.0, Val(Blade.TagItem("cost")))
+        C.AddModFromSystem(L.GetModifier("Fine from Quality").SysCollectionKey, Blade)
+        Blade.Calculate()
+        Assert.Equal(600.0, Val(Blade.TagItem("cost")))
+    End Sub
+
+    <Fact>
+    Public Sub BonusesScaleWithTheGiversLevelAndReachSkillsAndProtection()
+        Dim C As GCACharacter = NewChar()
+        Dim Bow As GCATrait = Add(C, "Bow", TraitTypes.Skills)
+        Dim Eye As GCATrait = Add(C, "Keen Eye", TraitTypes.Ads)
+        Eye.Increment()
+        Assert.Equal(11, Bow.Level)
+        Dim Tough As GCATrait = Add(C, "Tough Skin", TraitTypes.Ads)
+        Tough.Increment()
+        Add(C, "Leather Jacket", TraitTypes.Equipment).TagItem("aa") = "1"
+        Dim LO As LoadOut = C.LoadOuts.UnassignedItemsAsLoadoutWithProtection(C)
+        Assert.Equal("2", LO.Body("Left Leg").DR)
+        Assert.Equal("3", LO.Body("Torso").DR)
+        C.RemoveItem(Eye.CollectionKey)
+        Assert.Equal(9, Bow.Level)
+    End Sub
+
+    <Fact>
+    Public Sub NeedsCompareStatsAndSkillsAndTemplatesAddTheirTraits()
+        Dim C As GCACharacter = NewChar()
+        Dim Still As String = ""
+        Dim Tactics As GCATrait = Add(C, "Tactics", TraitTypes.Skills)
+        Dim IQ As GCATrait = Trait(C, "IQ", TraitTypes.Stats)
+        Assert.Equal(11.0, IQ.Score)
+        Assert.True(C.ItemNeedsCheck(Tactics, Still, True))
+        IQ.Decrement()
+        Assert.False(C.ItemNeedsCheck(Tactics, Still, True))
+        Assert.Contains("IQ", Still)
+        Dim Jet As GCATrait = Add(C, "Flame Jet", TraitTypes.Spells)
+        Assert.NotNull(Trait(C, "Spark", TraitTypes.Spells))
+        Assert.True(C.ItemNeedsCheck(Jet, Still, True))
+
+        Add(C, "Scout", TraitTypes.Packages)
+        For Each Name As String In {"Alertness", "Bow", "Survival"}
+            Assert.NotNull(C.ItemByNameAndExt(Name, 0, 0))
+        Next
+    End Sub
+End Class
