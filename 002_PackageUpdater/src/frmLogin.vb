@@ -60,12 +60,12 @@ Public Class frmLogin
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Canceled = False
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         Canceled = True
-        Me.Hide()
+        Me.Close()
     End Sub
 
 End Class

@@ -86,13 +86,14 @@ Public Class frmMessage
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Canceled = False
-        ' Hiding leaves the form alive, so the caller reads Canceled afterwards.
-        Me.Hide()
+        ' Closing a form shown with ShowDialog leaves it alive, so the caller reads Canceled
+        ' afterwards. (Hide would end the dialog too, but Mono then leaves the owner disabled.)
+        Me.Close()
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         Canceled = True
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub frmMessage_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing

@@ -20,7 +20,10 @@ Partial Public Class frmMain
         DisplayConfigDefaults = New ConfigDisplay
         InitDisplayConfigDefaults()
         WindowsConfig = New ConfigWindows
+        ' ConfigDisplay reads its values with no fallback, so a new file starts from its defaults.
+        Dim NewFile As Boolean = Not FileExists(EngineConfig.BaseAppDataFolder & "gca5.prefs")
         MyUserSettings = New SettingsManager(EngineConfig.BaseAppDataFolder & "gca5.prefs")
+        If NewFile Then DisplayConfig.SaveSettings("DisplayConfig", MyUserSettings)
     End Sub
 
     ''' <summary>

@@ -140,12 +140,13 @@ End Enum
 
 <Flags()> Public Enum MatchContainers
     None = 0
-    Ignore = 0
     Quotes = 1
     Parens = 2
     Braces = 4
     Brackets = 8
     SquareBrackets = Brackets
+    ''' <summary>As a Matchup: count square brackets only, so nested [ ] blocks match; the rest is plain text.</summary>
+    Ignore = Brackets
     QuotesBraces = Quotes Or Braces
     BracesParensQuotes = Braces Or Parens Or Quotes
 End Enum
