@@ -131,7 +131,7 @@ Public Class FileTree
     Public Function FileShortName() As String
         FileShortName = ""
 
-        Dim pos As Integer = InStrRev(Name, Path.DirectorySeparatorChar)
+        Dim pos As Integer = InStrRev(Name, "\")
 
         If pos > 0 Then
             FileShortName = Mid(Name, pos + 1)

@@ -500,7 +500,7 @@ Public Class frmLoadout
 
         WasChecked = False
 
-        For RowKey = DataRowOffset + 1 To flexGrid.Rows.Count
+        For RowKey = DataRowOffset + 1 To flexGrid.Rows.Count - 1
             CurTrait = flexGrid.Rows(RowKey).UserData
             ' Rows are matched by IDKey, and the method stops after the first matching row.
             If CurTrait.IDKey = ChangedItem.IDKey Then

@@ -29,6 +29,9 @@ Partial Public Class frmMain
             Exit Sub
         End Try
         plugininst = pluginmakecontrol
+        ' The box's windows are made and put in their parents before its options and character are set.
+        plugininst.CreateControl()
+        ReattachWindows(plugininst)
         ' add the plugin to the collection 
         activecontrol.Instance = plugininst
         ' A blank setting skips the call.

@@ -14,4 +14,20 @@ Partial Public Class frmMain
     Private Sub frmMain_Load_Dialogs(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         AddHandler Application.Idle, AddressOf EnableFormsAfterDialogs
     End Sub
+
+    ''' <summary>
+    ''' Under Mono a list box whose window was made while its parent had none stays outside that
+    ''' parent and is never shown. Each list box below Parent is put back into its parent, in its place.
+    ''' </summary>
+    Private Shared Sub ReattachWindows(ByVal Parent As Control)
+        For Each Child As Control In Parent.Controls.Cast(Of Control)().ToList()
+            If TypeOf Child Is ListBox AndAlso Child.IsHandleCreated Then
+                Dim Index As Integer = Parent.Controls.GetChildIndex(Child)
+                Parent.Controls.Remove(Child)
+                Parent.Controls.Add(Child)
+                Parent.Controls.SetChildIndex(Child, Index)
+            End If
+            ReattachWindows(Child)
+        Next
+    End Sub
 End Class

@@ -508,7 +508,7 @@ Public Class frmTransform
         Dim curTransKey As String
         Dim TraitFoundInTransform As Boolean = False
 
-        For ReadRow As Integer = (Me.DataRowOffset + 1) To flexGrid.Rows.Count
+        For ReadRow As Integer = (Me.DataRowOffset + 1) To flexGrid.Rows.Count - 1
             curItem = CType(flexGrid.Rows(ReadRow).UserData, GCATrait)
             If curItem.IDKey = ChangedItem.IDKey Then
                 TraitFoundInTransform = False

@@ -689,6 +689,7 @@ Partial Public Class usrClassicTraitLists
                 End If
             End If
 
+            MyCats = MyCharacter.CombinedCats
             cats = MyCats
             catCount = cats.Count()
             ' The category collection is read from 1 to Count. Only categories of the current item

@@ -27,7 +27,7 @@ Public Class usrProtectionPart
     Public Event ValueChanged(ByVal sender As Object)
     Public Event Clicked(ByVal sender As Object)
 
-    Private SizingZones() As SizingZone
+    Private SizingZones(7) As SizingZone
     Private ActiveSizingZone As SizingZone
     Private MyBodyPart As BodyItem
     Private Refreshing As Boolean
@@ -215,28 +215,28 @@ Public Class usrProtectionPart
         Me.Invalidate(True)
         RefreshDisplay()
     End Sub
-    Private Sub usrProtectionPart_FontChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub usrProtectionPart_FontChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.FontChanged
         If MyBodyPart Is Nothing Then Exit Sub
         ' 8.25 is the default Windows Forms font size, so a 12-point font gives a factor of about
         ' 1.45.
         FontScaleFactor = (Font.Size / 8.25)
     End Sub
-    Private Sub usrProtectionPart_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub usrProtectionPart_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
         If MyBodyPart Is Nothing Then Exit Sub
         ' SizeFixing is set while FixSize assigns Me.Size, which raises SizeChanged and Resize
         ' again; this check stops that re-entry.
         If SizeFixing Then Exit Sub
         FixSize()
     End Sub
-    Private Sub usrProtectionPart_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub usrProtectionPart_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         If MyBodyPart Is Nothing Then Exit Sub
         If SizeFixing Then Exit Sub
         SetSizingZones()
     End Sub
-    Private Sub usrProtectionPart_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub usrProtectionPart_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Leave
         Cursor = Cursors.Default
     End Sub
-    Private Sub usrProtectionPart_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub usrProtectionPart_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
         If e.Button = Windows.Forms.MouseButtons.Left Then
             m_MouseDown = False
             m_Dragging = False
@@ -245,7 +245,7 @@ Public Class usrProtectionPart
             m_Sizing = False
         End If
     End Sub
-    Private Sub usrProtectionPart_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub usrProtectionPart_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
         If m_Dragging Then
             Location = New Point(sender.Location.X + e.X - m_MousePoint.X, sender.Location.Y + e.Y - m_MousePoint.Y)
             Refresh()

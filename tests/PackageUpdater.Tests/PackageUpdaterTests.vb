@@ -85,10 +85,10 @@ Public Class PackageUpdaterTests
         Dim Failure As Exception = Nothing
         Dim Runner As New Thread(
             Sub()
-                Dim Clock As New System.Windows.Forms.Timer With {.Interval = 100}
-                AddHandler Clock.Tick,
+                ' Two timers, as a timer does not tick again while its own Tick runs (a step opens dialogs).
+                Dim DialogClock As New System.Windows.Forms.Timer With {.Interval = 100}
+                AddHandler DialogClock.Tick,
                     Sub()
-                        Dim Main As frmMain = Application.OpenForms.OfType(Of frmMain).FirstOrDefault
                         For Each Dialog As Form In Application.OpenForms.Cast(Of Form).ToList
                             If TypeOf Dialog Is frmMain OrElse Not Dialog.Visible Then Continue For
                             If Answer Is Nothing OrElse Not Answer(Dialog) Then
@@ -96,6 +96,11 @@ Public Class PackageUpdaterTests
                                 Dialog.Close()
                             End If
                         Next
+                    End Sub
+                Dim StepClock As New System.Windows.Forms.Timer With {.Interval = 100}
+                AddHandler StepClock.Tick,
+                    Sub()
+                        Dim Main As frmMain = Application.OpenForms.OfType(Of frmMain).FirstOrDefault(Function(f) Not f.IsDisposed)
                         If Main Is Nothing OrElse Busy OrElse Not Main.btnOkay.Enabled OrElse Main.pnlWaiting.Visible OrElse NextStep >= Steps.Length Then Exit Sub
                         Busy = True
                         NextStep += 1
@@ -107,9 +112,11 @@ Public Class PackageUpdaterTests
                         End Try
                         Busy = False
                     End Sub
-                Clock.Start()
+                DialogClock.Start()
+                StepClock.Start()
                 PackageUpdater.My.MyProject.Application.Run(Args)
-                Clock.Dispose()
+                DialogClock.Dispose()
+                StepClock.Dispose()
             End Sub)
         Runner.SetApartmentState(ApartmentState.STA)
         Runner.Start()
@@ -242,6 +249,7 @@ Public Class PackageUpdaterTests
                 Return True
             End Function)
         Assert.Equal("members v1" & vbLf, File.ReadAllText(Path.Combine(Folder("data"), "members", "members.txt")))
+        Assert.Equal({"401", "200"}, ServerLog.Where(Function(l) l IsNot Nothing AndAlso l.Contains("members.txt.zip")).Select(Function(l) l.Split(" "c).Last))
         Dim Settings As XElement = XElement.Load(Prefs)
         Assert.Equal("False", Settings.Element("donotsavecredentials").Value)
         Assert.Equal("Members Area", Settings.Element("logincredential").Element("sitename").Value)
