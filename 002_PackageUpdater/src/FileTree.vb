@@ -131,7 +131,7 @@ Public Class FileTree
     Public Function FileShortName() As String
         FileShortName = ""
 
-        Dim pos As Integer = InStrRev(Name, "\")
+        Dim pos As Integer = InStrRev(Name, Path.DirectorySeparatorChar)
 
         If pos > 0 Then
             FileShortName = Mid(Name, pos + 1)

@@ -410,7 +410,8 @@ Description("The color of the box frame.")> _
     ''' <summary>
     ''' Works out the title bar, the prompt and the content box from the font and the width, restacks
     ''' the children and sets the height to end below the last one (unless docked to fill). With no
-    ''' prompt and an 8.25 pt font, the first child starts at 9,22 and is SuggestedChildObjectWidth wide.
+    ''' prompt and an 8.25 pt font, children start at x 9 and y 19 plus their top margin, and are
+    ''' SuggestedChildObjectWidth (width - 18) wide.
     ''' </summary>
     Private Sub AdjustLayout()
         Dim TitleFont As Font = Me.Font

@@ -525,8 +525,8 @@ Public Class BoxMoveInfo
 
         Refreshing = False
 
-        'Set Size of UserControl
-        Me.Height = pickerTop + pickerHeight
+        'Set Size of UserControl (with the picker's bottom margin, as its AutoSize host sizes it)
+        Me.Height = pickerTop + pickerHeight + cmbLoadouts.Margin.Bottom
         ' Recorded so the Resize handler does not run layout again for this change.
         maxHeight = Me.Height
 

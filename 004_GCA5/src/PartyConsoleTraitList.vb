@@ -172,7 +172,7 @@ Public Class PartyConsoleTraitList
 #End Region
 
 #Region "Events"
-    Private Sub lblHeader_FontChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lblHeader_FontChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblHeader.FontChanged
         ' the header font has changed so we need to adjust the layout
         AdjustLayout()
     End Sub

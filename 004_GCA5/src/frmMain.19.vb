@@ -43,6 +43,15 @@ Partial Public Class frmMain
                 Notify("Loading_CreateDefaultFolders: " & Folder & ": " & ex.Message, Priority.Error)
             End Try
         Next
+        ' As an installer would, a library folder that holds no library gets the ones shipped
+        ' beside the program.
+        Dim Shipped As String = EngineConfig.BaseSystemDataFolder & LibrariesFolderExt
+        If FolderExists(Shipped) AndAlso FolderExists(EngineConfig.UserLibraryBin) AndAlso My.Computer.FileSystem.GetFiles(EngineConfig.UserLibraryBin, FileIO.SearchOption.SearchTopLevelOnly, "*.gds").Count = 0 Then
+            For Each Library As String In My.Computer.FileSystem.GetFiles(Shipped, FileIO.SearchOption.SearchTopLevelOnly, "*.gds")
+                My.Computer.FileSystem.CopyFile(Library, EngineConfig.UserLibraryBin & My.Computer.FileSystem.GetName(Library))
+                LogPrint("Copied library " & Library, Priority.Low)
+            Next
+        End If
     End Sub
 
     ''' <summary>Logs an exception that no handler caught; the process still ends.</summary>

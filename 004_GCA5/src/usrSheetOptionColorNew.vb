@@ -28,23 +28,23 @@ Public Class usrSheetOptionColorNew
         RaiseEvent ValueChanged(Me)
     End Sub
 
-    Private Sub lblPrompt_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lblPrompt_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblPrompt.TextChanged
         SetHeight()
     End Sub
 
-    Private Sub usrSheetOptionColor_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub usrSheetOptionColor_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         SetHeight()
     End Sub
 
     Private Sub usrSheetOptionColor_BackColorChanged(ByVal sender As Object, ByVal e As System.EventArgs)
     End Sub
 
-    Private Sub usrSheetOptionColor_ForeColorChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub usrSheetOptionColor_ForeColorChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ForeColorChanged
         lblPrompt.ForeColor = Me.ForeColor
         lblPrompt.Refresh()
     End Sub
 
-    Private Sub usrSheetOptionColor_FontChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub usrSheetOptionColor_FontChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.FontChanged
         lblPrompt.Font = Me.Font
         SetHeight()
     End Sub

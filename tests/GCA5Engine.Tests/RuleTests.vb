@@ -34,6 +34,21 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub NewCharacterBuysNoAttributeLevelsAndMinScoreStopsLowering()
+        Dim C As GCACharacter = NewChar()
+        For Each T As GCATrait In C.ItemsByType(TraitTypes.Stats)
+            Assert.True(T.Level = 0, T.Name & " starts at level " & T.Level)
+        Next
+        Assert.Equal(0.0, C.TotalPoints)
+        Dim HT As GCATrait = Trait(C, "HT", TraitTypes.Stats)
+        For i As Integer = 1 To 10
+            HT.Decrement()
+        Next
+        Assert.Equal(1.0, HT.Score)
+        Assert.Equal(1.0, Trait(C, "Fatigue Points", TraitTypes.Stats).Score)
+    End Sub
+
+    <Fact>
     Public Sub LeveledTraitsCostTheirLevelAndStopAtUpto()
         Dim C As GCACharacter = NewChar()
         Dim Sturdy As GCATrait = Add(C, "Sturdy", TraitTypes.Ads)

@@ -83,6 +83,7 @@ Public Class PackageUpdaterTests
         Dim NextStep As Integer = 0
         Dim Busy As Boolean = False
         Dim Failure As Exception = Nothing
+        Dim Shown As frmMain = Nothing
         Dim Runner As New Thread(
             Sub()
                 ' Two timers, as a timer does not tick again while its own Tick runs (a step opens dialogs).
@@ -101,6 +102,7 @@ Public Class PackageUpdaterTests
                 AddHandler StepClock.Tick,
                     Sub()
                         Dim Main As frmMain = Application.OpenForms.OfType(Of frmMain).FirstOrDefault(Function(f) Not f.IsDisposed)
+                        If Main IsNot Nothing Then Shown = Main
                         If Main Is Nothing OrElse Busy OrElse Not Main.btnOkay.Enabled OrElse Main.pnlWaiting.Visible OrElse NextStep >= Steps.Length Then Exit Sub
                         Busy = True
                         NextStep += 1
@@ -120,7 +122,11 @@ Public Class PackageUpdaterTests
             End Sub)
         Runner.SetApartmentState(ApartmentState.STA)
         Runner.Start()
-        Assert.True(Runner.Join(TimeSpan.FromSeconds(120)), "The updater did not close.")
+        If Not Runner.Join(TimeSpan.FromSeconds(60)) Then
+            If Shown IsNot Nothing Then Shown.BeginInvoke(New MethodInvoker(AddressOf Shown.Close))
+            Runner.Join(TimeSpan.FromSeconds(10))
+            Assert.True(False, "The updater did not close.")
+        End If
         If Failure IsNot Nothing Then Throw New Exception("Step " & NextStep & " failed.", Failure)
         Assert.Empty(Dialogs)
         Assert.Equal(Steps.Length, NextStep)
@@ -169,6 +175,30 @@ Public Class PackageUpdaterTests
             AddressOf ClickExit})
         Assert.Equal("core v1" & vbLf, File.ReadAllText(Path.Combine(Folder("program"), "core.txt")))
         Assert.True(File.Exists(Path.Combine(Folder("data"), "installedpackages", "Core", "manifest.xml")))
+    End Sub
+
+    <Fact>
+    Public Sub OkCopiesIntoProgramFilesThroughTheElevatedHelper()
+        Dim Args() As String = {Serve("", "Package Updater", "Core")}
+        Dim Target As String = Path.Combine(My.Computer.FileSystem.SpecialDirectories.ProgramFiles, Path.GetFileName(Dir))
+        Dim Instructions As XElement = XElement.Load(Folder("instructions.xml"))
+        Instructions.Element("targetinstallfolder").Value = Target & "\"
+        Instructions.Save(Folder("instructions.xml"))
+        Directory.CreateDirectory(Target)
+        ' The caller copies the helper into the updater's working folder before starting it.
+        File.Copy(Path.Combine(Bin, "PackageUpdaterElevated.exe"), Folder("PackageUpdaterElevated.exe"))
+        Try
+            RunUpdater(Args, {Sub(Main) Main.btnOkay.PerformClick(), AddressOf ClickExit},
+                Function(Dialog)
+                    If Dialog.Text <> "Allow update to continue?" Then Return False
+                    Dialog.AcceptButton.PerformClick()
+                    Return True
+                End Function)
+            Assert.Equal("core v1" & vbLf, File.ReadAllText(Path.Combine(Target, "core.txt")))
+            Assert.True(File.Exists(Folder("packageupdaterelevated.log")))
+        Finally
+            Directory.Delete(Target, True)
+        End Try
     End Sub
 
     <Fact>
@@ -253,6 +283,7 @@ Public Class PackageUpdaterTests
         Dim Settings As XElement = XElement.Load(Prefs)
         Assert.Equal("False", Settings.Element("donotsavecredentials").Value)
         Assert.Equal("Members Area", Settings.Element("logincredential").Element("sitename").Value)
+        File.Delete(Prefs)
     End Sub
 
     <Fact>

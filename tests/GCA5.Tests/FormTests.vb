@@ -1,0 +1,205 @@
+' The issue-8 dialogs, opened through frmMain's own handlers; each dialog is driven from a timer
+' the way a user would (fill it, click its button), so no dialog stays open.
+Imports GCA5
+Imports GCA5Engine
+Imports Xunit
+
+<Collection("Main window")>
+Public Class FormTests
+    Private ReadOnly W As MainWindow
+    Private ReadOnly Sys As GCASystem
+
+    Public Sub New(ByVal W As MainWindow)
+        Me.W = W
+        Sys = CType(W.Value("Sys"), GCASystem)
+    End Sub
+
+    ''' <summary>Runs Show on the window's thread; once a T is shown, Act drives it, then it is closed.</summary>
+    Private Sub Drive(Of T As Form)(ByVal Show As Action, ByVal Act As Action(Of T))
+        Dim Failure As Exception = Nothing, Seen As Boolean
+        W.Run(Sub()
+                  Dim Tm As New Timer With {.Interval = 50}
+                  AddHandler Tm.Tick, Sub()
+                                          Dim F As T = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible)
+                                          If F Is Nothing Then Return
+                                          Tm.Stop() : Seen = True
+                                          Try
+                                              Act(F)
+                                          Catch ex As Exception
+                                              Failure = ex
+                                          End Try
+                                          If F.Visible Then F.Close()
+                                      End Sub
+                  Tm.Start()
+                  Show()
+                  Tm.Dispose()
+              End Sub)
+        If Failure IsNot Nothing Then Throw New Exception(GetType(T).Name, Failure)
+        Assert.True(Seen, GetType(T).Name & " was not shown")
+    End Sub
+
+    Private Function AddTrait(ByVal Name As String, ByVal Type As TraitTypes) As GCATrait
+        Return W.Run(Function()
+                         Dim L = Sys.CurChar.Library
+                         Dim Added = W.Form.AddLibraryItemsToCharacter(New Collection From {L.Items(L.ItemPositionByNameAndExt(Name, Type))})
+                         Return CType(Added(1), GCATrait)
+                     End Function)
+    End Function
+
+    Private Function Selection(ByVal T As GCATrait) As SortedTraitCollection
+        Dim S As New SortedTraitCollection
+        S.Add(T)
+        Return S
+    End Function
+
+    <Fact>
+    Public Sub ModifiersAddedAndRemovedChangeTheTraitCost()
+        Dim T = AddTrait("Sturdy", TraitTypes.Advantages)
+        Dim Base = Val(T.TagItem("points")), Added As Double = 0, Removed As Double = 0
+        Drive(Of frmMods)(Sub() W.Form.EditMods(Selection(T)),
+                          Sub(F)
+                              Dim L = F.tabItems.TabPages(0).Controls.OfType(Of usrClassicModLists).First
+                              L.lstSysList.SelectedItem = L.lstSysList.Items.Cast(Of GCAModifier).First(Function(m) m.Name = "Extended")
+                              L.btnAdd.PerformClick()
+                              Added = Val(T.TagItem("points"))
+                              L.lstCharList.SelectedIndex = 0
+                              L.btnRemove.PerformClick()
+                              Removed = Val(T.TagItem("points"))
+                              F.btnOK.PerformClick()
+                          End Sub)
+        Assert.True(Added > Base, Base & " -> " & Added)
+        Assert.Equal(Base, Removed)
+    End Sub
+
+    <Fact>
+    Public Sub CharacterDialogsEditWhatIsSavedAndReloadedWithTheCharacter()
+        Drive(Of frmCharTags)(Sub() W.Form.ShowCharacterTags(), Sub(F)
+                                                                    F.gridTags.Rows.Add("mytag", "tag value")
+                                                                    F.btnOK.PerformClick()
+                                                                End Sub)
+        Drive(Of frmCharMessages)(Sub() W.Form.ShowMessages(), Sub(F)
+                                                                   F.gridMessages.Rows.Add("Hello", "A message")
+                                                                   F.btnOK.PerformClick()
+                                                               End Sub)
+        Drive(Of frmAppearance)(Sub() W.Form.ShowAppearance(), Sub(F)
+                                                                   F.txtHeight.Text = "6'2"""
+                                                                   F.txtAppearance.Text = "Tall"
+                                                                   F.btnOK.PerformClick()
+                                                               End Sub)
+        Drive(Of frmCampaignLog)(Sub() W.Form.ShowCampaignLog(), Sub(F)
+                                                                     F.gridLog.Rows.Add("1/1/2026", "Day 1", "First session", 5, 100, "")
+                                                                     F.btnOK.PerformClick()
+                                                                 End Sub)
+        Drive(Of frmCampaignSettings)(Sub() W.Form.ShowCampaignSettings(), Sub(F)
+                                                                               F.txtName.Text = "Test Campaign"
+                                                                               F.txtOtherPoints.Text = "7"
+                                                                               F.btnOK.PerformClick()
+                                                                           End Sub)
+        Dim C = W.Run(Function() Sys.CurChar)
+        Assert.Equal(162.0, C.Campaign.TotalPoints)
+        ' Saved and opened again (reading the file is long work: frmWorking shows meanwhile).
+        Dim File = W.Folder & "dialogs.gca5", Working As Boolean
+        W.Run(Sub()
+                  C.FileName = File
+                  W.Form.CharacterSave()
+                  AddHandler GCA5.My.MyProject.Forms.frmWorking.Shown, Sub() Working = True
+              End Sub)
+        W.Call("LoadCharacterFilesNEW", New Collection From {File}, False, False)
+        Assert.True(Working)
+        Dim R = W.Run(Function() Sys.CurChar)
+        Assert.NotSame(C, R)
+        Assert.Equal("tag value", R.TagItem("mytag"))
+        Assert.Equal("A message", CType(R.Messages(1), Message).Text)
+        Assert.Equal("Tall", R.Appearance)
+        Assert.Equal("6'2""", R.Height)
+        Assert.Equal("First session", CType(R.Campaign.Log(1), LogEntry).Caption)
+        Assert.Equal("Test Campaign", R.Campaign.Name)
+        Assert.Equal(162.0, R.Campaign.TotalPoints)
+    End Sub
+
+    <Fact>
+    Public Sub FindTraitsListsLibraryAndCharacterMatches()
+        AddTrait("Night Vision", TraitTypes.Advantages)
+        Dim Found As String() = Nothing
+        Drive(Of frmSearch)(Sub() W.Form.ShowSearch(), Sub(F)
+                                                           F.txtFind.Text = "night"
+                                                           F.btnFind.PerformClick()
+                                                           Found = F.lstResults.Items.Cast(Of String).ToArray
+                                                       End Sub)
+        Assert.Equal({"Character: AD:Night Vision", "Library: AD:Night Vision"}, Found)
+    End Sub
+
+    <Fact>
+    Public Sub RecycleBinRestoresADeletedTrait()
+        Dim T = AddTrait("Alertness", TraitTypes.Advantages)
+        Dim Has = Function() W.Run(Function() Sys.CurChar.ItemPositionByNameAndExt("Alertness", TraitTypes.Advantages) > 0)
+        W.Run(Sub() W.Form.DeleteItems(Selection(T)))
+        Assert.False(Has())
+        Drive(Of frmRecycleBin)(Sub() W.Form.Undelete(), Sub(F)
+                                                              F.lstDeleted.SetItemChecked(F.lstDeleted.Items.Count - 1, True)
+                                                              F.btnRestore.PerformClick()
+                                                          End Sub)
+        Assert.True(Has())
+    End Sub
+
+    <Fact>
+    Public Sub PluginsAreListedAndDisabled()
+        Dim Count = Function(Name As String) CType(W.Value(Name), Collection).Count
+        Dim Enabled = Count("Plugins"), Listed = 0
+        Assert.True(Enabled > 0)
+        Drive(Of frmPlugins)(Sub() W.Call("ShowPlugins"), Sub(F)
+                                                               Listed = F.lstPlugins.Items.Count
+                                                               F.lstPlugins.SetItemChecked(0, False)
+                                                               F.btnOK.PerformClick()
+                                                           End Sub)
+        Assert.Equal(Enabled, Listed)
+        Assert.Equal(Enabled - 1, Count("Plugins"))
+        Assert.Equal(1, Count("DisabledPlugins"))
+        Drive(Of frmPlugins)(Sub() W.Call("ShowPlugins"), Sub(F)
+                                                               F.lstPlugins.SetItemChecked(F.lstPlugins.Items.Count - 1, True)
+                                                               F.btnOK.PerformClick()
+                                                           End Sub)
+        Assert.Equal(Enabled, Count("Plugins"))
+    End Sub
+
+    <Fact>
+    Public Sub RandomizedTemplateMakesCharacters()
+        Dim Pick = Sub(F As frmRandomChar)
+                       F.lstTemplates.SelectedIndex = F.lstTemplates.FindStringExact("Random Scout")
+                       If F.numCount.Visible Then F.numCount.Value = 2
+                       F.btnOK.PerformClick()
+                   End Sub
+        Dim Random = Function(C As GCACharacter) C.ItemPositionByNameAndExt("Alertness", TraitTypes.Advantages) > 0 AndAlso
+            {"Bow", "Survival", "Climbing"}.Count(Function(s) C.ItemPositionByNameAndExt(s, TraitTypes.Skills) > 0) = 1
+        Dim Chars = W.Run(Function() Sys.Characters.Count)
+        Drive(Of frmRandomChar)(Sub() W.Call("RandomCharacter", True), Pick)
+        Assert.Equal(Chars + 2, W.Run(Function() Sys.Characters.Count))
+        Assert.True(W.Run(Function() Random(Sys.Characters(Chars + 1)) AndAlso Random(Sys.Characters(Chars + 2))))
+        ' Applied to the current character: the template's #choicelist picks one skill at random, with no dialog.
+        W.Run(Function() W.Form.CharacterNew(Sys.CurChar.Library.LibraryFile))
+        Drive(Of frmRandomChar)(Sub() W.Call("RandomCharacter", False), Pick)
+        Assert.Equal(Chars + 3, W.Run(Function() Sys.Characters.Count))
+        Assert.True(W.Run(Function() Random(Sys.CurChar)))
+    End Sub
+
+    <Fact>
+    Public Sub LibraryNotFoundAsksForAnotherLibrary()
+        Dim Needed As New LibraryNeededOptions With {.Message = "Not found", .OptionsFlag = 6}
+        Drive(Of frmCharLibNotFound)(Sub() W.Form.Library_MismatchedLibrary(Needed), Sub(F)
+                                                                                     Assert.Equal(2, F.pnlOptions.Controls.Count)
+                                                                                     F.btnOK.PerformClick()
+                                                                                 End Sub)
+        Assert.False(Needed.Canceled)
+        Assert.Equal(2, Needed.ResultChosen)
+    End Sub
+
+    <Fact>
+    Public Sub CreditsAreShown()
+        Dim Text = ""
+        Drive(Of frmCredits)(Sub() W.Form.ShowCredits(), Sub(F)
+                                                             Text = F.txtCredits.Text
+                                                             F.btnClose.PerformClick()
+                                                         End Sub)
+        Assert.NotEqual("", Text)
+    End Sub
+End Class

@@ -1,0 +1,106 @@
+' Usage: put <Collection("Main window")> on a test class and take a MainWindow in its constructor
+' (Sub New(W As MainWindow)). One frmMain, the My.Forms default instance, is started once for all
+' tests like the program starts it (My.Application's command line, frmMain_Load, Application.Run)
+' on its own STA thread, with the shipped library and a new character (StartupModes.NewChar).
+' Run every call on the form through W.Run(Sub() ...) / W.Run(Function() ...): it Invokes onto
+' that thread, where My.Forms.frmMain and the other default instances are the program's own.
+' W.Form is the window, W.Folder the temp folder that holds the app data (config\), the
+' documents (docs\: libraries, characters) and test files; nothing touches real user folders.
+' W.Call("PrivateMember", args) calls a non-public method, W.Value("Name") reads a field/property.
+' Leave the window open (tests must not close it). A modal dialog the code shows (e.g. "No Plugins
+' Found!" at start: no external plugins ship) is closed by the fixture and its title kept in W.Dialogs.
+Imports System.Reflection
+Imports System.Threading
+Imports GCA5Engine
+Imports Xunit
+
+Public Class MainWindow
+    Implements IDisposable
+
+    Public ReadOnly Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "gca5tests_" & Process.GetCurrentProcess().Id) & "/"
+    Public Form As GCA5.frmMain
+    Public ReadOnly Dialogs As New List(Of String)
+    ''' <summary>Exceptions that reached the window's message loop (Application.ThreadException).</summary>
+    Public ReadOnly Errors As New List(Of Exception)
+    Private ReadOnly UiThread As Thread
+
+    Public Sub New()
+        IO.Directory.CreateDirectory(Folder)
+        ' Application.UserAppDataPath, the app data folder, follows XDG_CONFIG_HOME under Mono.
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Folder & "config")
+        Dim Ready As New ManualResetEventSlim(False)
+        Dim Failure As Exception = Nothing
+        UiThread = New Thread(
+            Sub()
+                Try
+                    ' The runner's folder is the program folder (Application.StartupPath); the
+                    ' settings point the system data and the documents at this test's folders.
+                    modConstants.EngineConfig.BaseSystemDataFolder = AppDomain.CurrentDomain.BaseDirectory
+                    modConstants.EngineConfig.BaseMyDocsFolder = Folder & "docs"
+                    GCA5.UIConfig.StartupMode = GCA5.StartupModes.NewChar
+                    ' What WindowsFormsApplicationBase.Run does with the command line: here none.
+                    GetType(ApplicationServices.ConsoleApplicationBase).GetProperty("InternalCommandLine", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(GCA5.My.MyProject.Application, New ObjectModel.ReadOnlyCollection(Of String)(New String() {}))
+                    AddHandler Application.ThreadException, Sub(s, e) Errors.Add(e.Exception)
+                    Form = GCA5.My.MyProject.Forms.frmMain
+                    AddHandler Form.Shown, Sub() Ready.Set()
+                    Dim Closer As New Windows.Forms.Timer With {.Interval = 300}
+                    AddHandler Closer.Tick, AddressOf CloseDialogs
+                    Closer.Start()
+                    Application.Run(Form)
+                Catch ex As Exception
+                    Failure = ex
+                    Ready.Set()
+                End Try
+            End Sub)
+        UiThread.SetApartmentState(ApartmentState.STA)
+        UiThread.IsBackground = True
+        UiThread.Start()
+        If Not Ready.Wait(TimeSpan.FromSeconds(90)) Then Throw New TimeoutException("frmMain did not show")
+        If Failure IsNot Nothing Then Throw New Exception("frmMain did not start", Failure)
+        Run(Sub() Application.DoEvents())
+    End Sub
+
+    Private Sub CloseDialogs(ByVal sender As Object, ByVal e As EventArgs)
+        For Each Dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
+            Dialogs.Add(Dialog.Text)
+            Dialog.Close()
+        Next
+    End Sub
+
+    Public Sub Run(ByVal Action As Action)
+        Form.Invoke(Action)
+    End Sub
+
+    Public Function Run(Of T)(ByVal Func As Func(Of T)) As T
+        Return CType(Form.Invoke(Func), T)
+    End Function
+
+    ''' <summary>Calls a method of frmMain (any access) on the window's thread.</summary>
+    Public Function [Call](ByVal Name As String, ParamArray Args() As Object) As Object
+        Dim Method = GetType(GCA5.frmMain).GetMethods(BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).First(Function(m) m.Name = Name AndAlso m.GetParameters().Length = Args.Length)
+        Return Run(Function() Method.Invoke(Form, Args))
+    End Function
+
+    ''' <summary>A field or property of frmMain (any access), read on the window's thread.</summary>
+    Public Function Value(ByVal Name As String) As Object
+        Const Any = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
+        Dim Prop = GetType(GCA5.frmMain).GetProperty(Name, Any)
+        If Prop IsNot Nothing Then Return Run(Function() Prop.GetValue(Form))
+        Dim Field = GetType(GCA5.frmMain).GetField(Name, Any)
+        Return Run(Function() Field.GetValue(Form))
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Try
+            Form.BeginInvoke(New Action(AddressOf Application.ExitThread))
+            UiThread.Join(TimeSpan.FromSeconds(20))
+            If Environment.GetEnvironmentVariable("KEEPTMP") = "" Then IO.Directory.Delete(Folder, True)
+        Catch
+        End Try
+    End Sub
+End Class
+
+<CollectionDefinition("Main window")>
+Public Class MainWindowCollection
+    Implements ICollectionFixture(Of MainWindow)
+End Class
