@@ -216,6 +216,12 @@ Public Class BBCodeSurfaceEngine
         End Set
     End Property
 
+    Public Sub New()
+        ' InitData needs a font; callers set their own Font before printing.
+        DefaultFont = Control.DefaultFont
+        InitData()
+    End Sub
+
     Private Sub InitData()
         'Init all the data for this surface object.
         PageCursor = New Point(0, 0)

@@ -168,8 +168,9 @@ Partial Public Class GCASystem
     End Function
 
     ''' <summary>
-    ''' Opens character files (each on the library it names) and party files (lists of character
-    ''' files with their console data), then raises CharactersLoaded with the new characters.
+    ''' Opens character files (each on the library it names) and party files (.gca5party: the
+    ''' character files with their console data; .gca4party: a character file a line), then raises
+    ''' CharactersLoaded with the new characters. Characters opened AsReadOnly get no file name.
     ''' </summary>
     Public Sub FileOpen(ByVal FilesToLoad As Collection, Optional ByVal FromBackup As Boolean = False, Optional ByVal AsReadOnly As Boolean = False)
         Dim Loaded As New Party
@@ -179,19 +180,26 @@ Partial Public Class GCASystem
         PartyXMLBlocks = New Collection
 
         For Each FileName As String In FilesToLoad
-            If FileName.ToLower.EndsWith(".gcp") Then
+            If FileName.ToLower.EndsWith(".gca5party") Then
                 PartyData = True
                 Using Reader As XmlReader = XmlReader.Create(FileName)
                     Do While Reader.ReadToFollowing("member")
                         Dim MemberFile As String = Reader.GetAttribute("file")
                         Dim Block As String = Reader.ReadInnerXml()
-                        If MemberFile <> "" AndAlso OpenCharacterFile(MemberFile, FromBackup, Loaded) Then
+                        If MemberFile <> "" AndAlso OpenCharacterFile(MemberFile, FromBackup, AsReadOnly, Loaded) Then
                             If Not LoadedNames.Contains(MemberFile) Then LoadedNames.Add(MemberFile, MemberFile)
                             If Block <> "" AndAlso Not PartyXMLBlocks.Contains(MemberFile) Then PartyXMLBlocks.Add(Block, MemberFile)
                         End If
                     Loop
                 End Using
-            ElseIf OpenCharacterFile(FileName, FromBackup, Loaded) Then
+            ElseIf FileName.ToLower.EndsWith(".gca4party") Then
+                For Each MemberFile As String In IO.File.ReadAllLines(FileName)
+                    MemberFile = MemberFile.Trim
+                    If MemberFile <> "" AndAlso OpenCharacterFile(MemberFile, FromBackup, AsReadOnly, Loaded) Then
+                        If Not LoadedNames.Contains(MemberFile) Then LoadedNames.Add(MemberFile, MemberFile)
+                    End If
+                Next
+            ElseIf OpenCharacterFile(FileName, FromBackup, AsReadOnly, Loaded) Then
                 If Not LoadedNames.Contains(FileName) Then LoadedNames.Add(FileName, FileName)
             End If
         Next
@@ -199,7 +207,7 @@ Partial Public Class GCASystem
         RaiseEvent CharactersLoaded(Loaded, FromBackup, LoadedNames, PartyData)
     End Sub
 
-    Private Function OpenCharacterFile(ByVal FileName As String, ByVal FromBackup As Boolean, ByVal Loaded As Party) As Boolean
+    Private Function OpenCharacterFile(ByVal FileName As String, ByVal FromBackup As Boolean, ByVal AsReadOnly As Boolean, ByVal Loaded As Party) As Boolean
         If Not FileExists(FileName) Then
             Notify("File not found: " & FileName, Priority.Red)
             Return False
@@ -214,6 +222,7 @@ Partial Public Class GCASystem
             LibraryPath = Needed.FileName
         End If
         Dim NewChar As New GCACharacter(Me, AddLibrary(LibraryPath), FileName, FromBackup)
+        If AsReadOnly Then NewChar.FileName = ""
         AddNewCharacter(NewChar)
         Loaded.Characters.Add(NewChar)
         Return True

@@ -8,7 +8,8 @@
 ' documents (docs\: libraries, characters) and test files; nothing touches real user folders.
 ' W.Call("PrivateMember", args) calls a non-public method, W.Value("Name") reads a field/property.
 ' Leave the window open (tests must not close it). A modal dialog the code shows (e.g. "No Plugins
-' Found!" at start: no external plugins ship) is closed by the fixture and its title kept in W.Dialogs.
+' Found!" at start: no external plugins ship) is answered by W.DialogAction (default: Cancel) and
+' its title kept in W.Dialogs; W.Errors holds exceptions that reached the message loop.
 Imports System.Reflection
 Imports System.Threading
 Imports GCA5Engine
@@ -33,16 +34,24 @@ Public Class MainWindow
         UiThread = New Thread(
             Sub()
                 Try
-                    ' The runner's folder is the program folder (Application.StartupPath); the
-                    ' settings point the system data and the documents at this test's folders.
+                    ' Application.StartupPath is the runner's folder here; the settings point the
+                    ' system data (the shipped files) and the documents at this test's folders.
                     modConstants.EngineConfig.BaseSystemDataFolder = AppDomain.CurrentDomain.BaseDirectory
                     modConstants.EngineConfig.BaseMyDocsFolder = Folder & "docs"
                     GCA5.UIConfig.StartupMode = GCA5.StartupModes.NewChar
+                    GCA5.UIConfig.CampaignOnNewChar = False
                     ' What WindowsFormsApplicationBase.Run does with the command line: here none.
                     GetType(ApplicationServices.ConsoleApplicationBase).GetProperty("InternalCommandLine", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(GCA5.My.MyProject.Application, New ObjectModel.ReadOnlyCollection(Of String)(New String() {}))
                     AddHandler Application.ThreadException, Sub(s, e) Errors.Add(e.Exception)
                     Form = GCA5.My.MyProject.Forms.frmMain
-                    AddHandler Form.Shown, Sub() Ready.Set()
+                    ' Added after frmMain_Load's own handler, so it runs once that has finished.
+                    AddHandler Form.Load,
+                        Sub()
+                            ' Then the test output is the program folder too, as for GCA5.exe.
+                            modConstants.EngineConfig.BaseProgramFolder = AppDomain.CurrentDomain.BaseDirectory
+                            [Call]("InitViewInfoTemplates")
+                            Ready.Set()
+                        End Sub
                     Dim Closer As New Windows.Forms.Timer With {.Interval = 300}
                     AddHandler Closer.Tick, AddressOf CloseDialogs
                     Closer.Start()
@@ -60,10 +69,14 @@ Public Class MainWindow
         Run(Sub() Application.DoEvents())
     End Sub
 
+    ''' <summary>What is done with each modal dialog (on the window's thread); by default it is
+    ''' answered Cancel, which closes it. A test that sets it puts the default back.</summary>
+    Public DialogAction As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.Cancel
+
     Private Sub CloseDialogs(ByVal sender As Object, ByVal e As EventArgs)
-        For Each Dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
+        For Each Dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal AndAlso f.Visible).ToList()
             Dialogs.Add(Dialog.Text)
-            Dialog.Close()
+            DialogAction(Dialog)
         Next
     End Sub
 
@@ -78,6 +91,7 @@ Public Class MainWindow
     ''' <summary>Calls a method of frmMain (any access) on the window's thread.</summary>
     Public Function [Call](ByVal Name As String, ParamArray Args() As Object) As Object
         Dim Method = GetType(GCA5.frmMain).GetMethods(BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).First(Function(m) m.Name = Name AndAlso m.GetParameters().Length = Args.Length)
+        If Not Form.InvokeRequired Then Return Method.Invoke(Form, Args)
         Return Run(Function() Method.Invoke(Form, Args))
     End Function
 

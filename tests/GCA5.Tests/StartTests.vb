@@ -4,16 +4,108 @@ Imports Xunit
 <Collection("Main window")>
 Public Class StartTests
     Private ReadOnly W As MainWindow
+    Private ReadOnly Sys As GCASystem
 
     Public Sub New(ByVal W As MainWindow)
         Me.W = W
+        Sys = CType(W.Value("Sys"), GCASystem)
     End Sub
 
     <Fact>
-    Public Sub StartOpensNewCharacterOnShippedLibrary()
-        Dim Sys = CType(W.Value("Sys"), GCASystem)
-        Assert.Equal("", String.Join("|", W.Dialogs) & String.Join("|", W.Errors))
+    Public Sub StartCreatesFoldersCopiesLibraryAndOpensNewCharacter()
+        Assert.Equal("No Plugins Found!", W.Dialogs(0))
+        Assert.Empty(W.Errors)
         Assert.True(W.Run(Function() W.Form.Visible))
-        Assert.Equal(1, W.Run(Function() Sys.Characters.Count))
+        Assert.True(IO.Directory.Exists(W.Folder & "docs/characters"))
+        Assert.True(IO.File.Exists(W.Folder & "docs/libraries/default.gds"))
+        Assert.True(W.Run(Function() Sys.Characters.Count) >= 1)
+        Assert.Contains("docs\libraries\default.gds", W.Run(Function() Sys.Characters(0).Library.Name))
+    End Sub
+
+    Private Function SavedCharacter(ByVal Name As String) As String
+        Dim File = W.Folder & Name & ".gca5"
+        W.Run(Sub() Sys.Characters(0).FileWriteGCA5(File, False))
+        Return File
+    End Function
+
+    Private Function LastFileName() As String
+        Return W.Run(Function() Sys.Characters(Sys.Characters.Count - 1).FileName)
+    End Function
+
+    <Fact>
+    Public Sub CommandLineFileOpens()
+        Dim File = SavedCharacter("cmdline")
+        W.Call("HandleCommandLineItem", File)
+        Assert.Equal(File, LastFileName())
+    End Sub
+
+    <Fact>
+    Public Sub DroppedFileOpens()
+        Dim File = SavedCharacter("dropped")
+        Dim Drop As New DataObject(DataFormats.FileDrop, New String() {File})
+        W.Call("frmMain_DragDrop", W.Form, New DragEventArgs(Drop, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+        Assert.Equal(File, LastFileName())
+    End Sub
+
+    <Fact>
+    Public Sub DisplayToolbarSwitchesTheFourViews()
+        Dim F = W.Form
+        W.Run(Sub() F.toolbitCompactMode.PerformClick())
+        Assert.Equal(0, W.Run(Function() F.tabUserView.SelectedIndex))
+        Assert.Equal(8, W.Run(Function() F.flowUnified.Controls.OfType(Of GCA5.Interfaces.IUnifiedViewBox)().Select(Function(b) b.GetType()).Distinct().Count()))
+        W.Run(Sub() F.toolbitClassicMode.PerformClick())
+        Assert.Equal(1, W.Run(Function() F.tabUserView.SelectedIndex))
+        Assert.True(W.Run(Function() F.usrTraits.Parent Is F.tabTraits.SelectedTab))
+        W.Run(Sub() F.toolbitSheetMode.PerformClick())
+        Assert.Equal(2, W.Run(Function() F.tabUserView.SelectedIndex))
+        Assert.NotEmpty(W.Run(Function() F.C1PrintDocument1.Pages))
+        W.Run(Sub() F.toolbitConsoleMode.PerformClick())
+        Assert.Equal(3, W.Run(Function() F.tabUserView.SelectedIndex))
+        Assert.Equal(W.Run(Function() Sys.Characters.Count), W.Run(Function() F.partyDisplay.Controls.Count))
+        W.Run(Sub() F.toolbitCompactMode.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub LibraryAddAndLevelEditUpdateStatusPoints()
+        Dim F = W.Form
+        Dim Pane = F.usrCompactViewLibraryList
+        W.Run(Sub()
+                  F.toolbitCompactMode.PerformClick()
+                  Pane.TraitList = TraitTypes.Advantages
+                  Pane.lstBox.SelectedItems.Clear()
+                  Pane.lstBox.SelectedItem = Pane.lstBox.Items.Cast(Of SystemTrait)().First(Function(t) t.Name = "Keen Eye")
+              End Sub)
+        Dim Before = W.Run(Function() F.statusTotal.Text)
+        W.Run(Sub() Pane.btnAddTraits.PerformClick())
+        Assert.Equal(Before.Replace("Total: ", "") + 5, CInt(W.Run(Function() F.statusTotal.Text).Replace("Total: ", "")))
+        W.DialogAction = Sub(Dialog)
+                             Dim Edit = CType(Dialog, GCA5.frmEditItemsSimple)
+                             Edit.usrEditArea.btnUpDown.btnIncrement.PerformClick()
+                             Edit.btnOK.PerformClick()
+                         End Sub
+        Try
+            W.Run(Sub()
+                      Dim Items As New SortedTraitCollection
+                      Items.Add(Sys.CurChar.ItemsByName("Keen Eye", TraitTypes.Advantages)(1))
+                      F.EditItems(Items)
+                  End Sub)
+        Finally
+            W.DialogAction = Sub(Dialog) Dialog.DialogResult = DialogResult.Cancel
+        End Try
+        Assert.Equal(Before.Replace("Total: ", "") + 10, CInt(W.Run(Function() F.statusTotal.Text).Replace("Total: ", "")))
+    End Sub
+
+    <Fact>
+    Public Sub ClosingSavesSettingsAndSession()
+        Dim AppData = modConstants.EngineConfig.BaseAppDataFolder
+        IO.File.Delete(AppData & "gca5.prefs")
+        IO.File.Delete(AppData & "session.gca5party")
+        ' A changed character asks to be saved; Cancel (the fixture's answer) keeps the window open.
+        W.Run(Sub() Sys.CurChar.Dirty(TraitTypes.Advantages) = True)
+        W.Run(Sub() W.Form.Close())
+        Assert.Equal("Save changes?", W.Dialogs.Last())
+        Assert.True(W.Run(Function() W.Form.Visible))
+        Assert.Contains("session.gca5party", IO.File.ReadAllText(AppData & "gca5.prefs"))
+        Assert.True(IO.File.Exists(AppData & "session.gca5party"))
     End Sub
 End Class

@@ -134,6 +134,18 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub PartyFileOpensItsCharactersReadOnly()
+        Dim C As GCACharacter = NewChar()
+        C.FileName = Folder & "member.gca5"
+        C.FileWriteGCA5(C.FileName)
+        Sys().WriteGCA5PartyFile(Folder & "party.gca5party", Nothing)
+        Sys().FileOpen(New Collection From {Folder & "party.gca5party"}, False, True)
+        Assert.NotSame(C, Sys().CurChar)
+        Assert.Equal(C.Items.Count, Sys().CurChar.Items.Count)
+        Assert.Equal("", Sys().CurChar.FileName)
+    End Sub
+
+    <Fact>
     Public Sub EngineWorkLogReachesTheProgram()
         Dim Lines As New List(Of String)
         Dim Handler As ConfigEngine.LogMessageEventHandler = Sub(Text, Priority) Lines.Add(Text)
