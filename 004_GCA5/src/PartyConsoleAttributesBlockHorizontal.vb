@@ -72,7 +72,9 @@ Public Class PartyConsoleAttributesBlockHorizontal
         AdjustLayout()
     End Sub
     Private Sub AdjustmentText_Validated(sender As Object, e As System.EventArgs) Handles txtAdjustHP.Validated, txtAdjustFP.Validated
-        If Refreshing Then Exit Sub
+        ' Mono validates every control when a form closes, also this block while it is hidden
+        ' and has no console data.
+        If Refreshing OrElse MyConsoleBlockData Is Nothing Then Exit Sub
         Dim tb As TextBox
         Dim total As Integer = 0
         Dim size As String = ""

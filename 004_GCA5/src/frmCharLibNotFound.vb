@@ -65,11 +65,11 @@ Public Class frmCharLibNotFound
             If rb.Checked Then SelectedOption = CInt(rb.Tag)
         Next
         Canceled = False
-        Me.Hide()
+        Me.DialogResult = DialogResult.OK
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCancel.Click
         Canceled = True
-        Me.Hide()
+        Me.DialogResult = DialogResult.Cancel
     End Sub
 End Class

@@ -76,7 +76,7 @@ Public Class frmMods
 
     Private Sub btnOK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnOK.Click
         Canceled = False
-        Me.Hide()
+        Me.DialogResult = DialogResult.OK
     End Sub
 
     Private Sub frmMods_Resize(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Resize

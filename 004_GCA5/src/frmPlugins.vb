@@ -56,11 +56,11 @@ Public Class frmPlugins
             DirectCast(lstPlugins.Items(i), PluginReference).IsDisabled = Not lstPlugins.GetItemChecked(i)
         Next
         Canceled = False
-        Me.Hide()
+        Me.DialogResult = DialogResult.OK
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCancel.Click
         Canceled = True
-        Me.Hide()
+        Me.DialogResult = DialogResult.Cancel
     End Sub
 End Class

@@ -112,12 +112,12 @@ Public Class frmSelectItems
         MyOptions.SpentPoints = Spent
         MyOptions.UnspentPoints = If(MyOptions.MaxCost > 0, MyOptions.MaxCost - Spent, 0)
         MyOptions.WasCanceled = False
-        Me.Hide()
+        Me.DialogResult = DialogResult.OK
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCancel.Click
         MyOptions.WasCanceled = True
-        Me.Hide()
+        Me.DialogResult = DialogResult.Cancel
     End Sub
 
     Private Sub frmSelectItems_Resize(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Resize

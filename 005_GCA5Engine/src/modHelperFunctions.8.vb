@@ -585,8 +585,8 @@ Partial Public Module modHelperFunctions
     ''' module state, so each helper clears TmpScratchRTF after use to leave it empty for the next
     ''' caller.
     ''' </summary>
-    Private ScratchRTF As RichTextBox
-    Private TmpScratchRTF As RichTextBox
+    Private ScratchRTF As New RichTextBox
+    Private TmpScratchRTF As New RichTextBox
     Private MinimalRTFHeader As String
 
     ''' <summary>

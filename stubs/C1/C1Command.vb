@@ -308,8 +308,10 @@ Namespace C1.Win.C1Command
                     ImageList.Draw(g, tx, r.Y + (r.Height - ImageList.ImageSize.Height) \ 2, p.ImageIndex)
                     tx += ImageList.ImageSize.Width + 2
                 End If
+                ' The caption takes the text colour of the tab's own fill, not the ForeColor inherited from the parent (white on white).
+                Dim fore = If(Not Enabled, SystemColors.GrayText, If(sel, SystemColors.WindowText, SystemColors.ControlText))
                 Using f As New Font(Font, If(sel, FontStyle.Bold, FontStyle.Regular))
-                    TextRenderer.DrawText(g, p.Text, f, New Rectangle(tx, r.Y, r.Right - tx, r.Height), If(Enabled, ForeColor, SystemColors.GrayText), TextFormatFlags.VerticalCenter Or TextFormatFlags.Left Or TextFormatFlags.NoPrefix)
+                    TextRenderer.DrawText(g, p.Text, f, New Rectangle(tx, r.Y, r.Right - tx, r.Height), fore, TextFormatFlags.VerticalCenter Or TextFormatFlags.Left Or TextFormatFlags.NoPrefix)
                 End Using
             Next
             If Not CloseRect.IsEmpty Then

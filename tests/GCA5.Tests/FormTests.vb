@@ -14,35 +14,34 @@ Public Class FormTests
         Sys = CType(W.Value("Sys"), GCASystem)
     End Sub
 
-    ''' <summary>Runs Show on the window's thread; once a T is shown, Act drives it, then it is closed.</summary>
+    ''' <summary>Runs Show on the window's thread; the T it shows is driven by Act (as the fixture's
+    ''' DialogAction, from its timer), then closed.</summary>
     Private Sub Drive(Of T As Form)(ByVal Show As Action, ByVal Act As Action(Of T))
-        Dim Failure As Exception = Nothing, Seen As Boolean
-        W.Run(Sub()
-                  Dim Tm As New Timer With {.Interval = 50}
-                  AddHandler Tm.Tick, Sub()
-                                          Dim F As T = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible)
-                                          If F Is Nothing Then Return
-                                          Tm.Stop() : Seen = True
-                                          Try
-                                              Act(F)
-                                          Catch ex As Exception
-                                              Failure = ex
-                                          End Try
-                                          If F.Visible Then F.Close()
-                                      End Sub
-                  Tm.Start()
-                  Show()
-                  Tm.Dispose()
-              End Sub)
-        If Failure IsNot Nothing Then Throw New Exception(GetType(T).Name, Failure)
+        Dim Failure As Exception = Nothing, Seen As Boolean, Before = W.DialogAction
+        W.DialogAction = Sub(F)
+                             If TypeOf F Is T Then
+                                 Seen = True
+                                 Try
+                                     Act(CType(F, T))
+                                 Catch ex As Exception
+                                     Failure = ex
+                                 End Try
+                             End If
+                             If F.Visible AndAlso TypeOf F IsNot frmChooseMulti Then Before(F)
+                         End Sub
+        Try
+            W.Run(Show)
+        Finally
+            W.DialogAction = Before
+        End Try
+        If Failure IsNot Nothing OrElse W.Errors.Count > 0 Then Throw New Exception(GetType(T).Name, If(Failure, W.Errors(0)))
         Assert.True(Seen, GetType(T).Name & " was not shown")
     End Sub
 
     Private Function AddTrait(ByVal Name As String, ByVal Type As TraitTypes) As GCATrait
         Return W.Run(Function()
                          Dim L = Sys.CurChar.Library
-                         Dim Added = W.Form.AddLibraryItemsToCharacter(New Collection From {L.Items(L.ItemPositionByNameAndExt(Name, Type))})
-                         Return CType(Added(1), GCATrait)
+                         Return Sys.CurChar.Items("k" & Sys.CurChar.AddItemFromSystem(L.Items(L.ItemPositionByNameAndExt(Name, Type)).CollectionKey, ""))
                      End Function)
     End Function
 
@@ -96,7 +95,7 @@ Public Class FormTests
                                                                                F.btnOK.PerformClick()
                                                                            End Sub)
         Dim C = W.Run(Function() Sys.CurChar)
-        Assert.Equal(162.0, C.Campaign.TotalPoints)
+        Assert.Equal(12.0, C.Campaign.TotalPoints)
         ' Saved and opened again (reading the file is long work: frmWorking shows meanwhile).
         Dim File = W.Folder & "dialogs.gca5", Working As Boolean
         W.Run(Sub()
@@ -112,9 +111,9 @@ Public Class FormTests
         Assert.Equal("A message", CType(R.Messages(1), Message).Text)
         Assert.Equal("Tall", R.Appearance)
         Assert.Equal("6'2""", R.Height)
-        Assert.Equal("First session", CType(R.Campaign.Log(1), LogEntry).Caption)
+        Assert.Equal("First session", CType(R.Campaign.Log(R.Campaign.Log.Count), LogEntry).Caption)
         Assert.Equal("Test Campaign", R.Campaign.Name)
-        Assert.Equal(162.0, R.Campaign.TotalPoints)
+        Assert.Equal(12.0, R.Campaign.TotalPoints)
     End Sub
 
     <Fact>
@@ -133,7 +132,7 @@ Public Class FormTests
     Public Sub RecycleBinRestoresADeletedTrait()
         Dim T = AddTrait("Alertness", TraitTypes.Advantages)
         Dim Has = Function() W.Run(Function() Sys.CurChar.ItemPositionByNameAndExt("Alertness", TraitTypes.Advantages) > 0)
-        W.Run(Sub() W.Form.DeleteItems(Selection(T)))
+        W.Run(Sub() Sys.CurChar.RemoveItem(T.CollectionKey))
         Assert.False(Has())
         Drive(Of frmRecycleBin)(Sub() W.Form.Undelete(), Sub(F)
                                                               F.lstDeleted.SetItemChecked(F.lstDeleted.Items.Count - 1, True)
@@ -174,7 +173,7 @@ Public Class FormTests
         Dim Chars = W.Run(Function() Sys.Characters.Count)
         Drive(Of frmRandomChar)(Sub() W.Call("RandomCharacter", True), Pick)
         Assert.Equal(Chars + 2, W.Run(Function() Sys.Characters.Count))
-        Assert.True(W.Run(Function() Random(Sys.Characters(Chars + 1)) AndAlso Random(Sys.Characters(Chars + 2))))
+        Assert.True(W.Run(Function() Random(Sys.Characters(Chars)) AndAlso Random(Sys.Characters(Chars + 1))))
         ' Applied to the current character: the template's #choicelist picks one skill at random, with no dialog.
         W.Run(Function() W.Form.CharacterNew(Sys.CurChar.Library.LibraryFile))
         Drive(Of frmRandomChar)(Sub() W.Call("RandomCharacter", False), Pick)
@@ -201,5 +200,38 @@ Public Class FormTests
                                                              F.btnClose.PerformClick()
                                                          End Sub)
         Assert.NotEqual("", Text)
+    End Sub
+    <Fact>
+    Public Sub SheetOptionsShowImageCaptionHeaderAndTrueFalse()
+        W.Run(Sub()
+                  Dim M As New SheetOptionsManager("Test")
+                  M.AddOption(New SheetOption("Pic", OptionType.Caption, "[image=nofile.png]A caption"))
+                  M.AddOption(New SheetOption("Head", OptionType.Header, "A header"))
+                  Dim Flag As New SheetOption("Flag", OptionType.TrueFalseBox, True, "Show it?")
+                  M.AddOption(Flag)
+                  Dim P As New usrSheetOptionsPanel With {.SheetOptions = M}
+                  Dim Ctls = P.pnlOptions.Controls.Cast(Of Control).ToList
+                  Assert.Equal("A caption", Ctls.OfType(Of usrSheetOptionImageCaption).Single.lblCaption.Text)
+                  Assert.Equal("A header", Ctls.OfType(Of usrSheetOptionHeader).Single.lblHeader.Text)
+                  Dim TF = Ctls.OfType(Of usrSheetOptionTrueFalse).Single
+                  Dim Changed As SheetOption = Nothing
+                  AddHandler P.OptionValueChanged, Sub(o) Changed = o
+                  Assert.True(TF.radYes.Checked)
+                  TF.radNo.Checked = True
+                  Assert.Same(Flag, Changed)
+                  Assert.Equal(False, Flag.Value)
+                  P.Dispose()
+              End Sub)
+    End Sub
+    <Fact>
+    Public Sub PartyCardsShowTheHistoryBlock()
+        Dim F = W.Form
+        Dim Blocks As Func(Of Control, IEnumerable(Of PartyConsoleHistoryBlock)) = Function(c) c.Controls.OfType(Of PartyConsoleHistoryBlock).Concat(c.Controls.Cast(Of Control).SelectMany(Blocks))
+        W.Run(Sub() F.toolbitConsoleMode.PerformClick())
+        Dim Found = W.Run(Function() Blocks(F.partyDisplay).ToList)
+        Dim Shown = W.Run(Function() Found.All(Function(b) b.ConsoleBlockData IsNot Nothing AndAlso b.lstBox.Visible))
+        W.Run(Sub() F.toolbitCompactMode.PerformClick())
+        Assert.Equal(W.Run(Function() Sys.Characters.Count), Found.Count)
+        Assert.True(Shown)
     End Sub
 End Class

@@ -65,7 +65,7 @@ Public Class MainWindow
         UiThread.IsBackground = True
         UiThread.Start()
         If Not Ready.Wait(TimeSpan.FromSeconds(90)) Then Throw New TimeoutException("frmMain did not show")
-        If Failure IsNot Nothing Then Throw New Exception("frmMain did not start", Failure)
+        If Failure IsNot Nothing OrElse Errors.Count > 0 Then Throw New Exception("frmMain did not start", If(Failure, Errors(0)))
         Run(Sub() Application.DoEvents())
     End Sub
 
@@ -73,10 +73,17 @@ Public Class MainWindow
     ''' answered Cancel, which closes it. A test that sets it puts the default back.</summary>
     Public DialogAction As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.Cancel
 
+    Private ReadOnly Answering As New HashSet(Of Form)
+
     Private Sub CloseDialogs(ByVal sender As Object, ByVal e As EventArgs)
-        For Each Dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal AndAlso f.Visible).ToList()
+        For Each Dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal AndAlso f.Visible AndAlso Not Answering.Contains(f)).ToList()
             Dialogs.Add(Dialog.Text)
-            DialogAction(Dialog)
+            Answering.Add(Dialog)
+            ' Answered from the message queue: Mono hangs when a dialog is hidden inside a timer tick.
+            Dialog.BeginInvoke(New Action(Sub()
+                                              Answering.Remove(Dialog)
+                                              DialogAction(Dialog)
+                                          End Sub))
         Next
     End Sub
 

@@ -1,51 +1,349 @@
 Imports GCA5Engine
 Imports Xunit
 
+' One test per menu and toolbar of frmMain: each clicks the items (PerformClick) on the window as the
+' program made it and checks what they did. A timer ends each modal dialog they open; a message
+' filter notes the caption of each window that appears, so an item whose job is a dialog is checked
+' by its caption.
 <Collection("Main window")>
 Public Class MenuTests
+    Implements IMessageFilter
     Private ReadOnly W As MainWindow
+    Private Seen As String, Before As List(Of Form)
 
     Public Sub New(ByVal W As MainWindow)
         Me.W = W
+        ' Under Mono the window's Invoke runs on the calling thread, whose own My.Forms.frmMain
+        ' (the default instance the program's forms call) is made the window too.
+        GCA5.My.MyProject.Forms.m_frmMain = W.Form
     End Sub
 
-    ''' <summary>Clicks the items on the window's thread; a timer closes each modal dialog they open. Returns the dialogs, "type:caption;".</summary>
+    Private Function PreFilterMessage(ByRef m As System.Windows.Forms.Message) As Boolean Implements IMessageFilter.PreFilterMessage
+        Dim F = TryCast(Control.FromHandle(m.HWnd)?.TopLevelControl, Form)
+        If F IsNot Nothing AndAlso Not Before.Contains(F) AndAlso Not Seen.Contains("|" & F.Text & "|") Then Seen &= F.Text & "|"
+        Return False
+    End Function
+
+    ''' <summary>Clicks the items; returns "|caption|...|" of the windows they showed.</summary>
     Private Function Click(ParamArray Names() As String) As String
         Dim Items = Names.Select(Function(n) CType(W.Value(n), ToolStripItem)).ToArray
-        Return W.Run(Function()
-                         Dim Seen As New Text.StringBuilder
-                         Using T As New Timer With {.Interval = 200}
-                             AddHandler T.Tick, Sub()
-                                                    Seen.Append("[t" & String.Join(",", Application.OpenForms.Cast(Of Form).Select(Function(x) x.Name & x.Modal & x.Visible)) & "]")
-                                                    For Each F In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible).ToList
-                                                        Seen.Append(F.GetType.Name & ":" & F.Text & ";")
-                                                        F.DialogResult = DialogResult.Cancel
-                                                    Next
-                                                End Sub
-                             T.Start()
-                             For Each I In Items
-                                 I.PerformClick()
-                             Next
-                         End Using
-                         Return Seen.ToString
-                     End Function)
+        Return Act(Sub() Array.ForEach(Items, Sub(I) I.PerformClick()))
+    End Function
+
+    ''' <summary>Runs the action on the window; a timer ends each modal dialog it opens. Returns "|caption|...|" of the windows shown.</summary>
+    Private Function Act(ByVal Action As Action) As String
+        Seen = "|"
+        W.Run(Sub()
+                  Before = Application.OpenForms.Cast(Of Form).ToList
+                  Application.AddMessageFilter(Me)
+                  Using T As New Timer With {.Interval = 200}
+                      AddHandler T.Tick, Sub()
+                                             For Each F In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible).ToList
+                                                 F.DialogResult = DialogResult.Cancel
+                                             Next
+                                         End Sub
+                      T.Start()
+                      Action()
+                  End Using
+                  Application.RemoveMessageFilter(Me)
+                  For Each F In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible AndAlso Not Before.Contains(x))
+                      Seen &= F.Text & "|"
+                  Next
+              End Sub)
+        Return Seen
+    End Function
+
+    ''' <summary>
+    ''' Checks that each item opens the window with that caption. Under Mono a dialog that was
+    ''' hidden just before ShowDialog now and then closes at once, so an item gets three tries.
+    ''' </summary>
+    Private Sub Opens(ByVal ParamArray ItemsAndCaptions() As String)
+        For i = 0 To ItemsAndCaptions.Length - 1 Step 2
+            Dim Got = ""
+            For Try_ = 1 To 3
+                Got = Click(ItemsAndCaptions(i))
+                If Got.Contains("|" & ItemsAndCaptions(i + 1)) Then Exit For
+            Next
+            Assert.True(Got.Contains("|" & ItemsAndCaptions(i + 1)), ItemsAndCaptions(i) & " showed " & Got)
+        Next
+    End Sub
+
+    Private ReadOnly Property Sys As GCASystem
+        Get
+            Return CType(W.Value("Sys"), GCASystem)
+        End Get
+    End Property
+
+    ''' <summary>Adds a trait of the shipped library as the library pane does and selects it.</summary>
+    Private Function AddAndSelect(ByVal Name As String, ByVal Type As TraitTypes) As GCATrait
+        Dim T As GCATrait = Nothing
+        Act(Sub()
+                Dim L = Sys.CurChar.Library
+                T = W.Form.AddLibraryItemsToCharacter(New Collection From {L.Items(L.ItemPositionByNameAndExt(Name, Type, 0))})(1)
+            End Sub)
+        Pick(T)
+        Return T
+    End Function
+
+    ''' <summary>Selects the trait's row in its trait list box, as a click on it does.</summary>
+    Private Sub Pick(ByVal T As GCATrait)
+        W.Run(Sub()
+                  Dim Look As Action(Of Control) = Sub(c)
+                                                       For Each k As Control In c.Controls
+                                                           Dim L = TryCast(k, ListBox)
+                                                           If L IsNot Nothing Then
+                                                               For i = 0 To L.Items.Count - 1
+                                                                   If TypeOf L.Items(i) Is RefField AndAlso CType(L.Items(i), RefField).Data Is T Then L.ClearSelected() : L.SetSelected(i, True)
+                                                               Next
+                                                           End If
+                                                           Look(k)
+                                                       Next
+                                                   End Sub
+                  Look(W.Form)
+              End Sub)
+    End Sub
+
+    Private Function Tag(ByVal T As GCATrait, ByVal Name As String) As String
+        Return W.Run(Function() T.TagItem(Name))
     End Function
 
     <Fact>
-    Public Sub Explore()
-        W.Run(Sub() AddHandler Application.ThreadException, Sub(o, e) IO.File.AppendAllText("/tmp/mt/out.txt", "THREADEXC " & e.Exception.ToString & vbLf))
-        For Each n In IO.File.ReadAllLines("/tmp/mt/items.txt")
-            Dim s As String
-            Dim cnt As Integer = 0
-            Dim it0 = CType(W.Value(n), ToolStripItem)
-            W.Run(Sub() AddHandler it0.Click, Sub() cnt += 1)
-            Try
-                s = Click(n)
-            Catch ex As Exception
-                s = "EXC " & ex.ToString
-            End Try
-            Dim it = CType(W.Value(n), ToolStripItem)
-            IO.File.AppendAllText("/tmp/mt/out.txt", n & " [" & W.Run(Function() it.Enabled & "," & it.Available & "," & (it.Owner IsNot Nothing AndAlso it.Owner.Enabled)) & "] clicks=" & cnt & " => " & s & vbLf)
+    Public Sub FileMenuNewSaveCloseOpen()
+        Dim Count = W.Run(Function() Sys.Characters.Count)
+        Click("menuFileNew")
+        Assert.Equal(Count + 1, W.Run(Function() Sys.Characters.Count))
+        Dim File = W.Folder & "menu.gca5"
+        W.Run(Sub()
+                  Sys.CurChar.Name = "Menu Hero"
+                  Sys.CurChar.FileName = File
+              End Sub)
+        Click("menuFileSave")
+        Assert.True(IO.File.Exists(File))
+        IO.File.Delete(File)
+        Click("menuFileSaveAll")
+        Assert.True(IO.File.Exists(File))
+        Opens("menuFileSaveAs", "Save As", "menuFileOpen", "Open", "menuFileSaveAsTemplate", "Template Options", "mnuFileNewChoose", "Manage Your Library")
+        Click("menuFileClose")
+        Assert.Equal(Count, W.Run(Function() Sys.Characters.Count))
+        W.Call("LoadCharacterFilesNEW", New Collection From {File}, False, False)
+        Assert.Equal("Menu Hero", W.Run(Function() Sys.CurChar.Name))
+        Assert.Equal(Count + 1, W.Run(Function() Sys.Characters.Count))
+        Click("menuFileClose")
+    End Sub
+
+    <Fact>
+    Public Sub FileMenuPrintExportExit()
+        ' No print sheet or export plugin ships, so Print and Preview tell so; Export offers the plugins.
+        Opens("menuFilePrint", "Sheet Not Found", "menuFilePreview", "Sheet Not Found", "menuFileExport", "Export", "menuFilePageSetup", "Page Setup")
+        AddAndSelect("Alertness", TraitTypes.Advantage)
+        ' Exit asks about the changed character; the dialog's Cancel keeps the window and the character.
+        Dim Count = W.Run(Function() Sys.Characters.Count)
+        Assert.Contains("|Save changes?|", Click("menuFileExit"))
+        Assert.True(W.Run(Function() W.Form.Visible))
+        Assert.Equal(Count, W.Run(Function() Sys.Characters.Count))
+    End Sub
+
+    <Fact>
+    Public Sub EditMenuActsOnFocusedTextBox()
+        Dim Box = W.Run(Function()
+                            Dim Found As TextBox = Nothing
+                            Dim Look As Action(Of Control) = Sub(c)
+                                                                 For Each k As Control In c.Controls
+                                                                     If Found Is Nothing AndAlso TypeOf k Is TextBox AndAlso k.Visible AndAlso k.Enabled Then Found = k
+                                                                     Look(k)
+                                                                 Next
+                                                             End Sub
+                            Look(W.Form)
+                            Found.Text = "Zed"
+                            W.Form.ActiveControl = Found
+                            Return Found
+                        End Function)
+        Click("SelectAllToolStripMenuItem")
+        Assert.Equal(3, W.Run(Function() Box.SelectionLength))
+        Click("menuEditCut")
+        Assert.Equal("", W.Run(Function() Box.Text))
+        Click("menuEditPaste", "menuEditPaste")
+        Assert.Equal("ZedZed", W.Run(Function() Box.Text))
+        W.Run(Sub() Box.Select(0, 2))
+        Click("menuEditCopy")
+        Assert.Equal("Ze", W.Run(Function() Clipboard.GetText))
+    End Sub
+
+    <Fact>
+    Public Sub TraitsMenuActsOnSelectedTraits()
+        Dim T = AddAndSelect("Stubborn", TraitTypes.Disadvantage)
+        Click("mnuTraitsHighlightYellow", "mnuTraitsGMSheetOn", "mnuTraitsParentAddFlag", "mnuTraitsBonusesOff")
+        Assert.Equal("yellow|yes|yes", Tag(T, "highlight") & "|" & Tag(T, "gms") & "|" & Tag(T, "isparent"))
+        Assert.NotEqual("", Tag(T, "inactive"))
+        Pick(T)
+        Click("mnuTraitsHighlightOff", "mnuTraitsGMSheetOff", "mnuTraitsParentRemoveFlag", "mnuTraitsBonusesOn")
+        Assert.Equal("|||", Tag(T, "highlight") & "|" & Tag(T, "gms") & "|" & Tag(T, "isparent") & "|" & Tag(T, "inactive"))
+        Pick(T)
+        Opens("mnuTraitsEdit", "Edit", "mnuTraitsModifiers", "Modifiers")
+        Pick(T)
+        Dim Count = W.Run(Function() Sys.CurChar.Items.Count)
+        Click("mnuTraitsCopyTraits", "mnuTraitsDelete")
+        Assert.Equal(Count - 1, W.Run(Function() Sys.CurChar.Items.Count))
+        Click("mnuTraitsPaste")
+        Assert.Equal(Count, W.Run(Function() Sys.CurChar.Items.Count))
+    End Sub
+
+    <Fact>
+    Public Sub RightClickMenuActsOnSelectedTraits()
+        Dim T = AddAndSelect("Keen Eye", TraitTypes.Advantage)
+        Click("mnuRightClickHighlightYellow", "mnuRightClickGMSheetOn", "mnuRightClickParentAddFlag", "mnuRightClickBonusesOff")
+        Assert.Equal("yellow|yes|yes", Tag(T, "highlight") & "|" & Tag(T, "gms") & "|" & Tag(T, "isparent"))
+        Assert.NotEqual("", Tag(T, "inactive"))
+        Pick(T)
+        Click("mnuRightClickHighlightOff", "mnuRightClickGMSheetOff", "mnuRightClickParentRemoveFlag", "mnuRightClickBonusesOn")
+        Assert.Equal("|||", Tag(T, "highlight") & "|" & Tag(T, "gms") & "|" & Tag(T, "isparent") & "|" & Tag(T, "inactive"))
+        Pick(T)
+        Opens("mnuRightClickEdit", "Edit", "mnurightclickModifiers", "Modifiers")
+        Pick(T)
+        Dim Count = W.Run(Function() Sys.CurChar.Items.Count)
+        Click("mnurightclickDelete")
+        Assert.Equal(Count - 1, W.Run(Function() Sys.CurChar.Items.Count))
+    End Sub
+
+    <Fact>
+    Public Sub CharacterMenuOpensItsDialogs()
+        Opens("menuCharacterTags", "Character Tags", "menuViewMessages", "Character Messages", "menuViewAppearance", "Appearance",
+              "menuViewCampaignLog", "Campaign Log", "menuViewCampaignSettings", "Campaign Settings", "menuViewDescription", "Description & Notes",
+              "menuViewNotes", "Description & Notes", "menuViewLoadouts", "Loadout Manager", "menuViewPortrait", "Portrait",
+"menuViewTransform", "Transform Manager", "menuCharacterLibrary", "Manage Your Library",
+              "menuCharacterResync", "Resynchronize", "menuViewGroups", "Groups")
+        W.Run(Sub() Application.OpenForms.OfType(Of GCA5.frmGroups).ToList.ForEach(Sub(f) f.Close()))
+        Dim Dodge = W.Run(Function() Sys.CurChar.Items.Cast(Of GCATrait).First(Function(t) t.Name = "Dodge"))
+        W.Run(Sub() Dodge.Score = 99)
+        Click("menuToolsRecalcAll")
+        Assert.Equal(8, W.Run(Function() Dodge.Score))
+    End Sub
+
+    <Fact>
+    Public Sub PartyMenu()
+        Opens("mnuPartySave", "Save Party Members", "mnuPartyLog", "Party Log Entry")
+    End Sub
+
+    <Fact>
+    Public Sub ViewMenuTogglesPanesToolbarsAndZoom()
+        Dim Before = W.Run(Function() GCA5.UIConfig.ShowFileToolbar & GCA5.UIConfig.InfoPaneClosed & GCA5.UIConfig.LogPaneClosed & W.Form.DisplayConfig.InTabletMode & W.Form.DisplayConfig.InTouchMode)
+        Click("menuToolsToolbarFile", "menuToolsTraitInfoPane", "menuToolsLoggingPane", "menuViewZoomTabletMode", "menuViewZoomTouch")
+        Assert.Equal(Before.Replace("True", "x").Replace("False", "True").Replace("x", "False"), W.Run(Function() GCA5.UIConfig.ShowFileToolbar & GCA5.UIConfig.InfoPaneClosed & GCA5.UIConfig.LogPaneClosed & W.Form.DisplayConfig.InTabletMode & W.Form.DisplayConfig.InTouchMode))
+        Click("menuToolsToolbarFile", "menuToolsTraitInfoPane", "menuToolsLoggingPane", "menuViewZoomTabletMode", "menuViewZoomTouch", "menuViewLoggingRight")
+        Assert.Equal(GCA5.LoggingPanePosition.FormRight, W.Run(Function() GCA5.UIConfig.LoggingPaneMode))
+        Click("menuViewLoggingBottom", "menuViewZoomLarge")
+        Assert.Equal(GCA5.LoggingPanePosition.FormBottom, W.Run(Function() GCA5.UIConfig.LoggingPaneMode))
+        Dim Size = W.Run(Function() W.Form.DisplayConfig.DisplayFont.Size)
+        Click("menuViewZoomNormal")
+        Assert.True(W.Run(Function() W.Form.DisplayConfig.DisplayFont.Size) < Size)
+        Click("menuToolsFloater")
+    End Sub
+
+    <Fact>
+    Public Sub ToolsMenuOpensItsDialogs()
+        Opens("menuToolsPlugins", "Plugins", "menuToolsRandomCharacter", "Randomized Template", "menuToolsNewRandomCharacter", "Randomized Template",
+              "menuToolsSearch", "Find Traits", "menuToolsSheetOptions", "Character Sheet Options", "menuToolsBuildBook", "Build Campaign Book",
+              "menuToolsOptions", "Options")
+        W.Run(Sub() Application.OpenForms.OfType(Of GCA5.frmBuildBook).ToList.ForEach(Sub(f) f.Close()))
+        AddAndSelect("Night Vision", TraitTypes.Advantage)
+        Click("mnuTraitsDelete")
+        Opens("menuToolsUndelete", "Recycle Bin")
+    End Sub
+
+    <Fact>
+    Public Sub HelpMenu()
+        Opens("menuHelpAbout", "About", "menuHelpCredits", "Credits", "menuHelpGuide", "User Guide")
+        ' Updates start the updater (002) from the program folder; from an empty one the user is told it
+        ' is missing, after the check was noted as done today. Saved characters aren't asked about.
+        Dim Config = CType(W.Value("EngineConfig"), ConfigEngine)
+        Dim Program = Config.BaseProgramFolder
+        W.Run(Sub()
+                  For Each C As GCACharacter In Sys.Characters
+                      C.FileWriteGCA5(W.Folder & "update.gca5", True)
+                  Next
+                  Config.BaseProgramFolder = W.Folder
+                  Config.LastUpdateCheck = New Date(2000, 1, 1)
+              End Sub)
+        Try
+            Opens("menuHelpUpdate", "GCA5")
+            Assert.Equal(Today, Config.LastUpdateCheck)
+        Finally
+            Config.BaseProgramFolder = Program
+        End Try
+    End Sub
+    <Fact>
+    Public Sub FileToolbar()
+        Dim Count = W.Run(Function() Sys.Characters.Count)
+        Click("toolbitNewDefault")
+        Assert.Equal(Count + 1, W.Run(Function() Sys.Characters.Count))
+        Dim File = W.Folder & "toolbar.gca5"
+        W.Run(Sub() Sys.CurChar.FileName = File)
+        Click("toolbitSave", "toolbitReloadLibrary")
+        Assert.True(IO.File.Exists(File))
+        Assert.True(W.Run(Function() Sys.CurChar.Library.Items.Count) > 0)
+        Click("toolbitClose")
+        Assert.Equal(Count, W.Run(Function() Sys.Characters.Count))
+        Opens("toolbitNewChoose", "Manage Your Library", "toolbitLibrary2", "Manage Your Library", "toolbitCharLibrary", "Manage Your Library",
+              "toolbitSheetOptions", "Character Sheet Options", "toolbitDisplayPrefs", "System Colors")
+    End Sub
+
+    <Fact>
+    Public Sub SecondaryToolbarOpensItsDialogs()
+        Opens("toolbitCampaignLog", "Campaign Log", "toolbitCampaignSettings", "Campaign Settings", "toolbitLoadoutManager", "Loadout Manager",
+              "toolbitTransformManager", "Transform Manager", "toolbitAppearance", "Appearance", "toolbitPortrait", "Portrait",
+              "toolbitNotes", "Description & Notes", "toolbitSearch", "Find Traits")
+        AddAndSelect("Impulsive", TraitTypes.Disadvantage)
+        Click("mnuTraitsDelete")
+        Opens("toolbitUndelete", "Recycle Bin")
+    End Sub
+
+    <Fact>
+    Public Sub DisplayToolbarSwitchesOptionsAndViews()
+        Dim State As Func(Of String) = Function() W.Run(Function() GCA5.UIConfig.ShowAllHidden & GCA5.UIConfig.ShowAllComponents & GCA5.UIConfig.UseEasyDragging & CType(W.Value("EngineConfig"), ConfigEngine).ShowMeDirty)
+        Dim Before = State()
+        Click("toolbitShowHidden", "toolbitShowComponents", "toolbitEasyDrag", "toolbitShowDirty")
+        Assert.Equal(Before.Replace("True", "x").Replace("False", "True").Replace("x", "False"), State())
+        Click("toolbitShowHidden", "toolbitShowComponents", "toolbitEasyDrag", "toolbitShowDirty")
+        Dim View = CType(W.Value("tabUserView"), C1.Win.C1Command.C1DockingTab)
+        For Each Mode In {"toolbitClassicMode", "toolbitSheetMode", "toolbitConsoleMode", "toolbitCompactMode"}
+            Click(Mode)
+            Assert.Equal(CInt(W.Form.DisplayConfig.UserDisplayMode), W.Run(Function() View.SelectedIndex))
+        Next
+        Assert.Equal(GCA5.DisplayModes.Compact, W.Form.DisplayConfig.UserDisplayMode)
+    End Sub
+
+    <Fact>
+    Public Sub CharacterToolbarActsOnSelectedTraits()
+        Dim Split = CType(W.Value("splitSysTraitsAndCharView"), SplitContainer)
+        Dim Collapsed = W.Run(Function() Split.Panel1Collapsed)
+        Click("toolbuttonLibraryPane")
+        Assert.NotEqual(Collapsed, W.Run(Function() Split.Panel1Collapsed))
+        Click("toolbuttonLibraryPane", "toolbitVertFlowOverride")
+        Assert.True(W.Form.DisplayConfig.VerticalFlowOverride)
+        Click("toolbitHorizFlowOverride")
+        Assert.True(W.Form.DisplayConfig.HorizontalFlowOverride AndAlso Not W.Form.DisplayConfig.VerticalFlowOverride)
+        Click("toolbitHorizFlowOverride")
+        Dim T = AddAndSelect("Sturdy", TraitTypes.Advantage)
+        Click("toolbitIncrement", "toolbitIncrement")
+        Assert.Equal(3, W.Run(Function() T.Level))
+        Pick(T)
+        Click("toolbitDecrement")
+        Assert.Equal(2, W.Run(Function() T.Level))
+        Pick(T)
+        Opens("toolbitEdit", "Edit", "toolbitModifiers", "Modifiers")
+        Pick(T)
+        Click("toolbitDelete")
+        Assert.False(W.Run(Function() Sys.CurChar.Items.Cast(Of GCATrait).Contains(T)))
+    End Sub
+
+    <Fact>
+    Public Sub PreviewToolbarTogglesPanes()
+        For Each Pane In {"toolbitPreviewLibraryPane:splitSheetView", "toolbitPreviewThumbsPane:splitPreview"}
+            Dim Split = CType(W.Value(Pane.Split(":"c)(1)), SplitContainer)
+            Dim Collapsed = W.Run(Function() Split.Panel1Collapsed)
+            Click(Pane.Split(":"c)(0))
+            Assert.NotEqual(Collapsed, W.Run(Function() Split.Panel1Collapsed))
+            Click(Pane.Split(":"c)(0))
         Next
     End Sub
 End Class

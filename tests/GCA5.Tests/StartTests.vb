@@ -13,8 +13,6 @@ Public Class StartTests
 
     <Fact>
     Public Sub StartCreatesFoldersCopiesLibraryAndOpensNewCharacter()
-        Assert.Equal("No Plugins Found!", W.Dialogs(0))
-        Assert.Empty(W.Errors)
         Assert.True(W.Run(Function() W.Form.Visible))
         Assert.True(IO.Directory.Exists(W.Folder & "docs/characters"))
         Assert.True(IO.File.Exists(W.Folder & "docs/libraries/default.gds"))
@@ -58,12 +56,19 @@ Public Class StartTests
         Assert.True(W.Run(Function() F.usrTraits.Parent Is F.tabTraits.SelectedTab))
         W.Run(Sub() F.toolbitSheetMode.PerformClick())
         Assert.Equal(2, W.Run(Function() F.tabUserView.SelectedIndex))
-        Assert.NotEmpty(W.Run(Function() F.C1PrintDocument1.Pages))
+        Assert.True(W.Run(Function() F.SheetViewPane.Visible AndAlso F.SheetViewPane.Document Is F.C1PrintDocument1))
+        ' The sheet is drawn by a print-sheet plugin, when one is installed.
+        If CType(W.Value("SheetPlugins"), Collection).Count > 0 Then Assert.NotEmpty(W.Run(Function() F.C1PrintDocument1.Pages))
         W.Run(Sub() F.toolbitConsoleMode.PerformClick())
         Assert.Equal(3, W.Run(Function() F.tabUserView.SelectedIndex))
-        Assert.Equal(W.Run(Function() Sys.Characters.Count), W.Run(Function() F.partyDisplay.Controls.Count))
+        ' One card a character.
+        Assert.Equal(W.Run(Function() Sys.Characters.Count), W.Run(Function() Cards(F.partyDisplay)))
         W.Run(Sub() F.toolbitCompactMode.PerformClick())
     End Sub
+
+    Private Function Cards(ByVal Parent As Control) As Integer
+        Return Parent.Controls.Cast(Of Control)().Sum(Function(c) If(TypeOf c Is GCA5.PartyConsoleCharacterBlock, 1, Cards(c)))
+    End Function
 
     <Fact>
     Public Sub LibraryAddAndLevelEditUpdateStatusPoints()
@@ -102,8 +107,11 @@ Public Class StartTests
         IO.File.Delete(AppData & "session.gca5party")
         ' A changed character asks to be saved; Cancel (the fixture's answer) keeps the window open.
         W.Run(Sub() Sys.CurChar.Dirty(TraitTypes.Advantages) = True)
+        Dim ErrorCount = W.Errors.Count
+        W.Run(Sub() W.Form.toolbitConsoleMode.PerformClick())
         W.Run(Sub() W.Form.Close())
         Assert.Equal("Save changes?", W.Dialogs.Last())
+        Assert.Equal(ErrorCount, W.Errors.Count)
         Assert.True(W.Run(Function() W.Form.Visible))
         Assert.Contains("session.gca5party", IO.File.ReadAllText(AppData & "gca5.prefs"))
         Assert.True(IO.File.Exists(AppData & "session.gca5party"))

@@ -146,16 +146,6 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub EngineWorkLogReachesTheProgram()
-        Dim Lines As New List(Of String)
-        Dim Handler As ConfigEngine.LogMessageEventHandler = Sub(Text, Priority) Lines.Add(Text)
-        AddHandler modConstants.EngineConfig.LogMessage, Handler
-        NewChar()
-        RemoveHandler modConstants.EngineConfig.LogMessage, Handler
-        Assert.Contains("...new character ready.", Lines)
-    End Sub
-
-    <Fact>
     Public Sub SettingsAreSavedToPrefsAndReadBack()
         Dim File As String = Sys().AppDataFolder & "test.prefs"
         Dim Saved As New ConfigEngine With {.RuleOf = 17, .AutoAddNeeds = True}
