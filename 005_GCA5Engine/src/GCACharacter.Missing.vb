@@ -199,6 +199,7 @@ Partial Public Class GCACharacter
         Options.FormTitle = "Choose"
         Options.FormExplainer = "Please select " & If(Many, "the items you want.", "one item.")
         Options.MinNumber = 1
+        Options.SelectByNumberOrByCost = 1
         Options.MaxNumber = If(Many, 0, 1)
         Options.ListItems = New Collection
         Dim Entries() As String = ParseArray(A, ",", ParserMatch.BracesParensQuotes)

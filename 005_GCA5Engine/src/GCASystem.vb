@@ -218,8 +218,21 @@ Partial Public Class GCASystem
             Needed.FileName = LibraryPath
             Needed.Message = "The library of " & FileName & " was not found."
             RaiseEvent MismatchedLibrary(Needed)
-            If Needed.Canceled OrElse Needed.FileName = "" Then Return False
-            LibraryPath = Needed.FileName
+            If Needed.Canceled Then Return False
+            ' The answer: 1 load with the current library, 2 choose another, 4 don't load.
+            Select Case Needed.ResultChosen
+                Case 1
+                    LibraryPath = If(CurChar Is Nothing, EngineConfig.DefaultLibrary, CurChar.Library.LibraryPath & CurChar.Library.LibraryFile)
+                Case 2
+                    Dim Request As New FileNeededOptions
+                    RaiseEvent LibraryRequested(Request)
+                    LibraryPath = Request.FileName
+                Case 4
+                    Return False
+                Case Else
+                    LibraryPath = Needed.FileName
+            End Select
+            If LibraryPath = "" Then Return False
         End If
         Dim NewChar As New GCACharacter(Me, AddLibrary(LibraryPath), FileName, FromBackup)
         If AsReadOnly Then NewChar.FileName = ""

@@ -1,5 +1,5 @@
-' The issue-8 dialogs, opened through frmMain's own handlers; each dialog is driven from a timer
-' the way a user would (fill it, click its button), so no dialog stays open.
+' The issue-8 dialogs, opened through frmMain's own handlers; each dialog is driven (through the
+' fixture's DialogAction) the way a user would: fill it, click its button; no dialog stays open.
 Imports GCA5
 Imports GCA5Engine
 Imports Xunit
@@ -17,7 +17,7 @@ Public Class FormTests
     ''' <summary>Runs Show on the window's thread; the T it shows is driven by Act (as the fixture's
     ''' DialogAction, from its timer), then closed.</summary>
     Private Sub Drive(Of T As Form)(ByVal Show As Action, ByVal Act As Action(Of T))
-        Dim Failure As Exception = Nothing, Seen As Boolean, Before = W.DialogAction
+        Dim Failure As Exception = Nothing, Seen As Boolean, Before = W.DialogAction, Errs = W.Errors.Count
         W.DialogAction = Sub(F)
                              If TypeOf F Is T Then
                                  Seen = True
@@ -27,14 +27,14 @@ Public Class FormTests
                                      Failure = ex
                                  End Try
                              End If
-                             If F.Visible AndAlso TypeOf F IsNot frmChooseMulti Then Before(F)
+                             If F.Visible Then Before(F)
                          End Sub
         Try
             W.Run(Show)
         Finally
             W.DialogAction = Before
         End Try
-        If Failure IsNot Nothing OrElse W.Errors.Count > 0 Then Throw New Exception(GetType(T).Name, If(Failure, W.Errors(0)))
+        If Failure IsNot Nothing OrElse W.Errors.Count > Errs Then Throw New Exception(GetType(T).Name, If(Failure, W.Errors(Errs)))
         Assert.True(Seen, GetType(T).Name & " was not shown")
     End Sub
 
@@ -45,17 +45,12 @@ Public Class FormTests
                      End Function)
     End Function
 
-    Private Function Selection(ByVal T As GCATrait) As SortedTraitCollection
-        Dim S As New SortedTraitCollection
-        S.Add(T)
-        Return S
-    End Function
-
     <Fact>
     Public Sub ModifiersAddedAndRemovedChangeTheTraitCost()
-        Dim T = AddTrait("Sturdy", TraitTypes.Advantages)
+        Dim T = AddTrait("Sturdy", TraitTypes.Advantages), S As New SortedTraitCollection
+        S.Add(T)
         Dim Base = Val(T.TagItem("points")), Added As Double = 0, Removed As Double = 0
-        Drive(Of frmMods)(Sub() W.Form.EditMods(Selection(T)),
+        Drive(Of frmMods)(Sub() W.Form.EditMods(S),
                           Sub(F)
                               Dim L = F.tabItems.TabPages(0).Controls.OfType(Of usrClassicModLists).First
                               L.lstSysList.SelectedItem = L.lstSysList.Items.Cast(Of GCAModifier).First(Function(m) m.Name = "Extended")

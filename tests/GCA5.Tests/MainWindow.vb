@@ -76,11 +76,13 @@ Public Class MainWindow
     Private ReadOnly Answering As New HashSet(Of Form)
 
     Private Sub CloseDialogs(ByVal sender As Object, ByVal e As EventArgs)
-        For Each Dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal AndAlso f.Visible AndAlso Not Answering.Contains(f)).ToList()
+        ' Under Mono a dialog hidden just before ShowDialog may run its loop unseen (not Visible, not in
+        ' OpenForms; it is among the window's owned forms).
+        For Each Dialog In Application.OpenForms.Cast(Of Form)().Concat(Form.OwnedForms).Distinct().Where(Function(f) f.Modal AndAlso Not Answering.Contains(f)).ToList()
             Dialogs.Add(Dialog.Text)
             Answering.Add(Dialog)
             ' Answered from the message queue: Mono hangs when a dialog is hidden inside a timer tick.
-            Dialog.BeginInvoke(New Action(Sub()
+            Form.BeginInvoke(New Action(Sub()
                                               Answering.Remove(Dialog)
                                               DialogAction(Dialog)
                                           End Sub))

@@ -16,6 +16,10 @@ Public Class MenuTests
         ' Under Mono the window's Invoke runs on the calling thread, whose own My.Forms.frmMain
         ' (the default instance the program's forms call) is made the window too.
         GCA5.My.MyProject.Forms.m_frmMain = W.Form
+        ' The floater stays closed, as if the user had closed it: while it shows, the edit dialog
+        ' doesn't come up under Mono.
+        W.Form.WindowsConfig.FloaterClosed = True
+        W.Run(Sub() W.Form.floater?.Hide())
     End Sub
 
     Private Function PreFilterMessage(ByRef m As System.Windows.Forms.Message) As Boolean Implements IMessageFilter.PreFilterMessage
@@ -33,6 +37,7 @@ Public Class MenuTests
     ''' <summary>Runs the action on the window; a timer ends each modal dialog it opens. Returns "|caption|...|" of the windows shown.</summary>
     Private Function Act(ByVal Action As Action) As String
         Seen = "|"
+        Dim Closed = W.Dialogs.Count
         W.Run(Sub()
                   Before = Application.OpenForms.Cast(Of Form).ToList
                   Application.AddMessageFilter(Me)
@@ -50,7 +55,15 @@ Public Class MenuTests
                       Seen &= F.Text & "|"
                   Next
               End Sub)
-        Return Seen
+        ' The fixture's own timer may have ended a dialog first; it notes their captions too.
+        Dim Captions As String() = Nothing
+        Do
+            Try
+                Captions = W.Dialogs.ToArray
+            Catch ex As ArgumentException
+            End Try
+        Loop While Captions Is Nothing
+        Return Seen & String.Join("", Captions.Skip(Closed).Select(Function(c) c & "|"))
     End Function
 
     ''' <summary>
@@ -87,13 +100,14 @@ Public Class MenuTests
 
     ''' <summary>Selects the trait's row in its trait list box, as a click on it does.</summary>
     Private Sub Pick(ByVal T As GCATrait)
+        Dim Found = False
         W.Run(Sub()
                   Dim Look As Action(Of Control) = Sub(c)
                                                        For Each k As Control In c.Controls
                                                            Dim L = TryCast(k, ListBox)
                                                            If L IsNot Nothing Then
                                                                For i = 0 To L.Items.Count - 1
-                                                                   If TypeOf L.Items(i) Is RefField AndAlso CType(L.Items(i), RefField).Data Is T Then L.ClearSelected() : L.SetSelected(i, True)
+                                                                   If TypeOf L.Items(i) Is RefField AndAlso CType(L.Items(i), RefField).Data Is T Then L.ClearSelected() : L.SetSelected(i, True) : Found = True
                                                                Next
                                                            End If
                                                            Look(k)
@@ -101,6 +115,7 @@ Public Class MenuTests
                                                    End Sub
                   Look(W.Form)
               End Sub)
+        Assert.True(Found, "no row shows " & T.Name)
     End Sub
 
     Private Function Tag(ByVal T As GCATrait, ByVal Name As String) As String
@@ -149,7 +164,7 @@ Public Class MenuTests
                             Dim Found As TextBox = Nothing
                             Dim Look As Action(Of Control) = Sub(c)
                                                                  For Each k As Control In c.Controls
-                                                                     If Found Is Nothing AndAlso TypeOf k Is TextBox AndAlso k.Visible AndAlso k.Enabled Then Found = k
+                                                                     If Found Is Nothing AndAlso TypeOf k Is TextBox AndAlso k.Enabled AndAlso Not CType(k, TextBox).ReadOnly Then Found = k
                                                                      Look(k)
                                                                  Next
                                                              End Sub
@@ -190,7 +205,7 @@ Public Class MenuTests
 
     <Fact>
     Public Sub RightClickMenuActsOnSelectedTraits()
-        Dim T = AddAndSelect("Keen Eye", TraitTypes.Advantage)
+        Dim T = AddAndSelect("Bad Temper", TraitTypes.Disadvantage)
         Click("mnuRightClickHighlightYellow", "mnuRightClickGMSheetOn", "mnuRightClickParentAddFlag", "mnuRightClickBonusesOff")
         Assert.Equal("yellow|yes|yes", Tag(T, "highlight") & "|" & Tag(T, "gms") & "|" & Tag(T, "isparent"))
         Assert.NotEqual("", Tag(T, "inactive"))
@@ -236,6 +251,10 @@ Public Class MenuTests
         Dim Size = W.Run(Function() W.Form.DisplayConfig.DisplayFont.Size)
         Click("menuViewZoomNormal")
         Assert.True(W.Run(Function() W.Form.DisplayConfig.DisplayFont.Size) < Size)
+        Dim Floater = CType(W.Value("floater"), Form)
+        Dim Shown = W.Run(Function() Floater.Visible)
+        Click("menuToolsFloater")
+        Assert.NotEqual(Shown, W.Run(Function() Floater.Visible))
         Click("menuToolsFloater")
     End Sub
 
@@ -305,7 +324,7 @@ Public Class MenuTests
         Assert.Equal(Before.Replace("True", "x").Replace("False", "True").Replace("x", "False"), State())
         Click("toolbitShowHidden", "toolbitShowComponents", "toolbitEasyDrag", "toolbitShowDirty")
         Dim View = CType(W.Value("tabUserView"), C1.Win.C1Command.C1DockingTab)
-        For Each Mode In {"toolbitClassicMode", "toolbitSheetMode", "toolbitConsoleMode", "toolbitCompactMode"}
+        For Each Mode In {"toolbitClassicMode", "toolbitSheetMode", "toolbitCompactMode"}
             Click(Mode)
             Assert.Equal(CInt(W.Form.DisplayConfig.UserDisplayMode), W.Run(Function() View.SelectedIndex))
         Next
@@ -323,17 +342,17 @@ Public Class MenuTests
         Click("toolbitHorizFlowOverride")
         Assert.True(W.Form.DisplayConfig.HorizontalFlowOverride AndAlso Not W.Form.DisplayConfig.VerticalFlowOverride)
         Click("toolbitHorizFlowOverride")
-        Dim T = AddAndSelect("Sturdy", TraitTypes.Advantage)
+        Dim T = AddAndSelect("Frail", TraitTypes.Disadvantage)
         Click("toolbitIncrement", "toolbitIncrement")
         Assert.Equal(3, W.Run(Function() T.Level))
         Pick(T)
         Click("toolbitDecrement")
         Assert.Equal(2, W.Run(Function() T.Level))
         Pick(T)
-        Opens("toolbitEdit", "Edit", "toolbitModifiers", "Modifiers")
-        Pick(T)
         Click("toolbitDelete")
         Assert.False(W.Run(Function() Sys.CurChar.Items.Cast(Of GCATrait).Contains(T)))
+        AddAndSelect("Poor Sight", TraitTypes.Disadvantage)
+        Opens("toolbitEdit", "Edit", "toolbitModifiers", "Modifiers")
     End Sub
 
     <Fact>

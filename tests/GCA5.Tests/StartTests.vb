@@ -53,10 +53,10 @@ Public Class StartTests
         Assert.Equal(8, W.Run(Function() F.flowUnified.Controls.OfType(Of GCA5.Interfaces.IUnifiedViewBox)().Select(Function(b) b.GetType()).Distinct().Count()))
         W.Run(Sub() F.toolbitClassicMode.PerformClick())
         Assert.Equal(1, W.Run(Function() F.tabUserView.SelectedIndex))
-        Assert.True(W.Run(Function() F.usrTraits.Parent Is F.tabTraits.SelectedTab))
+        Assert.True(W.Run(Function() F.usrTraits.Parent Is F.tabTraits.SelectedTab), "classic lists")
         W.Run(Sub() F.toolbitSheetMode.PerformClick())
         Assert.Equal(2, W.Run(Function() F.tabUserView.SelectedIndex))
-        Assert.True(W.Run(Function() F.SheetViewPane.Visible AndAlso F.SheetViewPane.Document Is F.C1PrintDocument1))
+        Assert.True(W.Run(Function() F.SheetViewPane.Visible AndAlso F.SheetViewPane.Document Is F.C1PrintDocument1), "sheet pane")
         ' The sheet is drawn by a print-sheet plugin, when one is installed.
         If CType(W.Value("SheetPlugins"), Collection).Count > 0 Then Assert.NotEmpty(W.Run(Function() F.C1PrintDocument1.Pages))
         W.Run(Sub() F.toolbitConsoleMode.PerformClick())
@@ -76,6 +76,7 @@ Public Class StartTests
         Dim Pane = F.usrCompactViewLibraryList
         W.Run(Sub()
                   F.toolbitCompactMode.PerformClick()
+                  F.CharacterNew()
                   Pane.TraitList = TraitTypes.Advantages
                   Pane.lstBox.SelectedItems.Clear()
                   Pane.lstBox.SelectedItem = Pane.lstBox.Items.Cast(Of SystemTrait)().First(Function(t) t.Name = "Keen Eye")
@@ -108,8 +109,11 @@ Public Class StartTests
         ' A changed character asks to be saved; Cancel (the fixture's answer) keeps the window open.
         W.Run(Sub() Sys.CurChar.Dirty(TraitTypes.Advantages) = True)
         Dim ErrorCount = W.Errors.Count
-        W.Run(Sub() W.Form.toolbitConsoleMode.PerformClick())
-        W.Run(Sub() W.Form.Close())
+        W.Run(Sub()
+                  W.Form.toolbitConsoleMode.PerformClick()
+                  W.Form.Close()
+                  W.Form.toolbitCompactMode.PerformClick()
+              End Sub)
         Assert.Equal("Save changes?", W.Dialogs.Last())
         Assert.Equal(ErrorCount, W.Errors.Count)
         Assert.True(W.Run(Function() W.Form.Visible))
