@@ -6,6 +6,7 @@ Partial Public Class PartyConsoleCharacterBlock
     ''' header, those rows and the error list. The size reached is kept in MyCurrentSize.
     ''' </summary>
     Private Sub AdjustSizing()
+        If Building OrElse Scaling Then Exit Sub
         ResizeContents()
         Dim NeededWidth As Integer = 0
         Dim ColumnsHeight As Integer = 0

@@ -11,6 +11,7 @@ Public Class FormTests
 
     Public Sub New(ByVal W As MainWindow)
         Me.W = W
+        W.Reset()
         Sys = CType(W.Value("Sys"), GCASystem)
     End Sub
 

@@ -9,7 +9,8 @@
 ' W.Call("PrivateMember", args) calls a non-public method, W.Value("Name") reads a field/property.
 ' Leave the window open (tests must not close it). A modal dialog the code shows (e.g. "No Plugins
 ' Found!" at start: no external plugins ship) is answered by W.DialogAction (default: Cancel) and
-' its title kept in W.Dialogs; W.Errors holds exceptions that reached the message loop.
+' its title kept in W.Dialogs; W.Errors holds exceptions that reached the message loop. Each test
+' class calls W.Reset() in its constructor, so each test starts clean (see Reset).
 Imports System.Reflection
 Imports System.Threading
 Imports GCA5Engine
@@ -24,6 +25,10 @@ Public Class MainWindow
     ''' <summary>Exceptions that reached the window's message loop (Application.ThreadException).</summary>
     Public ReadOnly Errors As New List(Of Exception)
     Private ReadOnly UiThread As Thread
+    ' Made on the window's thread: Invoke on it always runs there (Mono takes the form's thread from
+    ' its last handle, which the program may recreate).
+    Private ReadOnly Marshal As New Control
+    Private NormalSize As Single
 
     Public Sub New()
         IO.Directory.CreateDirectory(Folder)
@@ -43,6 +48,8 @@ Public Class MainWindow
                     ' What WindowsFormsApplicationBase.Run does with the command line: here none.
                     GetType(ApplicationServices.ConsoleApplicationBase).GetProperty("InternalCommandLine", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(GCA5.My.MyProject.Application, New ObjectModel.ReadOnlyCollection(Of String)(New String() {}))
                     AddHandler Application.ThreadException, Sub(s, e) Errors.Add(e.Exception)
+                    Marshal.CreateControl()
+                    If Marshal.Handle = IntPtr.Zero Then Throw New InvalidOperationException()
                     Form = GCA5.My.MyProject.Forms.frmMain
                     ' Added after frmMain_Load's own handler, so it runs once that has finished.
                     AddHandler Form.Load,
@@ -50,6 +57,7 @@ Public Class MainWindow
                             ' Then the test output is the program folder too, as for GCA5.exe.
                             modConstants.EngineConfig.BaseProgramFolder = AppDomain.CurrentDomain.BaseDirectory
                             [Call]("InitViewInfoTemplates")
+                            NormalSize = Form.Font.Size
                             Ready.Set()
                         End Sub
                     Dim Closer As New Windows.Forms.Timer With {.Interval = 300}
@@ -66,6 +74,7 @@ Public Class MainWindow
         UiThread.Start()
         If Not Ready.Wait(TimeSpan.FromSeconds(90)) Then Throw New TimeoutException("frmMain did not show")
         If Failure IsNot Nothing OrElse Errors.Count > 0 Then Throw New Exception("frmMain did not start", If(Failure, Errors(0)))
+        If Not Marshal.InvokeRequired Then Throw New InvalidOperationException("no way onto the window's thread")
         Run(Sub() Application.DoEvents())
     End Sub
 
@@ -84,23 +93,50 @@ Public Class MainWindow
             ' Answered from the message queue: Mono hangs when a dialog is hidden inside a timer tick.
             Form.BeginInvoke(New Action(Sub()
                                               Answering.Remove(Dialog)
-                                              DialogAction(Dialog)
+                                              Try
+                                                  DialogAction(Dialog)
+                                              Catch ex As Exception
+                                                  ' A failed answer is kept and the dialog cancelled, so no test hangs.
+                                                  Errors.Add(ex)
+                                                  Dialog.DialogResult = DialogResult.Cancel
+                                              End Try
                                           End Sub))
         Next
     End Sub
 
     Public Sub Run(ByVal Action As Action)
-        Form.Invoke(Action)
+        Run(Function()
+                Action()
+                Return True
+            End Function)
     End Sub
 
     Public Function Run(Of T)(ByVal Func As Func(Of T)) As T
-        Return CType(Form.Invoke(Func), T)
+        ' A default instance the program's code takes on the calling thread is the window too.
+        GCA5.My.MyProject.Forms.m_frmMain = Form
+        If Thread.CurrentThread Is UiThread Then Return Func()
+        Return CType(Marshal.Invoke(Func), T)
     End Function
+
+    ''' <summary>Called as each test starts: clears Errors, sets the default DialogAction and puts the
+    ''' window back in the Unified view at normal zoom, wherever an earlier test left it.</summary>
+    Public Sub Reset()
+        DialogAction = Sub(f) f.DialogResult = DialogResult.Cancel
+        Run(Sub()
+                Errors.Clear()
+                If Form.DisplayConfig.UserDisplayMode <> GCA5.DisplayModes.Compact Then Form.toolbitCompactMode.PerformClick()
+                Try
+                    If Form.Font.Size <> NormalSize OrElse Not Form.splitUIandLog.Visible Then Form.ZoomFormNormal()
+                Catch ex As Exception
+                    ' A fault in the zoom was already reported by the test that zoomed.
+                    Form.splitUIandLog.Visible = True
+                End Try
+            End Sub)
+    End Sub
 
     ''' <summary>Calls a method of frmMain (any access) on the window's thread.</summary>
     Public Function [Call](ByVal Name As String, ParamArray Args() As Object) As Object
         Dim Method = GetType(GCA5.frmMain).GetMethods(BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).First(Function(m) m.Name = Name AndAlso m.GetParameters().Length = Args.Length)
-        If Not Form.InvokeRequired Then Return Method.Invoke(Form, Args)
         Return Run(Function() Method.Invoke(Form, Args))
     End Function
 

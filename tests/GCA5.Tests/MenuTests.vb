@@ -2,7 +2,7 @@ Imports GCA5Engine
 Imports Xunit
 
 ' One test per menu and toolbar of frmMain: each clicks the items (PerformClick) on the window as the
-' program made it and checks what they did. A timer ends each modal dialog they open; a message
+' program made it and checks what they did. The fixture ends each modal dialog they open; a message
 ' filter notes the caption of each window that appears, so an item whose job is a dialog is checked
 ' by its caption.
 <Collection("Main window")>
@@ -13,9 +13,7 @@ Public Class MenuTests
 
     Public Sub New(ByVal W As MainWindow)
         Me.W = W
-        ' Under Mono the window's Invoke runs on the calling thread, whose own My.Forms.frmMain
-        ' (the default instance the program's forms call) is made the window too.
-        GCA5.My.MyProject.Forms.m_frmMain = W.Form
+        W.Reset()
         ' The floater stays closed, as if the user had closed it: while it shows, the edit dialog
         ' doesn't come up under Mono.
         W.Form.WindowsConfig.FloaterClosed = True
@@ -34,49 +32,26 @@ Public Class MenuTests
         Return Act(Sub() Array.ForEach(Items, Sub(I) I.PerformClick()))
     End Function
 
-    ''' <summary>Runs the action on the window; a timer ends each modal dialog it opens. Returns "|caption|...|" of the windows shown.</summary>
+    ''' <summary>Runs the action on the window; the fixture ends each modal dialog it opens. Returns "|caption|...|" of the windows shown.</summary>
     Private Function Act(ByVal Action As Action) As String
         Seen = "|"
-        Dim Closed = W.Dialogs.Count
+        Dim Closed = W.Run(Function() W.Dialogs.Count)
         W.Run(Sub()
                   Before = Application.OpenForms.Cast(Of Form).ToList
                   Application.AddMessageFilter(Me)
-                  Using T As New Timer With {.Interval = 200}
-                      AddHandler T.Tick, Sub()
-                                             For Each F In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible).ToList
-                                                 F.DialogResult = DialogResult.Cancel
-                                             Next
-                                         End Sub
-                      T.Start()
-                      Action()
-                  End Using
+                  Action()
                   Application.RemoveMessageFilter(Me)
                   For Each F In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible AndAlso Not Before.Contains(x))
                       Seen &= F.Text & "|"
                   Next
               End Sub)
-        ' The fixture's own timer may have ended a dialog first; it notes their captions too.
-        Dim Captions As String() = Nothing
-        Do
-            Try
-                Captions = W.Dialogs.ToArray
-            Catch ex As ArgumentException
-            End Try
-        Loop While Captions Is Nothing
-        Return Seen & String.Join("", Captions.Skip(Closed).Select(Function(c) c & "|"))
+        Return Seen & String.Join("", W.Run(Function() W.Dialogs.Skip(Closed).ToArray).Select(Function(c) c & "|"))
     End Function
 
-    ''' <summary>
-    ''' Checks that each item opens the window with that caption. Under Mono a dialog that was
-    ''' hidden just before ShowDialog now and then closes at once, so an item gets three tries.
-    ''' </summary>
+    ''' <summary>Checks that each item opens the window with that caption.</summary>
     Private Sub Opens(ByVal ParamArray ItemsAndCaptions() As String)
         For i = 0 To ItemsAndCaptions.Length - 1 Step 2
-            Dim Got = ""
-            For Try_ = 1 To 3
-                Got = Click(ItemsAndCaptions(i))
-                If Got.Contains("|" & ItemsAndCaptions(i + 1)) Then Exit For
-            Next
+            Dim Got = Click(ItemsAndCaptions(i))
             Assert.True(Got.Contains("|" & ItemsAndCaptions(i + 1)), ItemsAndCaptions(i) & " showed " & Got)
         Next
     End Sub

@@ -8,6 +8,7 @@ Public Class StartTests
 
     Public Sub New(ByVal W As MainWindow)
         Me.W = W
+        W.Reset()
         Sys = CType(W.Value("Sys"), GCASystem)
     End Sub
 
@@ -66,6 +67,10 @@ Public Class StartTests
         W.Run(Sub() F.toolbitCompactMode.PerformClick())
     End Sub
 
+    Private Function All(ByVal C As Control) As IEnumerable(Of Control)
+        Return C.Controls.Cast(Of Control)().SelectMany(Function(k) {k}.Concat(All(k)))
+    End Function
+
     Private Function Cards(ByVal Parent As Control) As Integer
         Return Parent.Controls.Cast(Of Control)().Sum(Function(c) If(TypeOf c Is GCA5.PartyConsoleCharacterBlock, 1, Cards(c)))
     End Function
@@ -76,7 +81,6 @@ Public Class StartTests
         Dim Pane = F.usrCompactViewLibraryList
         W.Run(Sub()
                   F.toolbitCompactMode.PerformClick()
-                  F.CharacterNew()
                   Pane.TraitList = TraitTypes.Advantages
                   Pane.lstBox.SelectedItems.Clear()
                   Pane.lstBox.SelectedItem = Pane.lstBox.Items.Cast(Of SystemTrait)().First(Function(t) t.Name = "Keen Eye")
@@ -84,20 +88,15 @@ Public Class StartTests
         Dim Before = W.Run(Function() F.statusTotal.Text)
         W.Run(Sub() Pane.btnAddTraits.PerformClick())
         Assert.Equal(Before.Replace("Total: ", "") + 5, CInt(W.Run(Function() F.statusTotal.Text).Replace("Total: ", "")))
-        W.DialogAction = Sub(Dialog)
-                             Dim Edit = CType(Dialog, GCA5.frmEditItemsSimple)
-                             Edit.usrEditArea.btnUpDown.btnIncrement.PerformClick()
-                             Edit.btnOK.PerformClick()
-                         End Sub
-        Try
-            W.Run(Sub()
-                      Dim Items As New SortedTraitCollection
-                      Items.Add(Sys.CurChar.ItemsByName("Keen Eye", TraitTypes.Advantages)(1))
-                      F.EditItems(Items)
-                  End Sub)
-        Finally
-            W.DialogAction = Sub(Dialog) Dialog.DialogResult = DialogResult.Cancel
-        End Try
+        ' Its row selected in the trait list, the character toolbar's increment raises its level.
+        W.Run(Sub()
+                  Dim T = Sys.CurChar.ItemsByName("Keen Eye", TraitTypes.Advantages)(1)
+                  Dim Box = All(F).OfType(Of ListBox).First(Function(l) l.Items.OfType(Of RefField).Any(Function(r) r.Data Is T))
+                  Box.ClearSelected()
+                  Box.SelectedItem = Box.Items.OfType(Of RefField).First(Function(r) r.Data Is T)
+                  F.toolbitIncrement.PerformClick()
+              End Sub)
+        Assert.Empty(W.Errors)
         Assert.Equal(Before.Replace("Total: ", "") + 10, CInt(W.Run(Function() F.statusTotal.Text).Replace("Total: ", "")))
     End Sub
 
