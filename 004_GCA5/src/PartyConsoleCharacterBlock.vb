@@ -103,10 +103,6 @@ Public Class PartyConsoleCharacterBlock
     End Sub
 
     ''' <summary>
-    ''' The name is drawn at 1.2 times the card font, so a 10pt font gives a 12pt name. The rebuild
-    ''' creates new block controls, which take up the new font from this card.
-    ''' </summary>
-    ''' <summary>
     ''' FontChanged is raised before the card is scaled to the new font, and the scaling resizes the
     ''' panels one by one. A half-scaled card can leave the columns' scroll panel no room, so the
     ''' card waits for the scaling and then rebuilds.
@@ -119,6 +115,10 @@ Public Class PartyConsoleCharacterBlock
     End Sub
     Private Scaling As Boolean = False
 
+    ''' <summary>
+    ''' The name is drawn at 1.2 times the card font, so a 10pt font gives a 12pt name. The rebuild
+    ''' creates new block controls, which take up the new font from this card.
+    ''' </summary>
     Private Sub PartyConsoleCharacterBlock_FontChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.FontChanged
         Me.lblName.Font = New Font(Me.Font.Name, CSng(Me.Font.Size * 1.2))
         lblName.Height = lblName.Height + 1

@@ -28,7 +28,7 @@ Public Class MainWindow
     ' Made on the window's thread: Invoke on it always runs there (Mono takes the form's thread from
     ' its last handle, which the program may recreate).
     Private ReadOnly Marshal As New Control
-    Private NormalSize As Single
+    Private NormalSize As Single, Stuck As Boolean
 
     Public Sub New()
         IO.Directory.CreateDirectory(Folder)
@@ -115,7 +115,12 @@ Public Class MainWindow
         ' A default instance the program's code takes on the calling thread is the window too.
         GCA5.My.MyProject.Forms.m_frmMain = Form
         If Thread.CurrentThread Is UiThread Then Return Func()
-        Return CType(Marshal.Invoke(Func), T)
+        ' A call that hangs the window fails its test, and every later one at once: the run never hangs.
+        If Stuck Then Throw New TimeoutException("the window hangs since an earlier test")
+        Dim Result = Marshal.BeginInvoke(Func)
+        Stuck = Not Result.AsyncWaitHandle.WaitOne(TimeSpan.FromSeconds(60))
+        If Stuck Then Throw New TimeoutException("the window hangs")
+        Return CType(Marshal.EndInvoke(Result), T)
     End Function
 
     ''' <summary>Called as each test starts: clears Errors, sets the default DialogAction and puts the
