@@ -233,6 +233,8 @@ Imports System.Windows.Forms.Design.Behavior
         InitializeComponent()
         ' Create all other resources
         bb = New BBCodeSurfaceEngine()
+        ' Tab stops every 15 pixels, as in 004's copy: the engine divides by this at each [tab].
+        bb.TabsAt = 15
 
     End Sub
 

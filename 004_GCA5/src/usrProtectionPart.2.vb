@@ -24,4 +24,15 @@ Partial Public Class usrProtectionPart
         End If
     End Sub
 
+    ''' <summary>
+    ''' A left press on the border (where pnlContent doesn't cover) starts a resize, which MouseMove
+    ''' begins once the mouse passes the system drag size; MouseUp ends it.
+    ''' </summary>
+    Private Sub usrProtectionPart_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
+        If e.Button = Windows.Forms.MouseButtons.Left Then
+            m_MouseDown = True
+            m_MousePoint = e.Location
+        End If
+    End Sub
+
 End Class

@@ -704,7 +704,7 @@ Partial Public Class GCACharacter
             End If
       End Select
 
-      ' Runs whether or not the file loaded. InitStartupValues is never called on this path.
+      ' Runs whether or not the file loaded. InitStartupValues runs only in FileReadGCA4 or a failed FileReadGCA5.
       InitCombinedCatList()
       ' Cleared last because reading the file may have marked the character as changed.
       pDirty = False

@@ -49,6 +49,8 @@ Partial Public Class GCACharacter
         End Try
         Dim Section As Integer = 0, ListNum As Integer = 0, Work As String = ""
         Dim Major, Minor, Revision As Integer
+        ' The file holds no GCA5 lists (skill types, attributes...): they come from the library first.
+        InitStartupValues()
         LoadingSaveData = True
         For Each RawLine As String In Lines
             Dim Line As String = RawLine.Trim

@@ -157,13 +157,19 @@ Partial Public Class GCASystem
 
     ''' <summary>
     ''' The library a saved character file names (its library/name element), with its full path.
+    ''' A file that isn't XML (a GCA4 text file, a damaged file) names none: "", so the user is asked
+    ''' for a library and the character's reader reads the file or reports it.
     ''' </summary>
     Public Function LibraryOfCharacterFile(ByVal FileName As String) As String
-        Using Reader As XmlReader = XmlReader.Create(FileName)
-            If Reader.ReadToFollowing("library") AndAlso Reader.ReadToDescendant("name") Then
-                Return ReturnFileNameWithFullyQualifiedPath(DFTypes.fDataSet, UserOrSysTypes.tUserOnly, Reader.ReadElementContentAsString())
-            End If
-        End Using
+        Try
+            Using Reader As XmlReader = XmlReader.Create(FileName)
+                If Reader.ReadToFollowing("library") AndAlso Reader.ReadToDescendant("name") Then
+                    Return ReturnFileNameWithFullyQualifiedPath(DFTypes.fDataSet, UserOrSysTypes.tUserOnly, Reader.ReadElementContentAsString())
+                End If
+            End Using
+        Catch ex As XmlException
+            ' Not XML: no library named.
+        End Try
         Return ""
     End Function
 

@@ -189,6 +189,38 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub OlderTextCharacterFileOpensOnTheLibraryChosen()
+        Dim File = W.Folder & "old.gca4"
+        IO.File.WriteAllLines(File, {"Name=Old Hero", "[Description]", "From the old days."})
+        Drive(Of frmCharLibNotFound)(Sub() W.Call("LoadCharacterFilesNEW", New Collection From {File}, False, False), Sub(F) F.btnOK.PerformClick())
+        Assert.Equal("Old Hero|From the old days.", W.Run(Function() Sys.CurChar.Name & "|" & Sys.CurChar.Description))
+    End Sub
+
+    <Fact>
+    Public Sub ProtectionKeepsHitTableDescriptionAndResizesPartsFromTheBorder()
+        Dim Before As Size, After As Size
+        Drive(Of frmProtection)(AddressOf W.Form.ShowProtection,
+                                Sub(F)
+                                    F.txtHitTableDescription.Text = "Mostly human."
+                                    F.ValidateChildren()
+                                    Dim P = F.pnlDisplay.Controls.OfType(Of usrProtectionPart).First
+                                    Dim Mouse = Sub(Name As String, B As MouseButtons, X As Integer)
+                                                    GetType(Control).GetMethod(Name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(P, {New MouseEventArgs(B, 1, X, X, 0)})
+                                                End Sub
+                                    Before = P.Size
+                                    Mouse("OnMouseMove", MouseButtons.None, 1)
+                                    Mouse("OnMouseDown", MouseButtons.Left, 1)
+                                    Mouse("OnMouseMove", MouseButtons.Left, -20)
+                                    Mouse("OnMouseMove", MouseButtons.Left, -20)
+                                    Mouse("OnMouseUp", MouseButtons.Left, -20)
+                                    After = P.Size
+                                    F.btnOK.PerformClick()
+                                End Sub)
+        Assert.Equal("Mostly human.", W.Run(Function() Sys.CurChar.DefaultHitTable.Description))
+        Assert.True(After.Width > Before.Width AndAlso After.Height > Before.Height, Before.ToString & After.ToString)
+    End Sub
+
+    <Fact>
     Public Sub CreditsAreShown()
         Dim Text = ""
         Drive(Of frmCredits)(Sub() W.Form.ShowCredits(), Sub(F)

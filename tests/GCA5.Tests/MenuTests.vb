@@ -179,6 +179,21 @@ Public Class MenuTests
     End Sub
 
     <Fact>
+    Public Sub TraitsMenuDisablesComponentsAndConvertsTemplates()
+        Dim Scout = AddAndSelect("Scout", TraitTypes.Templates)
+        Dim Part = W.Run(Function() Sys.CurChar.Items.Cast(Of GCATrait).First(Function(t) t.TagItem("keep") = CStr(Scout.IDKey)))
+        Pick(Part)
+        Click("mnuRightClickComponentDisable")
+        Assert.Equal("yes", Tag(Part, "disabled"))
+        Pick(Part)
+        Click("mnuTraitsComponentEnable")
+        Assert.Equal("", Tag(Part, "disabled"))
+        Pick(Scout)
+        Click("menuTraits", "mnuTraitsConvertTemplate")
+        Assert.Equal(Scout.CollectionKey, W.Run(Function() Part.ParentKey))
+    End Sub
+
+    <Fact>
     Public Sub RightClickMenuActsOnSelectedTraits()
         Dim T = AddAndSelect("Bad Temper", TraitTypes.Disadvantage)
         Click("mnuRightClickHighlightYellow", "mnuRightClickGMSheetOn", "mnuRightClickParentAddFlag", "mnuRightClickBonusesOff")
