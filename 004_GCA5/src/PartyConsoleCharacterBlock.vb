@@ -103,9 +103,9 @@ Public Class PartyConsoleCharacterBlock
     End Sub
 
     ''' <summary>
-    ''' FontChanged is raised before the card is scaled to the new font, and the scaling resizes the
-    ''' panels one by one. A half-scaled card can leave the columns' scroll panel no room, so the
-    ''' card waits for the scaling and then rebuilds.
+    ''' FontChanged is raised before the card is scaled to the new font; blocks built then, already
+    ''' at the new font, would be scaled a second time. So the card is sized only after the scaling,
+    ''' by a rebuild.
     ''' </summary>
     Protected Overrides Sub OnFontChanged(ByVal e As System.EventArgs)
         Scaling = True

@@ -261,5 +261,11 @@ Public Class FormTests
         W.Run(Sub() F.toolbitCompactMode.PerformClick())
         Assert.Equal(W.Run(Function() Sys.Characters.Count), Found.Count)
         Assert.True(Shown)
+        ' Zoomed while hidden and back, each card fits its blocks at the size it had.
+        Dim Sizes = Function() W.Run(Function() String.Join(" ", F.partyDisplay.flowConsole.Controls.Cast(Of Control).Select(Function(c) c.Size.ToString)))
+        Dim Before = Sizes()
+        W.Run(Sub() F.ZoomFormLargest())
+        W.Run(Sub() F.ZoomFormNormal())
+        Assert.Equal(Before, Sizes())
     End Sub
 End Class

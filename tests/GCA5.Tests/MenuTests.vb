@@ -229,7 +229,7 @@ Public Class MenuTests
         Opens("mnuPartySave", "Save Party Members", "mnuPartyLog", "Party Log Entry")
     End Sub
 
-    <Fact(Skip:="Open fault: after earlier tests, Party cards throw from ScrollBar.set_Value under Mono (PartyConsoleCharacterBlock BuildForm/ResizeContents); passes alone")>
+    <Fact>
     Public Sub ViewMenuTogglesPanesToolbarsAndZoom()
         Dim Before = W.Run(Function() GCA5.UIConfig.ShowFileToolbar & GCA5.UIConfig.InfoPaneClosed & GCA5.UIConfig.LogPaneClosed & W.Form.DisplayConfig.InTabletMode & W.Form.DisplayConfig.InTouchMode)
         Click("menuToolsToolbarFile", "menuToolsTraitInfoPane", "menuToolsLoggingPane", "menuViewZoomTabletMode", "menuViewZoomTouch")

@@ -46,7 +46,7 @@ Public Class StartTests
         Assert.Equal(File, LastFileName())
     End Sub
 
-    <Fact(Skip:="Open fault: after earlier tests, Party cards throw from ScrollBar.set_Value under Mono (PartyConsoleCharacterBlock BuildForm/ResizeContents); passes alone")>
+    <Fact>
     Public Sub DisplayToolbarSwitchesTheFourViews()
         Dim F = W.Form
         W.Run(Sub() F.toolbitCompactMode.PerformClick())
@@ -100,7 +100,7 @@ Public Class StartTests
         Assert.Equal(Before.Replace("Total: ", "") + 10, CInt(W.Run(Function() F.statusTotal.Text).Replace("Total: ", "")))
     End Sub
 
-    <Fact(Skip:="Open fault: after earlier tests, Party cards throw from ScrollBar.set_Value under Mono (PartyConsoleCharacterBlock BuildForm/ResizeContents); passes alone")>
+    <Fact>
     Public Sub ClosingSavesSettingsAndSession()
         Dim AppData = modConstants.EngineConfig.BaseAppDataFolder
         IO.File.Delete(AppData & "gca5.prefs")
