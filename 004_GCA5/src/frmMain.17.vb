@@ -423,7 +423,7 @@ Partial Public Class frmMain
         End If
     End Sub
     ''' <summary>
-    ''' The two updater executables and the zip library are copied to the app-data folder and the
+    ''' The two updater executables and the zip library are copied to UpdaterWorkFolder and the
     ''' updater runs from there, so it doesn't hold open the program-folder files it may replace.
     ''' Returns True only once the updater process has started; a missing or uncopyable file returns
     ''' False before anything launches.
@@ -448,26 +448,23 @@ Partial Public Class frmMain
         BaseOptionsFilename = EngineConfig.BaseAppDataFolder & "_new_gca5updates.xml"
         LocalUpdaterPath = "PackageUpdater.exe"
         FullUpdaterPath = EngineConfig.BaseProgramFolder & LocalUpdaterPath
-        LocalCopyPathAppData = EngineConfig.BaseAppDataFolder & LocalUpdaterPath
+        LocalCopyPathAppData = UpdaterWorkFolder() & LocalUpdaterPath
         LocalUpdaterZipPathAppData = "C1.C1Zip.4.dll"
         FullUpdaterZipPath = EngineConfig.BaseProgramFolder & LocalUpdaterZipPathAppData
-        LocalUpdaterPathAppData = EngineConfig.BaseAppDataFolder & LocalUpdaterZipPathAppData
+        LocalUpdaterPathAppData = UpdaterWorkFolder() & LocalUpdaterZipPathAppData
         LocalUpdaterPathElevated = "PackageUpdaterElevated.exe"
         FullUpdaterPathElevated = EngineConfig.BaseProgramFolder & LocalUpdaterPathElevated
-        LocalElevatedCopyPathAppData = EngineConfig.BaseAppDataFolder & LocalUpdaterPathElevated
+        LocalElevatedCopyPathAppData = UpdaterWorkFolder() & LocalUpdaterPathElevated
 
         ' Copies left by an earlier run are removed first.
         If FileExists(LocalCopyPathAppData) Then
-            My.Computer.FileSystem.DeleteFile(LocalCopyPathAppData, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs,
-                Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
+            My.Computer.FileSystem.DeleteFile(LocalCopyPathAppData)
         End If
         If FileExists(LocalUpdaterPathAppData) Then
-            My.Computer.FileSystem.DeleteFile(LocalUpdaterPathAppData, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs,
-                Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
+            My.Computer.FileSystem.DeleteFile(LocalUpdaterPathAppData)
         End If
         If FileExists(LocalElevatedCopyPathAppData) Then
-            My.Computer.FileSystem.DeleteFile(LocalElevatedCopyPathAppData, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs,
-                Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
+            My.Computer.FileSystem.DeleteFile(LocalElevatedCopyPathAppData)
         End If
         If FileExists(FullUpdaterPath) Then
             Try
@@ -502,6 +499,10 @@ Partial Public Class frmMain
             MsgBox("Couldn't find '" & FullUpdaterPathElevated & "' so can't update.")
             Return False
         End If
+        ' The libraries the updater loads (System.*.dll of its build) go with it.
+        For Each Library As String In Directory.GetFiles(EngineConfig.BaseProgramFolder, "System.*.dll")
+            FileCopy(Library, UpdaterWorkFolder() & Path.GetFileName(Library))
+        Next
         EngineConfig.UpdaterRemoteHost = MyUserSettings.StringValue("EngineConfig", "UpdaterRemoteHost", "https://updates.example/gca5/updates/_release")
         Dim PackageUpdaterInstructions As New PackageUpdaterInstructions
         PackageUpdaterInstructions.Name = "GCA5 Package Manager"
@@ -540,6 +541,15 @@ Partial Public Class frmMain
         End Try
         Return True
     End Function
+    ''' <summary>
+    ''' The app-data folder, or its "updater" folder where it is the program folder (portable mode);
+    ''' a full path, so the updater started from it has it as its base folder.
+    ''' </summary>
+    Private Function UpdaterWorkFolder() As String
+        Dim Folder As String = EngineConfig.BaseAppDataFolder
+        If Folder = EngineConfig.BaseProgramFolder Then Folder = Directory.CreateDirectory(Folder & "updater").FullName
+        Return Path.GetFullPath(Folder).TrimEnd("\"c, "/"c) & Path.DirectorySeparatorChar
+    End Function
     Private Sub CleanUpTempFiles()
         Sys.CleanUpTempFiles()
         CleanUpUpdaterFiles()
@@ -560,36 +570,36 @@ Partial Public Class frmMain
 
         BaseOptionsFilename = EngineConfig.BaseAppDataFolder & "_new_gca5updates.xml"
         LocalUpdaterPath = "PackageUpdater.exe"
-        LocalCopyPathAppData = EngineConfig.BaseAppDataFolder & LocalUpdaterPath
+        LocalCopyPathAppData = UpdaterWorkFolder() & LocalUpdaterPath
         LocalUpdaterZipPath = "C1.C1Zip.4.dll"
-        LocalUpdaterPathAppData = EngineConfig.BaseAppDataFolder & LocalUpdaterZipPath
+        LocalUpdaterPathAppData = UpdaterWorkFolder() & LocalUpdaterZipPath
         LocalUpdaterPathElevated = "PackageUpdaterElevated.exe"
-        LocalElevatedCopyPathAppData = EngineConfig.BaseAppDataFolder & LocalUpdaterPathElevated
+        LocalElevatedCopyPathAppData = UpdaterWorkFolder() & LocalUpdaterPathElevated
 
         If FileExists(BaseOptionsFilename) Then
             Try
-                My.Computer.FileSystem.DeleteFile(BaseOptionsFilename, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
+                My.Computer.FileSystem.DeleteFile(BaseOptionsFilename)
             Catch ex As Exception
                 LogPrint("CleanUpUpdaterFiles: '" & BaseOptionsFilename & "': " & Err.Number & ": " & ex.Message & vbCrLf & "Stack Trace: " & vbCrLf & ex.StackTrace, Priority.Low)
             End Try
         End If
         If FileExists(LocalCopyPathAppData) Then
             Try
-                My.Computer.FileSystem.DeleteFile(LocalCopyPathAppData, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
+                My.Computer.FileSystem.DeleteFile(LocalCopyPathAppData)
             Catch ex As Exception
                 LogPrint("CleanUpUpdaterFiles: '" & LocalCopyPathAppData & "': " & Err.Number & ": " & ex.Message & vbCrLf & "Stack Trace: " & vbCrLf & ex.StackTrace, Priority.Low)
             End Try
         End If
         If FileExists(LocalUpdaterPathAppData) Then
             Try
-                My.Computer.FileSystem.DeleteFile(LocalUpdaterPathAppData, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
+                My.Computer.FileSystem.DeleteFile(LocalUpdaterPathAppData)
             Catch ex As Exception
                 LogPrint("CleanUpUpdaterFiles: '" & LocalUpdaterPathAppData & "': " & Err.Number & ": " & ex.Message & vbCrLf & "Stack Trace: " & vbCrLf & ex.StackTrace, Priority.Low)
             End Try
         End If
         If FileExists(LocalElevatedCopyPathAppData) Then
             Try
-                My.Computer.FileSystem.DeleteFile(LocalElevatedCopyPathAppData, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
+                My.Computer.FileSystem.DeleteFile(LocalElevatedCopyPathAppData)
             Catch ex As Exception
                 LogPrint("CleanUpUpdaterFiles: '" & LocalElevatedCopyPathAppData & "': " & Err.Number & ": " & ex.Message & vbCrLf & "Stack Trace: " & vbCrLf & ex.StackTrace, Priority.Low)
             End Try

@@ -600,11 +600,12 @@ Partial Public Class frmMain
     Public Sub LogPrintSafe(ByVal LogText As String, Optional ByVal Priority As Priority = GCA5Engine.Priority.Informational)
         'Thread safe version logging, to opt-out of a thread crash, etc
         If usrLogPanel.InvokeRequired Then
-            ' Invoke blocks this worker thread until the UI thread runs the delegate. The delegate
-            ' targets LogPrint, which re-enters LogPrintSafe on the UI thread, where
-            ' InvokeRequired is false, so the write reaches usrLogPanel exactly once.
+            ' BeginInvoke queues the delegate without waiting, as the UI thread may be waiting on
+            ' this thread (the library fast load). The delegate targets LogPrint, which re-enters
+            ' LogPrintSafe on the UI thread, where InvokeRequired is false, so the write reaches
+            ' usrLogPanel exactly once.
             Dim MthDelegate As New SafeLogPrintDelegate(AddressOf LogPrint)
-            usrLogPanel.Invoke(MthDelegate, New Object() {LogText, Priority})
+            usrLogPanel.BeginInvoke(MthDelegate, New Object() {LogText, Priority})
         Else
             usrLogPanel.LogPrint(LogText, Priority)
         End If

@@ -421,6 +421,13 @@ Partial Public Class ConfigEngine
 #End Region
 
 #Region "Working progress"
+    ''' <summary>
+    ''' Hands a line of the engine's work log (modUIAssistance.WorkPrint) to the program.
+    ''' </summary>
+    Friend Sub LogPrint(ByVal LogText As String, ByVal Priority As Priority)
+        RaiseEvent LogMessage(LogText, Priority)
+    End Sub
+
     Private WorkingDepth As Integer = 0
     Private mWorkingInProgress As String = ""
 

@@ -37,7 +37,6 @@ Partial Public Class GCASystem
         Me.ProgramFolder = ProgramFolder
         Me.AppDataFolder = AppDataFolder
         Me.Portable = Portable
-        EngineConfig = Config
         Config.BaseProgramFolder = ProgramFolder
         Config.BaseAppDataFolder = AppDataFolder
         If Portable Then Config.BaseMyDocsFolder = ProgramFolder

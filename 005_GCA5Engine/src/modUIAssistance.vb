@@ -117,7 +117,8 @@ Public Module modUIAssistance
 
     Public Sub WorkPrint(ByVal LogText As String, Optional ByVal Priority As Priority = Priority.None)
 
-        ' Routs the work print text to all instantiated print targets.
+        ' Routs the work print text to the program's log and to all instantiated print targets.
+        EngineConfig.LogPrint(LogText, Priority)
         If WorkPrintTargets Is Nothing Then Exit Sub
         For Each WorkPrintTarget As IWorkPrinter In WorkPrintTargets
             WorkPrintTarget.WorkPrint(LogText, Priority)

@@ -279,6 +279,31 @@ Public Class MenuTests
         Finally
             Config.BaseProgramFolder = Program
         End Try
+        ' Found, the updater starts (the program then ends, so the step is called here) from a copy in a
+        ' work folder, here in portable mode (app data = program folder), and asks the host the setting names.
+        Dim Host As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        Host.Start()
+        Dim AppData = Config.BaseAppDataFolder
+        W.Run(Sub()
+                  CType(W.Value("MyUserSettings"), SettingsManager).StringValue("EngineConfig", "UpdaterRemoteHost", "") = "http://127.0.0.1:" & CType(Host.LocalEndpoint, Net.IPEndPoint).Port & "/"
+                  Config.BaseAppDataFolder = Program
+              End Sub)
+        Try
+            Assert.True(CBool(W.Call("UpdaterNEW_DoUpdater", True)))
+            Dim Asked = Host.AcceptTcpClientAsync()
+            Assert.True(Asked.Wait(60000), "the updater asked nothing")
+            Assert.StartsWith("GET /folders.php", New IO.StreamReader(Asked.Result.GetStream()).ReadLine())
+        Finally
+            For Each P In Process.GetProcesses()
+                Try
+                    If IO.File.ReadAllText("/proc/" & P.Id & "/cmdline").Contains(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "updater")) Then P.Kill()
+                Catch
+                End Try
+            Next
+            Host.Stop()
+            W.Call("CleanUpUpdaterFiles")
+            Config.BaseAppDataFolder = AppData
+        End Try
     End Sub
     <Fact>
     Public Sub FileToolbar()
@@ -289,6 +314,8 @@ Public Class MenuTests
         W.Run(Sub() Sys.CurChar.FileName = File)
         Click("toolbitSave", "toolbitReloadLibrary")
         Assert.True(IO.File.Exists(File))
+        ' The engine's work log, from the fast load's threads too, reaches the logging pane.
+        Assert.Contains("traits read.", W.Run(Function() W.Form.usrLogPanel.rtfLog.Text))
         Assert.True(W.Run(Function() Sys.CurChar.Library.Items.Count) > 0)
         Click("toolbitClose")
         Assert.Equal(Count, W.Run(Function() Sys.Characters.Count))
