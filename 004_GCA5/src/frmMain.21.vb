@@ -27,7 +27,8 @@ Partial Public Class frmMain
     Private Sub PrintSetupToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PrintSetupToolStripMenuItem.Click
         Dim NewFrm As New PrintDialog
         NewFrm.PrinterSettings = New System.Drawing.Printing.PrinterSettings
-        If NewFrm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+        ' With no printer installed there are no printer page settings to take.
+        If NewFrm.ShowDialog(Me) = Windows.Forms.DialogResult.OK AndAlso NewFrm.PrinterSettings.IsValid Then
             ActivePageSettings.AssignFrom(NewFrm.PrinterSettings.DefaultPageSettings)
             If DisplayConfig.UserDisplayMode = DisplayModes.Sheet Then UpdateUISheetView(False)
         End If

@@ -28,7 +28,7 @@ Public Class frmPreview
     Public Sub New()
         Me.Text = "Print Preview"
         Me.ClientSize = New Size(700, 800)
-        Me.StartPosition = FormStartPosition.CenterParent
+        Me.StartPosition = FormStartPosition.CenterScreen
         Me.ShowInTaskbar = False
         pnlTop.Controls.AddRange(New Control() {cboProfiles, btnPrint, btnClose})
         Me.Controls.Add(PreviewPane)

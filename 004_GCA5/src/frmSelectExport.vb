@@ -81,7 +81,7 @@ Public Class frmSelectExport
         SelectedProfile = item.Profile
         SelectedPlugin = item.Plugin
         Canceled = False
-        Me.Hide()
+        Me.DialogResult = DialogResult.OK
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCancel.Click

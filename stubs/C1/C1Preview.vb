@@ -1,8 +1,9 @@
 ' Stand-in for the third-party ComponentOne print document and preview controls (C1.C1Preview,
-' C1.Win.C1Preview), which are not available here. Written from GCA5's calls only. It is no renderer: a
-' document keeps the pages and render objects that code gives it, the preview pane shows its pages as
-' blank sheets at the chosen zoom and maps points between the pane and the pages, and printing sends
-' the pages through System.Drawing.Printing.
+' C1.Win.C1Preview), which are not available here. Written from GCA5's calls only. It is no layout
+' engine: a document keeps the pages and render objects that code gives it and draws the text of its
+' RenderText objects where they were placed; the preview pane shows its pages at the chosen zoom and
+' maps points between the pane and the pages; printing sends the pages through System.Drawing.Printing,
+' or, with no printer installed, to PNG files, one a page.
 Imports System.ComponentModel
 Imports System.Drawing.Printing
 Imports System.Globalization
@@ -43,6 +44,12 @@ Namespace C1.C1Preview
         Public Property Document As C1PrintDocument
         Public ReadOnly Property Children As New List(Of RenderObject)
         Public ReadOnly Property Fragments As New RenderFragmentCollection
+    End Class
+
+    ''' <summary>A render object that shows a line of text.</summary>
+    Public Class RenderText
+        Inherits RenderObject
+        Public Property Text As String = ""
     End Class
 
     ''' <summary>Where (part of) a render object lies: Bounds relative to the parent fragment, in document units.</summary>
@@ -182,23 +189,53 @@ Namespace C1.C1Preview
             Return New RectangleD(value.X * fx, value.Y * fy, value.Width * fx, value.Height * fy)
         End Function
 
-        ''' <summary>Asks for a printer and prints every page; True when it was printed.</summary>
+        ''' <summary>Draws a page in document units (1/300 inch): the text of each RenderText in its bounds.</summary>
+        Friend Sub DrawPage(ByVal g As Graphics, ByVal index As Integer)
+            Using f As New Font(FontFamily.GenericSansSerif, 37.5F, GraphicsUnit.World) ' 9 points
+                DrawFragments(g, Pages(index).Fragments, f)
+            End Using
+        End Sub
+
+        Private Sub DrawFragments(ByVal g As Graphics, ByVal frags As RenderFragmentCollection, ByVal f As Font)
+            For Each fr In frags
+                Dim t = TryCast(fr.RenderObject, RenderText)
+                If t IsNot Nothing Then g.DrawString(t.Text, f, Brushes.Black, fr.BoundsOnPage.ToRectangleF)
+                DrawFragments(g, fr.Children, f)
+            Next
+        End Sub
+
+        ''' <summary>Asks for a printer and prints every page; True when it was printed. With no printer
+        ''' installed, asks for a file and prints each page to a PNG image at 150 dpi: the first to that
+        ''' file, the others beside it as name-2.png, name-3.png, ...</summary>
         Public Function PrintDialog() As Boolean
+            If Pages.Count = 0 Then Return False
+            If PrinterSettings.InstalledPrinters.Count = 0 Then
+                Using dlg As New SaveFileDialog With {.Title = "Print to File", .Filter = "PNG images (*.png)|*.png", .FileName = DocumentInfo.Title & ".png"}
+                    If dlg.ShowDialog <> DialogResult.OK Then Return False
+                    Dim size = PageLayout.PageSettings.PageSize
+                    For i = 0 To Pages.Count - 1
+                        Using bmp As New Bitmap(CInt(size.Width / 2), CInt(size.Height / 2)), g = Graphics.FromImage(bmp)
+                            bmp.SetResolution(150, 150)
+                            g.Clear(Color.White)
+                            g.ScaleTransform(0.5F, 0.5F)
+                            DrawPage(g, i)
+                            bmp.Save(If(i = 0, dlg.FileName, IO.Path.ChangeExtension(dlg.FileName, Nothing) & "-" & (i + 1) & ".png"), Imaging.ImageFormat.Png)
+                        End Using
+                    Next
+                End Using
+                Return True
+            End If
             Using pd As New PrintDocument, dlg As New System.Windows.Forms.PrintDialog With {.Document = pd, .UseEXDialog = True}
                 pd.DocumentName = DocumentInfo.Title
                 pd.DefaultPageSettings = PageLayout.PageSettings.ToPageSettings
                 Dim pageNo = 0
                 AddHandler pd.PrintPage, Sub(s, e)
-                                             Using pen As New Pen(Color.LightGray)
-                                                 For Each f In Pages(pageNo).Fragments
-                                                     Dim r = f.Bounds
-                                                     e.Graphics.DrawRectangle(pen, CSng(r.X * 100 / 300), CSng(r.Y * 100 / 300), CSng(r.Width * 100 / 300), CSng(r.Height * 100 / 300))
-                                                 Next
-                                             End Using
+                                             e.Graphics.ScaleTransform(1 / 3.0F, 1 / 3.0F) ' document units to the printer's 1/100 inch
+                                             DrawPage(e.Graphics, pageNo)
                                              pageNo += 1
                                              e.HasMorePages = pageNo < Pages.Count
                                          End Sub
-                If Pages.Count = 0 OrElse dlg.ShowDialog <> DialogResult.OK Then Return False
+                If dlg.ShowDialog <> DialogResult.OK Then Return False
                 pd.Print()
                 Return True
             End Using
@@ -488,6 +525,11 @@ Namespace C1.Win.C1Preview
                 e.Graphics.FillRectangle(Brushes.Gray, r.X + 3, r.Y + 3, r.Width, r.Height)
                 e.Graphics.FillRectangle(Brushes.White, r)
                 e.Graphics.DrawRectangle(Pens.Black, r.X, r.Y, r.Width, r.Height)
+                Dim g = e.Graphics.Save()
+                e.Graphics.TranslateTransform(r.X, r.Y)
+                e.Graphics.ScaleTransform(PxPerUnit, PxPerUnit)
+                CType(MyDocument, C1.C1Preview.C1PrintDocument).DrawPage(e.Graphics, i)
+                e.Graphics.Restore(g)
             Next
         End Sub
     End Class

@@ -7,10 +7,9 @@
 ' W.Form is the window, W.Folder the temp folder that holds the app data (config\), the
 ' documents (docs\: libraries, characters) and test files; nothing touches real user folders.
 ' W.Call("PrivateMember", args) calls a non-public method, W.Value("Name") reads a field/property.
-' Leave the window open (tests must not close it). A modal dialog the code shows (e.g. "No Plugins
-' Found!" at start: no external plugins ship) is answered by W.DialogAction (default: Cancel) and
-' its title kept in W.Dialogs; W.Errors holds exceptions that reached the message loop. Each test
-' class calls W.Reset() in its constructor, so each test starts clean (see Reset).
+' Leave the window open (tests must not close it). A modal dialog the code shows is answered by
+' W.DialogAction (default: Cancel) and its title kept in W.Dialogs; W.Errors holds exceptions that
+' reached the message loop. Each test class calls W.Reset() in its constructor, so each test starts clean (see Reset).
 Imports System.Reflection
 Imports System.Threading
 Imports GCA5Engine

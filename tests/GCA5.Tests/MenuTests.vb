@@ -122,9 +122,35 @@ Public Class MenuTests
     End Sub
 
     <Fact>
-    Public Sub FileMenuPrintExportExit()
-        ' No print sheet or export plugin ships, so Print and Preview tell so; Export offers the plugins.
-        Opens("menuFilePrint", "Sheet Not Found", "menuFilePreview", "Sheet Not Found", "menuFileExport", "Export", "menuFilePageSetup", "Page Setup")
+    Public Sub FileMenuPrintPreviewExportExit()
+        ' With the default sheet set (as Options' OK sets it), Print and Preview take it. With no printer
+        ' here, each print (File, Preview's Print, the Sheet view's) writes the sheet's pages to PNG files;
+        ' Export writes the party to the text file chosen.
+        Dim Png = W.Folder & "print.png", Answered As New HashSet(Of Form)
+        W.DialogAction = Sub(f)
+                             ' A dialog is seen again while a dialog it opens runs: each is answered once.
+                             If Not Answered.Add(f) Then Exit Sub
+                             If f.Text = "Print to File" Then f.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Png
+                             If f.Text.StartsWith("Print Preview") Then
+                                 f.Controls(1).Controls.OfType(Of Button).First.PerformClick()
+                                 f.DialogResult = DialogResult.Cancel
+                             Else
+                                 CType(f.AcceptButton, Button).PerformClick()
+                             End If
+                         End Sub
+        Click("menuFileNew")
+        W.Run(Sub() Sys.CurChar.Name = "Printed")
+        W.Run(Sub() CType(W.Value("EngineConfig"), ConfigEngine).DefaultPrintSheet = "Simple Text Sheet")
+        For Each Items In {"menuFilePrint", "menuFilePreview", "toolbitSheetMode|toolbitPreviewPrint|toolbitCompactMode"}
+            Click(Items.Split("|"c))
+            Using B As New Bitmap(Png)
+                Assert.True(Enumerable.Range(0, 6000).Any(Function(i) B.GetPixel(75 + 3 * (i Mod 100), 75 + i \ 100).R < 128), Items & " printed a blank page")
+            End Using
+            IO.File.Delete(Png)
+        Next
+        Click("menuFileExport")
+        Assert.Contains("Printed", IO.File.ReadAllText(W.Folder & "docs/Printed export.txt"))
+        W.DialogAction = Sub(f) f.DialogResult = DialogResult.Cancel
         AddAndSelect("Alertness", TraitTypes.Advantage)
         ' Exit asks about the changed character; the dialog's Cancel keeps the window and the character.
         Dim Count = W.Run(Function() Sys.Characters.Count)

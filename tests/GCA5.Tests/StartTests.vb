@@ -57,9 +57,10 @@ Public Class StartTests
         Assert.True(W.Run(Function() F.usrTraits.Parent Is F.tabTraits.SelectedTab), "classic lists")
         W.Run(Sub() F.toolbitSheetMode.PerformClick())
         Assert.Equal(2, W.Run(Function() F.tabUserView.SelectedIndex))
-        Assert.True(W.Run(Function() F.SheetViewPane.Visible AndAlso F.SheetViewPane.Document Is F.C1PrintDocument1), "sheet pane")
-        ' The sheet is drawn by a print-sheet plugin, when one is installed.
-        If CType(W.Value("SheetPlugins"), Collection).Count > 0 Then Assert.NotEmpty(W.Run(Function() F.C1PrintDocument1.Pages))
+        ' The pane shows the document the shipped print-sheet plugin drew.
+        Dim Doc = CType(W.Value("ActivePrintDocument"), C1.C1Preview.C1PrintDocument)
+        Assert.True(W.Run(Function() F.SheetViewPane.Visible AndAlso F.SheetViewPane.Document Is Doc), "sheet pane")
+        Assert.NotEmpty(W.Run(Function() Doc.Pages))
         W.Run(Sub() F.toolbitConsoleMode.PerformClick())
         Assert.Equal(3, W.Run(Function() F.tabUserView.SelectedIndex))
         ' One card a character.

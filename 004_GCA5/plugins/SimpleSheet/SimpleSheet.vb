@@ -4,8 +4,8 @@ Imports GCA5Engine
 
 ''' <summary>
 ''' A plain text character sheet: each character of the party starts a page and goes on over as
-''' many pages as its lines need. Each line is a render object on its page, with the line's text
-''' in UserData, or for a trait a SheetActionField that lets the Sheet view select and edit it.
+''' many pages as its lines need. Each line is a RenderText on its page, with the line's text in
+''' UserData too, or for a trait a SheetActionField that lets the Sheet view select and edit it.
 ''' </summary>
 Public Class SimpleSheet
     Implements IPrinterSheet
@@ -53,7 +53,7 @@ Public Class SimpleSheet
                     Doc.Pages.Add(CurPage)
                     Y = Top
                 End If
-                Dim ro As New RenderObject
+                Dim ro As New RenderText With {.Text = Line.Key}
                 If Line.Value Is Nothing Then
                     ro.UserData = Line.Key
                 Else
