@@ -6,6 +6,7 @@ Public Class MiserWarningLabel
 
     Private MyScaleImage As Boolean = False
     Private MyImageAlign As HorizontalAlignment = HorizontalAlignment.Left
+    Private LaidOutWidth As Integer = -1
 
 #Region "Overrides"
     <ComponentModel.Category("Appearance"), _
@@ -91,7 +92,9 @@ Public Class MiserWarningLabel
     End Sub
 
     Private Sub usrWarningLabel_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
-        Call ResizeContents()
+        ' Only a new width rewraps the text. A height set below, or one a docking parent imposes,
+        ' is kept: setting it back would make the two resize each other without end.
+        If Me.Width <> LaidOutWidth Then Call ResizeContents()
     End Sub
 
     ''' <summary>
@@ -105,6 +108,7 @@ Public Class MiserWarningLabel
         Dim TextWidth As Integer = 0
         Dim LabelHeight As Integer = 0
         Dim ImageSizeFactor As Double
+        LaidOutWidth = Me.Width
         ' Position picImage
         If MyImageAlign = HorizontalAlignment.Left Then
             picImage.Location = New Point(Me.Padding.Left, Me.Padding.Top)

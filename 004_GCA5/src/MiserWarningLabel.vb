@@ -6,6 +6,7 @@ Partial Public Class MiserWarningLabel
 
     Private MyScaleImage As Boolean = False
     Private MyImageAlign As HorizontalAlignment = HorizontalAlignment.Left
+    Private LaidOutWidth As Integer = -1
 
 
     <Browsable(True), _
@@ -92,7 +93,9 @@ Partial Public Class MiserWarningLabel
     Private Sub usrWarningLabel_Resize(ByVal sender As Object, _
                                        ByVal e As System.EventArgs) _
     Handles Me.Resize
-        ResizeContents()
+        ' Only a new width rewraps the text. A height set below, or one a docking parent imposes,
+        ' is kept: setting it back would make the two resize each other without end.
+        If Me.Width <> LaidOutWidth Then ResizeContents()
     End Sub
 
     ''' <summary>
@@ -112,6 +115,7 @@ Partial Public Class MiserWarningLabel
         Dim intLabelWidth = 0
         Dim intHeight = 0
         Dim sngFontRatio As Double
+        LaidOutWidth = Me.Width
 
         If MyImageAlign = HorizontalAlignment.Left Then
             picImage.Location = New Point(Me.Padding.Left, Me.Padding.Top)
@@ -171,8 +175,7 @@ Partial Public Class MiserWarningLabel
         If intHeight < 10 Then
             intHeight = 10
         End If
-        ' Setting ClientSize raises Resize and runs this method again; only the height changes
-        ' here, so the second pass lands on the same size.
+        ' Setting ClientSize raises Resize; only the height changes here, so it lays out nothing again.
         Me.ClientSize = New Size(Me.ClientSize.Width, intHeight + Me.Padding.Bottom + Me.Padding.Top)
 
         Me.Refresh()    'Redraw the screen in case of resize

@@ -84,6 +84,8 @@ Public Class GroupsManager
 	Public Function XMLRead(ByVal Reader As XmlReader) as Boolean
 	  Dim curgroup As Group
 
+	  ' An empty section (<groups count="0" />) has no closing tag to stop at.
+	  If Reader.IsEmptyElement Then Return True
 	  while Reader.Read()
       Select Reader.NodeType
 				case XmlNodeType.Element

@@ -52,9 +52,22 @@ Public Class StartTests
         W.Run(Sub() F.toolbitCompactMode.PerformClick())
         Assert.Equal(0, W.Run(Function() F.tabUserView.SelectedIndex))
         Assert.Equal(8, W.Run(Function() F.flowUnified.Controls.OfType(Of GCA5.Interfaces.IUnifiedViewBox)().Select(Function(b) b.GetType()).Distinct().Count()))
-        W.Run(Sub() F.toolbitClassicMode.PerformClick())
+        ' With a library category the character lacks, the classic lists show a warning strip; its
+        ' docked labels take its height (they once reset it without end: the window hung).
+        Dim Cats = Sys.CurChar.Cats
+        W.Run(Sub()
+                  Sys.CurChar.Cats = New SortedCatCollection
+                  Sys.CurChar.InitCombinedCatList()
+                  F.toolbitClassicMode.PerformClick()
+              End Sub)
         Assert.Equal(1, W.Run(Function() F.tabUserView.SelectedIndex))
         Assert.True(W.Run(Function() F.usrTraits.Parent Is F.tabTraits.SelectedTab), "classic lists")
+        Dim Strip = F.usrTraits.pnlWarning
+        Assert.True(W.Run(Function() Strip.Visible AndAlso Strip.Controls.Cast(Of Control).All(Function(l) l.Height = Strip.Height)), "warning strip")
+        W.Run(Sub()
+                  Sys.CurChar.Cats = Cats
+                  Sys.CurChar.InitCombinedCatList()
+              End Sub)
         W.Run(Sub() F.toolbitSheetMode.PerformClick())
         Assert.Equal(2, W.Run(Function() F.tabUserView.SelectedIndex))
         ' The pane shows the document the shipped print-sheet plugin drew.

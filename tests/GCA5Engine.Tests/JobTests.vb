@@ -134,6 +134,16 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub CharacterWithoutGroupsKeepsItsCategories()
+        Dim C As GCACharacter = NewChar()
+        Dim File As String = Folder & "nogroups.gca5"
+        C.FileWriteGCA5(File)
+        Sys().FileOpen(New Collection From {File})
+        Assert.NotEqual(0, C.Cats.Count)
+        Assert.Equal(C.Cats.Count, Sys().CurChar.Cats.Count)
+    End Sub
+
+    <Fact>
     Public Sub PartyFileOpensItsCharactersReadOnly()
         Dim C As GCACharacter = NewChar()
         C.FileName = Folder & "member.gca5"
