@@ -1775,7 +1775,7 @@ Public Class frmMain
 
         If AlreadyInSecondUpdater Then Exit Sub
 
-        If Not MyCatalog.NeedsUpdate(ManifestToCheckFor) Then Exit Sub
+        If Not MyCatalog.Contains(ManifestToCheckFor) OrElse Not MyCatalog.NeedsUpdate(ManifestToCheckFor) Then Exit Sub
 
         Notify("")
         Notify("Package Updater requires updates. Running JUST THAT update now.", Priority.Red)
@@ -1820,7 +1820,7 @@ Public Class frmMain
         Dim prog4path As String = WorkingFolder & prog3name
 
         If My.Computer.FileSystem.FileExists(prog4path) Then
-            My.Computer.FileSystem.DeleteFile(prog4path, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+            My.Computer.FileSystem.DeleteFile(prog4path)
         End If
 
         If My.Computer.FileSystem.FileExists(prog1path) Then

@@ -603,7 +603,7 @@ Partial Public Class frmMain
                 ' Reached when the user answers No or when no backups were found. This search
                 ' includes subfolders, and an exception stops the remaining deletions.
                 For Each strTempFile As String In My.Computer.FileSystem.GetFiles(EngineConfig.AutoBackupFolder, FileIO.SearchOption.SearchAllSubDirectories, "*.gca5")
-                    My.Computer.FileSystem.DeleteFile(strTempFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                    My.Computer.FileSystem.DeleteFile(strTempFile)
                 Next
             Catch ex As Exception
                 Notify("CleanUpTempFiles: " & Err.Number & ": " & ex.Message & vbNewLine & "Stack Trace: " & vbNewLine & ex.StackTrace)

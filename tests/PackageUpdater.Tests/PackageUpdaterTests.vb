@@ -298,10 +298,17 @@ Public Class PackageUpdaterTests
 
     <Fact>
     Public Sub SilentModeWithNothingToUpdateRelaunchesTheCallerAndCloses()
-        Dim Args() As String = {"/s", Serve("", "Package Updater", "Core")}
+        Dim Args() As String = {"/s", Serve("", "Core")}
         File.WriteAllText(Path.Combine(Folder("program"), "core.txt"), "core v1" & vbLf)
         RunUpdater(Args, {})
         Assert.True(Relaunched(20))
+    End Sub
+
+    <Fact>
+    Public Sub UnreachableServerShowsNotFound()
+        Dim Args() As String = {Serve("")}
+        Server.Kill() : Server.WaitForExit() : Server = Nothing
+        RunUpdater(Args, {Sub(Main) Assert.Contains("Not found.", Main.rtfLog.Text), AddressOf ClickExit})
     End Sub
 
 End Class
