@@ -185,22 +185,24 @@ Public Class MenuTests
         Assert.Equal("Ze", W.Run(Function() Clipboard.GetText))
     End Sub
 
-    <Fact>
-    Public Sub TraitsMenuActsOnSelectedTraits()
-        Dim T = AddAndSelect("Stubborn", TraitTypes.Disadvantage)
-        Click("mnuTraitsHighlightYellow", "mnuTraitsGMSheetOn", "mnuTraitsParentAddFlag", "mnuTraitsBonusesOff")
+    <Theory>
+    <InlineData("Stubborn", "mnuTraits", "mnuTraitsModifiers", "mnuTraitsDelete")>
+    <InlineData("Bad Temper", "mnuRightClick", "mnurightclickModifiers", "mnurightclickDelete")>
+    Public Sub TraitsAndRightClickMenusActOnSelectedTraits(ByVal Name As String, ByVal Menu As String, ByVal Modifiers As String, ByVal Delete As String)
+        Dim T = AddAndSelect(Name, TraitTypes.Disadvantage)
+        Click(Menu & "HighlightYellow", Menu & "GMSheetOn", Menu & "ParentAddFlag", Menu & "BonusesOff")
         Assert.Equal("yellow|yes|yes", Tag(T, "highlight") & "|" & Tag(T, "gms") & "|" & Tag(T, "isparent"))
         Assert.NotEqual("", Tag(T, "inactive"))
         Pick(T)
-        Click("mnuTraitsHighlightOff", "mnuTraitsGMSheetOff", "mnuTraitsParentRemoveFlag", "mnuTraitsBonusesOn")
+        Click(Menu & "HighlightOff", Menu & "GMSheetOff", Menu & "ParentRemoveFlag", Menu & "BonusesOn")
         Assert.Equal("|||", Tag(T, "highlight") & "|" & Tag(T, "gms") & "|" & Tag(T, "isparent") & "|" & Tag(T, "inactive"))
         Pick(T)
-        Opens("mnuTraitsEdit", "Edit", "mnuTraitsModifiers", "Modifiers")
+        Opens(Menu & "Edit", "Edit", Modifiers, "Modifiers")
         Pick(T)
         Dim Count = W.Run(Function() Sys.CurChar.Items.Count)
-        Click("mnuTraitsCopyTraits", "mnuTraitsDelete")
+        Click(Menu & "CopyTraits", Delete)
         Assert.Equal(Count - 1, W.Run(Function() Sys.CurChar.Items.Count))
-        Click("mnuTraitsPaste")
+        Click(Menu & "Paste")
         Assert.Equal(Count, W.Run(Function() Sys.CurChar.Items.Count))
     End Sub
 
@@ -217,23 +219,6 @@ Public Class MenuTests
         Pick(Scout)
         Click("menuTraits", "mnuTraitsConvertTemplate")
         Assert.Equal(Scout.CollectionKey, W.Run(Function() Part.ParentKey))
-    End Sub
-
-    <Fact>
-    Public Sub RightClickMenuActsOnSelectedTraits()
-        Dim T = AddAndSelect("Bad Temper", TraitTypes.Disadvantage)
-        Click("mnuRightClickHighlightYellow", "mnuRightClickGMSheetOn", "mnuRightClickParentAddFlag", "mnuRightClickBonusesOff")
-        Assert.Equal("yellow|yes|yes", Tag(T, "highlight") & "|" & Tag(T, "gms") & "|" & Tag(T, "isparent"))
-        Assert.NotEqual("", Tag(T, "inactive"))
-        Pick(T)
-        Click("mnuRightClickHighlightOff", "mnuRightClickGMSheetOff", "mnuRightClickParentRemoveFlag", "mnuRightClickBonusesOn")
-        Assert.Equal("|||", Tag(T, "highlight") & "|" & Tag(T, "gms") & "|" & Tag(T, "isparent") & "|" & Tag(T, "inactive"))
-        Pick(T)
-        Opens("mnuRightClickEdit", "Edit", "mnurightclickModifiers", "Modifiers")
-        Pick(T)
-        Dim Count = W.Run(Function() Sys.CurChar.Items.Count)
-        Click("mnurightclickDelete")
-        Assert.Equal(Count - 1, W.Run(Function() Sys.CurChar.Items.Count))
     End Sub
 
     <Fact>
