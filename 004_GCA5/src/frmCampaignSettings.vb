@@ -5,52 +5,10 @@ Imports GCA5Engine
 ''' (or a stand-in built from BaseTL) and its Money trait; a changed TL is set on the Tech Level trait.
 ''' </summary>
 Public Class frmCampaignSettings
-    Inherits Form
 
     Private MyCampaign As CampaignInfo
     Private MyItems As Collection
     Public Property Canceled As Boolean = True
-
-    Friend WithEvents tblFields As New TableLayoutPanel With {.Dock = DockStyle.Fill, .ColumnCount = 2, .Padding = New Padding(6), .AutoScroll = True}
-    Friend WithEvents txtName As New TextBox With {.Width = 220}
-    Friend WithEvents txtBasePoints As New TextBox With {.Width = 80}
-    Friend WithEvents chkDisadLimit As New CheckBox With {.Text = "Disadvantage limit", .AutoSize = True}
-    Friend WithEvents txtDisadLimit As New TextBox With {.Width = 80}
-    Friend WithEvents chkQuirkLimit As New CheckBox With {.Text = "Quirk limit", .AutoSize = True}
-    Friend WithEvents txtQuirkLimit As New TextBox With {.Width = 80}
-    Friend WithEvents txtOtherPoints As New TextBox With {.Width = 80}
-    Friend WithEvents txtOtherMoney As New TextBox With {.Width = 80}
-    Friend WithEvents txtTL As New TextBox With {.Width = 80}
-    Friend WithEvents lblTotals As New Label With {.AutoSize = True}
-    Friend WithEvents pnlButtons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .AutoSize = True}
-    Friend WithEvents btnCancel As New Button With {.Text = "&Cancel", .DialogResult = DialogResult.Cancel}
-    Friend WithEvents btnOK As New Button With {.Text = "&OK"}
-
-    Public Sub New()
-        Me.Text = "Campaign Settings"
-        Me.ClientSize = New Size(400, 330)
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ShowInTaskbar = False
-        Me.MinimizeBox = False
-        AddRow(New Label With {.Text = "Campaign name", .AutoSize = True}, txtName)
-        AddRow(New Label With {.Text = "Base points", .AutoSize = True}, txtBasePoints)
-        AddRow(chkDisadLimit, txtDisadLimit)
-        AddRow(chkQuirkLimit, txtQuirkLimit)
-        AddRow(New Label With {.Text = "Other points", .AutoSize = True}, txtOtherPoints)
-        AddRow(New Label With {.Text = "Other money", .AutoSize = True}, txtOtherMoney)
-        AddRow(New Label With {.Text = "Tech level", .AutoSize = True}, txtTL)
-        AddRow(New Label With {.Text = "", .AutoSize = True}, lblTotals)
-        pnlButtons.Controls.AddRange(New Control() {btnCancel, btnOK})
-        Me.Controls.Add(tblFields)
-        Me.Controls.Add(pnlButtons)
-        Me.CancelButton = btnCancel
-    End Sub
-
-    Private Sub AddRow(ByVal caption As Control, ByVal box As Control)
-        caption.Margin = New Padding(3, 6, 3, 3)
-        tblFields.Controls.Add(caption)
-        tblFields.Controls.Add(box)
-    End Sub
 
     Public Property CampaignInfo() As CampaignInfo
         Get

@@ -4,30 +4,9 @@ Imports GCA5Engine
 ''' changed and deleted. The character's Messages are replaced on OK; Canceled is True otherwise.
 ''' </summary>
 Public Class frmCharMessages
-    Inherits Form
 
     Private MyChar As GCACharacter
     Public Property Canceled As Boolean = True
-
-    Friend WithEvents gridMessages As New DataGridView With {.Dock = DockStyle.Fill, .AllowUserToAddRows = True, .AllowUserToDeleteRows = True, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill, .RowHeadersWidth = 24}
-    Friend WithEvents pnlButtons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .AutoSize = True}
-    Friend WithEvents btnCancel As New Button With {.Text = "&Cancel", .DialogResult = DialogResult.Cancel}
-    Friend WithEvents btnOK As New Button With {.Text = "&OK"}
-
-    Public Sub New()
-        Me.Text = "Character Messages"
-        Me.ClientSize = New Size(520, 340)
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ShowInTaskbar = False
-        Me.MinimizeBox = False
-        gridMessages.Columns.Add("Caption", "Caption")
-        gridMessages.Columns.Add("Text", "Message")
-        gridMessages.Columns(0).FillWeight = 35
-        pnlButtons.Controls.AddRange(New Control() {btnCancel, btnOK})
-        Me.Controls.Add(gridMessages)
-        Me.Controls.Add(pnlButtons)
-        Me.CancelButton = btnCancel
-    End Sub
 
     Public Property Character() As GCACharacter
         Get

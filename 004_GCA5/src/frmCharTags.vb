@@ -4,30 +4,9 @@ Imports GCA5Engine
 ''' deleted. The character's tags are replaced on OK; Canceled is True otherwise.
 ''' </summary>
 Public Class frmCharTags
-    Inherits Form
 
     Private MyChar As GCACharacter
     Public Property Canceled As Boolean = True
-
-    Friend WithEvents gridTags As New DataGridView With {.Dock = DockStyle.Fill, .AllowUserToAddRows = True, .AllowUserToDeleteRows = True, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill, .RowHeadersWidth = 24}
-    Friend WithEvents pnlButtons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .AutoSize = True}
-    Friend WithEvents btnCancel As New Button With {.Text = "&Cancel", .DialogResult = DialogResult.Cancel}
-    Friend WithEvents btnOK As New Button With {.Text = "&OK"}
-
-    Public Sub New()
-        Me.Text = "Character Tags"
-        Me.ClientSize = New Size(520, 340)
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ShowInTaskbar = False
-        Me.MinimizeBox = False
-        gridTags.Columns.Add("TagName", "Tag")
-        gridTags.Columns.Add("TagValue", "Value")
-        gridTags.Columns(0).FillWeight = 35
-        pnlButtons.Controls.AddRange(New Control() {btnCancel, btnOK})
-        Me.Controls.Add(gridTags)
-        Me.Controls.Add(pnlButtons)
-        Me.CancelButton = btnCancel
-    End Sub
 
     Public Property Character() As GCACharacter
         Get

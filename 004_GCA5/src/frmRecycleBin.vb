@@ -4,26 +4,16 @@ Imports GCA5Engine
 ''' ones (GCACharacter.RestoreDeletionCopy). Canceled is False once something was restored.
 ''' </summary>
 Public Class frmRecycleBin
-    Inherits Form
 
     Private MyChar As GCACharacter
     Public Property Canceled As Boolean = True
 
-    Friend WithEvents lstDeleted As New CheckedListBox With {.Dock = DockStyle.Fill, .CheckOnClick = True, .IntegralHeight = False}
-    Friend WithEvents pnlButtons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .AutoSize = True}
-    Friend WithEvents btnClose As New Button With {.Text = "&Close", .DialogResult = DialogResult.Cancel}
-    Friend WithEvents btnRestore As New Button With {.Text = "&Restore", .AutoSize = True}
-
     Public Sub New()
-        Me.Text = "Recycle Bin"
-        Me.ClientSize = New Size(380, 340)
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ShowInTaskbar = False
-        Me.MinimizeBox = False
-        pnlButtons.Controls.AddRange(New Control() {btnClose, btnRestore})
-        Me.Controls.Add(lstDeleted)
-        Me.Controls.Add(pnlButtons)
-        Me.CancelButton = btnClose
+
+        ' This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        ' Add any initialization after the InitializeComponent() call.
         MyChar = My.Forms.frmMain.Sys.CurChar
         FillList()
     End Sub

@@ -4,32 +4,9 @@ Imports GCA5Engine
 ''' the text typed (case ignored) is listed with its type and where it was found.
 ''' </summary>
 Public Class frmSearch
-    Inherits Form
 
     Private MyChar As GCACharacter
     Public Property Canceled As Boolean = True
-
-    Friend WithEvents pnlSearch As New FlowLayoutPanel With {.Dock = DockStyle.Top, .AutoSize = True}
-    Friend WithEvents txtFind As New TextBox With {.Width = 260}
-    Friend WithEvents btnFind As New Button With {.Text = "&Find"}
-    Friend WithEvents lstResults As New ListBox With {.Dock = DockStyle.Fill, .IntegralHeight = False}
-    Friend WithEvents lblCount As New Label With {.Dock = DockStyle.Bottom, .Height = 22}
-    Friend WithEvents btnClose As New Button With {.Text = "&Close", .Dock = DockStyle.Bottom, .DialogResult = DialogResult.Cancel}
-
-    Public Sub New()
-        Me.Text = "Find Traits"
-        Me.ClientSize = New Size(440, 400)
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ShowInTaskbar = False
-        Me.MinimizeBox = False
-        pnlSearch.Controls.AddRange(New Control() {txtFind, btnFind})
-        Me.Controls.Add(lstResults)
-        Me.Controls.Add(pnlSearch)
-        Me.Controls.Add(lblCount)
-        Me.Controls.Add(btnClose)
-        Me.AcceptButton = btnFind
-        Me.CancelButton = btnClose
-    End Sub
 
     Public Property Character() As GCACharacter
         Get
