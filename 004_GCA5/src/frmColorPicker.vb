@@ -3,27 +3,17 @@
 ''' kept open) with OK and Cancel. Color is the color in and out; Canceled is True unless OK was used.
 ''' </summary>
 Public Class frmColorPicker
-    Inherits Form
 
     Public Property Canceled As Boolean = True
 
-    Friend WithEvents Swatches As New MiserColorSwatchBox With {.Dock = DockStyle.Top, .Width = 180}
-    Friend WithEvents pnlButtons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .AutoSize = True}
-    Friend WithEvents btnCancel As New Button With {.Text = "&Cancel", .DialogResult = DialogResult.Cancel}
-    Friend WithEvents btnOK As New Button With {.Text = "&OK"}
-
     Public Sub New()
-        Me.Text = "Color"
-        Me.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedToolWindow
-        Me.StartPosition = FormStartPosition.Manual
-        Me.ShowInTaskbar = False
-        pnlButtons.Controls.AddRange(New Control() {btnCancel, btnOK})
-        Me.Controls.Add(Swatches)
-        Me.Controls.Add(pnlButtons)
+
+        ' This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        ' The form's height follows the open swatch grid.
         Swatches.IsExpanded = True
         Me.ClientSize = New Size(190, Swatches.Height + 40)
-        Me.AcceptButton = btnOK
-        Me.CancelButton = btnCancel
     End Sub
 
     Public Property Color() As Color

@@ -5,28 +5,10 @@ Imports GCA5Engine
 ''' then drops the combo.
 ''' </summary>
 Public Class frmCombos
-    Inherits Form
 
     Private MyOwner As GCATrait
     Private IsIllegal As Boolean = False
     Public Property Canceled As Boolean = True
-
-    Friend WithEvents usrCombo As New usrEditCombo With {.Dock = DockStyle.Fill}
-    Friend WithEvents pnlButtons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .AutoSize = True}
-    Friend WithEvents btnCancel As New Button With {.Text = "&Cancel", .DialogResult = DialogResult.Cancel}
-    Friend WithEvents btnOK As New Button With {.Text = "&OK"}
-
-    Public Sub New()
-        Me.Text = "Combination"
-        Me.ClientSize = New Size(640, 420)
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ShowInTaskbar = False
-        Me.MinimizeBox = False
-        pnlButtons.Controls.AddRange(New Control() {btnCancel, btnOK})
-        Me.Controls.Add(usrCombo)
-        Me.Controls.Add(pnlButtons)
-        Me.CancelButton = btnCancel
-    End Sub
 
     Public Property ComboOwner() As GCATrait
         Get

@@ -4,31 +4,8 @@ Imports GCA5Engine
 ''' box (such as "don't ask again") and Yes/No. The answers are written back to the options.
 ''' </summary>
 Public Class frmConfirmation
-    Inherits Form
 
     Private MyOptions As DialogOptions_Confirm
-
-    Friend WithEvents lblMessage As New Label With {.Dock = DockStyle.Fill, .Padding = New Padding(10)}
-    Friend WithEvents chkOption As New CheckBox With {.Dock = DockStyle.Bottom, .Padding = New Padding(10, 0, 0, 0), .Height = 26}
-    Friend WithEvents pnlButtons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .AutoSize = True}
-    Friend WithEvents btnNo As New Button With {.Text = "&No", .DialogResult = DialogResult.Cancel}
-    Friend WithEvents btnYes As New Button With {.Text = "&Yes"}
-
-    Public Sub New()
-        Me.Text = "Confirm"
-        Me.ClientSize = New Size(400, 200)
-        Me.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedDialog
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ShowInTaskbar = False
-        Me.MinimizeBox = False
-        Me.MaximizeBox = False
-        pnlButtons.Controls.AddRange(New Control() {btnNo, btnYes})
-        Me.Controls.Add(lblMessage)
-        Me.Controls.Add(chkOption)
-        Me.Controls.Add(pnlButtons)
-        Me.AcceptButton = btnYes
-        Me.CancelButton = btnNo
-    End Sub
 
     Public Property Options() As DialogOptions_Confirm
         Get

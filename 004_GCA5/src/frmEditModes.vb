@@ -5,29 +5,9 @@ Imports GCA5Engine
 ''' the caller then recalculates the trait.
 ''' </summary>
 Public Class frmEditModes
-    Inherits Form
 
     Private MyItem As GCATrait
     Public Property Canceled As Boolean = True
-
-    Friend WithEvents tabModes As New TabControl With {.Dock = DockStyle.Fill}
-    Friend WithEvents lblNoModes As New Label With {.Dock = DockStyle.Fill, .Text = "This trait has no modes.", .TextAlign = ContentAlignment.MiddleCenter, .Visible = False}
-    Friend WithEvents pnlButtons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .AutoSize = True}
-    Friend WithEvents btnCancel As New Button With {.Text = "&Cancel", .DialogResult = DialogResult.Cancel}
-    Friend WithEvents btnOK As New Button With {.Text = "&Done"}
-
-    Public Sub New()
-        Me.Text = "Edit Modes"
-        Me.ClientSize = New Size(560, 440)
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ShowInTaskbar = False
-        Me.MinimizeBox = False
-        pnlButtons.Controls.AddRange(New Control() {btnCancel, btnOK})
-        Me.Controls.Add(tabModes)
-        Me.Controls.Add(lblNoModes)
-        Me.Controls.Add(pnlButtons)
-        Me.CancelButton = btnCancel
-    End Sub
 
     Public Property Item() As GCATrait
         Get

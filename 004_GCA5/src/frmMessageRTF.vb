@@ -3,28 +3,8 @@
 ''' to tick a check box before OK is enabled.
 ''' </summary>
 Public Class frmMessageRTF
-    Inherits Form
-
-    Friend WithEvents lblCaption As New Label With {.Dock = DockStyle.Top, .AutoSize = False, .Height = 44, .Padding = New Padding(6)}
-    Friend WithEvents rtfText As New RichTextBox With {.Dock = DockStyle.Fill, .ReadOnly = True, .BackColor = SystemColors.Window}
-    Friend WithEvents pnlButtons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .AutoSize = True}
-    Friend WithEvents btnOK As New Button With {.Text = "&OK", .DialogResult = DialogResult.OK}
-    Friend WithEvents chkConfirmOK As New CheckBox With {.Text = "I have read this message.", .AutoSize = True, .Visible = False}
 
     Public Property Canceled As Boolean = True
-
-    Public Sub New()
-        Me.Text = "Message"
-        Me.ClientSize = New Size(480, 360)
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ShowInTaskbar = False
-        Me.MinimizeBox = False
-        pnlButtons.Controls.AddRange(New Control() {btnOK, chkConfirmOK})
-        Me.Controls.Add(rtfText)
-        Me.Controls.Add(lblCaption)
-        Me.Controls.Add(pnlButtons)
-        Me.AcceptButton = btnOK
-    End Sub
 
     Public Property Caption() As String
         Get

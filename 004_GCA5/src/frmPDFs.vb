@@ -5,36 +5,10 @@ Imports GCA5Engine
 ''' PDFBin and Books hold the edited values and Canceled is False.
 ''' </summary>
 Public Class frmPDFs
-    Inherits Form
 
     Private MyBooks As Dictionary(Of String, BookRef)
 
     Public Property Canceled As Boolean = True
-
-    Friend WithEvents pnlTop As New Panel With {.Dock = DockStyle.Top, .Height = 34}
-    Friend WithEvents lblPDFBin As New Label With {.Text = "PDF folder:", .AutoSize = True, .Location = New Point(6, 9)}
-    Friend WithEvents txtPDFBin As New TextBox With {.Location = New Point(80, 6), .Anchor = AnchorStyles.Top Or AnchorStyles.Left Or AnchorStyles.Right}
-    Friend WithEvents btnBrowse As New Button With {.Text = "&Browse...", .Anchor = AnchorStyles.Top Or AnchorStyles.Right}
-    Friend WithEvents flowBooks As New JumplessFlowLayoutPanel With {.Dock = DockStyle.Fill, .AutoScroll = True, .FlowDirection = FlowDirection.TopDown, .WrapContents = False}
-    Friend WithEvents pnlBottom As New Panel With {.Dock = DockStyle.Bottom, .Height = 36}
-    Friend WithEvents btnOK As New Button With {.Text = "&OK", .Anchor = AnchorStyles.Top Or AnchorStyles.Right}
-    Friend WithEvents btnCancel As New Button With {.Text = "&Cancel", .Anchor = AnchorStyles.Top Or AnchorStyles.Right, .DialogResult = DialogResult.Cancel}
-
-    Public Sub New()
-        Me.Text = "PDF Books"
-        Me.ClientSize = New Size(600, 500)
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ShowInTaskbar = False
-        Me.MinimizeBox = False
-        pnlTop.Controls.AddRange(New Control() {lblPDFBin, txtPDFBin, btnBrowse})
-        pnlBottom.Controls.AddRange(New Control() {btnOK, btnCancel})
-        Me.Controls.Add(flowBooks)
-        Me.Controls.Add(pnlTop)
-        Me.Controls.Add(pnlBottom)
-        Me.AcceptButton = btnOK
-        Me.CancelButton = btnCancel
-        LayoutButtons()
-    End Sub
 
     Public Property PDFBin() As String
         Get

@@ -7,32 +7,8 @@ Imports GCA5Engine
 ''' to the options.
 ''' </summary>
 Public Class frmSelectItems
-    Inherits Form
 
     Private MyOptions As DialogOptions_Select
-
-    Friend WithEvents lblExplainer As New Label With {.Dock = DockStyle.Top, .AutoSize = False, .Height = 48, .Padding = New Padding(4)}
-    Friend WithEvents lstItems As New CheckedListBox With {.Dock = DockStyle.Fill, .CheckOnClick = True, .IntegralHeight = False}
-    Friend WithEvents pnlBottom As New Panel With {.Dock = DockStyle.Bottom, .Height = 36}
-    Friend WithEvents lblStatus As New Label With {.AutoSize = True, .Location = New Point(6, 10)}
-    Friend WithEvents btnOK As New Button With {.Text = "&OK", .Anchor = AnchorStyles.Top Or AnchorStyles.Right}
-    Friend WithEvents btnCancel As New Button With {.Text = "&Cancel", .Anchor = AnchorStyles.Top Or AnchorStyles.Right, .DialogResult = DialogResult.Cancel}
-
-    Public Sub New()
-        Me.Text = "Select"
-        Me.ClientSize = New Size(460, 420)
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ShowInTaskbar = False
-        Me.MinimizeBox = False
-        btnCancel.Location = New Point(pnlBottom.Width - btnCancel.Width - 6, 6)
-        btnOK.Location = New Point(btnCancel.Left - btnOK.Width - 6, 6)
-        pnlBottom.Controls.AddRange(New Control() {lblStatus, btnOK, btnCancel})
-        Me.Controls.Add(lstItems)
-        Me.Controls.Add(lblExplainer)
-        Me.Controls.Add(pnlBottom)
-        Me.AcceptButton = btnOK
-        Me.CancelButton = btnCancel
-    End Sub
 
     Private Class SelectItem
         Public ReadOnly Trait As SystemTrait
