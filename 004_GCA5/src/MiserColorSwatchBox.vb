@@ -4,7 +4,6 @@
 ''' raises ColorChanged.
 ''' </summary>
 Public Class MiserColorSwatchBox
-    Inherits UserControl
 
     Public Delegate Sub ColorChangedEventHandler(ByVal NewColor As Color)
     Public Event ColorChanged As ColorChangedEventHandler
@@ -18,20 +17,20 @@ Public Class MiserColorSwatchBox
 
     Private pColor As Color = Color.Black
     Private pExpanded As Boolean = False
-    Friend WithEvents btnCurrent As New Button With {.FlatStyle = FlatStyle.Flat, .Location = New Point(0, 0), .TextAlign = ContentAlignment.MiddleRight}
-    Friend WithEvents pnlGrid As New FlowLayoutPanel With {.Visible = False}
-    Friend WithEvents btnMore As New Button With {.Text = "More...", .AutoSize = True}
 
     Public Sub New()
-        Me.Size = New Size(200, 20)
+
+        ' This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        ' Add any initialization after the InitializeComponent() call.
+        ' One swatch button per color, then the More button after them.
         For Each c As Color In Swatches
             Dim b As New Button With {.FlatStyle = FlatStyle.Flat, .BackColor = c, .Size = New Size(20, 20), .Margin = New Padding(1), .Tag = c}
             AddHandler b.Click, AddressOf Swatch_Click
             pnlGrid.Controls.Add(b)
         Next
         pnlGrid.Controls.Add(btnMore)
-        Me.Controls.Add(btnCurrent)
-        Me.Controls.Add(pnlGrid)
         ArrangeControls()
     End Sub
 

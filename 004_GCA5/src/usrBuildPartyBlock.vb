@@ -4,7 +4,6 @@ Imports GCA5Engine
 ''' trailing space, and for a trait list block its title and the trait types it lists.
 ''' </summary>
 Public Class usrBuildPartyBlock
-    Inherits UserControl
 
     Public Event DeleteMe(ByVal sender As Object)
     Public Event BuildChanged(ByVal sender As Object)
@@ -12,26 +11,18 @@ Public Class usrBuildPartyBlock
     Private MyBlock As GMConsoleItem
     Private Loading As Boolean = False
 
-    Friend WithEvents cboType As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList}
-    Friend WithEvents btnDelete As New Button With {.Text = "X", .Width = 24}
-    Friend WithEvents lblHeight As New Label With {.Text = "Minimum height", .AutoSize = True}
-    Friend WithEvents txtHeight As New TextBox With {.Width = 40}
-    Friend WithEvents lblSpace As New Label With {.Text = "Trailing space", .AutoSize = True}
-    Friend WithEvents txtSpace As New TextBox With {.Width = 40}
-    Friend WithEvents lblTitle As New Label With {.Text = "Title", .AutoSize = True}
-    Friend WithEvents txtTitle As New TextBox
-    Friend WithEvents lstTypes As New CheckedListBox With {.CheckOnClick = True, .IntegralHeight = False}
-
     Public Sub New()
-        Me.BorderStyle = Windows.Forms.BorderStyle.FixedSingle
-        Me.Width = 200
+
+        ' This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        ' Add any initialization after the InitializeComponent() call.
         For Each t As ConsoleBlockType In [Enum].GetValues(GetType(ConsoleBlockType))
             cboType.Items.Add(t)
         Next
         For i As Integer = 1 To 12
             lstTypes.Items.Add(New TypeItem(i))
         Next
-        Me.Controls.AddRange(New Control() {cboType, btnDelete, lblHeight, txtHeight, lblSpace, txtSpace, lblTitle, txtTitle, lstTypes})
         ArrangeControls()
     End Sub
 
