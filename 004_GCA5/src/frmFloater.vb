@@ -11,12 +11,25 @@ Public Class frmFloater
     Public Sub New()
         FormBorderStyle = FormBorderStyle.SizableToolWindow
         ShowInTaskbar = False
-        StartPosition = FormStartPosition.Manual
         Text = "Selected Traits"
+        ' The tools' designer size shows all the buttons (their PreferredSize is tiny under Mono).
+        ClientSize = EditTools.Size
         EditTools.Dock = DockStyle.Fill
         Controls.Add(EditTools)
-        ClientSize = EditTools.PreferredSize
+        ' Zeros mean no placement was saved yet, so the default start position is kept.
+        If frmMain.WindowsConfig.FloaterSize.Width > 0 AndAlso frmMain.WindowsConfig.FloaterSize.Height > 0 Then
+            StartPosition = FormStartPosition.Manual
+            Location = frmMain.WindowsConfig.FloaterLocation
+            Size = frmMain.WindowsConfig.FloaterSize
+        End If
         EnableTools(False)
+    End Sub
+
+    ''' <summary>Remembers where the user put the window, and its size, while it shows in the Normal state.</summary>
+    Private Sub frmFloater_Move(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Move, Me.Resize
+        If Not Visible OrElse WindowState <> FormWindowState.Normal Then Exit Sub
+        frmMain.WindowsConfig.FloaterLocation = Location
+        frmMain.WindowsConfig.FloaterSize = Size
     End Sub
 
     ''' <summary>
