@@ -27,4 +27,13 @@ Public Class frmWorking
         End If
         Me.Refresh()
     End Sub
+
+    ''' <summary>
+    ''' Mono's Form ignores WM_CLOSE while another form is the active modal dialog, and the callers
+    ''' close this window from inside modal dialogs; then it is disposed here, as Close does on Windows.
+    ''' </summary>
+    Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
+        MyBase.WndProc(m)
+        If m.Msg = &H10 AndAlso Not IsDisposed Then Dispose()
+    End Sub
 End Class

@@ -27,4 +27,28 @@ Public Class WindowTests
         W.Run(Sub() W.Form.menuToolsFloater.PerformClick())
     End Sub
 
+    ''' <summary>Gives the window the X input focus (PointerRoot for 1), as a click does under a window
+    ''' manager: Mono's ActiveForm is the window that holds it.</summary>
+    Private Shared Sub XFocus(ByVal Window As IntPtr)
+        Const Hidden = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static
+        Dim X = Type.GetType("System.Windows.Forms.XplatUIX11, System.Windows.Forms")
+        Dim SetFocus = X.GetMethod("XSetInputFocus", Hidden)
+        SetFocus.Invoke(Nothing, {X.GetField("DisplayHandle", Hidden).GetValue(Nothing), Window, [Enum].ToObject(SetFocus.GetParameters(2).ParameterType, 1), IntPtr.Zero})
+    End Sub
+
+    <Fact>
+    Public Sub WorkingWindowClosesAfterRandomCharacters()
+        W.DialogAction = Sub(F)
+                             Dim R = CType(F, GCA5.frmRandomChar)
+                             R.numCount.Value = 3
+                             XFocus(R.Handle)
+                             R.btnOK.PerformClick()
+                         End Sub
+        Dim Chars = W.Run(Function() W.Form.Sys.Characters.Count)
+        W.Call("RandomCharacter", True)
+        W.Run(Sub() XFocus(New IntPtr(1)))
+        Assert.Equal(Chars + 3, W.Run(Function() W.Form.Sys.Characters.Count))
+        Assert.False(W.Run(Function() Application.OpenForms.OfType(Of GCA5.frmWorking).Any(Function(f) f.Visible)))
+    End Sub
+
 End Class
