@@ -51,4 +51,15 @@ Public Class WindowTests
         Assert.False(W.Run(Function() Application.OpenForms.OfType(Of GCA5.frmWorking).Any(Function(f) f.Visible)))
     End Sub
 
+    <Fact>
+    Public Sub GroupsShowTheLibraryGroups()
+        Dim Shown = W.Run(Function()
+                              W.Form.menuViewGroups.PerformClick()
+                              Dim G = Application.OpenForms.OfType(Of GCA5.frmGroups).Last
+                              G.Close()
+                              Return String.Join("|", Enumerable.Range(0, G.flexGrid.Rows.Count).Select(Function(r) G.flexGrid(r, 1)))
+                          End Function)
+        Assert.Contains("|Library Groups (2 items)|", Shown)
+        Assert.Contains("|Outdoor Skills (3 items)|Climbing|Swimming|Survival|", Shown)
+    End Sub
 End Class
