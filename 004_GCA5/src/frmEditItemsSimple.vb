@@ -151,6 +151,14 @@ Public Class frmEditItemsSimple
         Close()
     End Sub
 
+    ''' <summary>
+    ''' Mono validates every box, hidden ones too, as a form closes; Windows validates none as a
+    ''' dialog closes (the box the user left was validated then).
+    ''' </summary>
+    Public Overrides Function ValidateChildren() As Boolean
+        Return True
+    End Function
+
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         'Signal user does not want change
         Canceled = True
