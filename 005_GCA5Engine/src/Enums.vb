@@ -104,8 +104,9 @@ Public Enum TraitTypes
     Plugin = 11
     Active = 11
     iEquipment = 11
-    iMelee = 11
-    iRanged = 11
+    ' Not other names for iEquipment: the edit area tells the three apart.
+    iMelee = 16
+    iRanged = 17
     Packages = 12
     Templates = 12
     Template = 12
