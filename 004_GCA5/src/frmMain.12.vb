@@ -144,9 +144,10 @@ Partial Public Class frmMain
         Dim strTemp As String = ""
         Dim sngWidth As Integer = 0
 
-        ' A file strip at (0, 0) ends the call before anything moves, so the lock flag is not
-        ' flipped either.
-        If sngXPosCalc(0) = New Point(0, 0) Then Exit Sub
+        ' A file strip at (0, 0) that is not yet laid out ends the call before anything moves, so
+        ' the lock flag is not flipped either. (Mono's ToolStripPanel lays the first strip of a row
+        ' at x 0, without the RowMargin that puts it at x 3 on Windows.)
+        If sngXPosCalc(0) = New Point(0, 0) AndAlso Not FileToolStrip.Created Then Exit Sub
         ' This is one pass of compare-and-swap on neighbours, ordering by Y and then by X. One
         ' pass always carries the last strip in reading order to the end. For example, file
         ' (0,25), secondary (0,0), display (100,0) become secondary, display, file.

@@ -370,6 +370,9 @@ Public Class frmTransform
             flexGrid.Cols(iLoop + DataColOffset).Name = curTransKey
 
             flexGrid.Cols(iLoop + DataColOffset).DataType = GetType(System.Boolean)
+            ' The grid keeps a column's settings as Cols.Count grows, so the column that was the
+            ' locked unassigned one before a transform was added is unlocked here.
+            flexGrid.Cols(iLoop + DataColOffset).AllowEditing = True
             flexGrid.SetData(0, iLoop + DataColOffset, "Transform")
             flexGrid.SetData(1, iLoop + DataColOffset, curTransKey)
             flexGrid.SetData(2, iLoop + DataColOffset, "Points: " & CStr(AllMyTransforms.Item(curTransKey).Points))

@@ -281,7 +281,7 @@ Partial Public Class ConfigEngine
     ''' One flag per trait list (1 to LastItemType): when set, adding a trait already on the
     ''' character returns the existing one instead of a duplicate.
     ''' </summary>
-    Private RefuseDupesList() As Boolean = {False, False, True, True, True, True, True, True, True, True, True, False, False}
+    Private RefuseDupesList() As Boolean = {False, True, True, True, True, True, True, True, True, True, True, False, False}
     Default Public Property RefuseDupes(ByVal ListNumber As Integer) As Boolean
         Get
             If ListNumber < 0 OrElse ListNumber > UBound(RefuseDupesList) Then Return False
