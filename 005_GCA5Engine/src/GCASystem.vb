@@ -155,9 +155,8 @@ Partial Public Class GCASystem
     End Function
 
     ''' <summary>
-    ''' The library a saved character file names (its library/name element), with its full path.
-    ''' A file that isn't XML (a GCA4 text file, a damaged file) names none: "", so the user is asked
-    ''' for a library and the character's reader reads the file or reports it.
+    ''' The library a saved character file names (its library/name element), with its full path;
+    ''' "" if it names none. A file that isn't XML (a GCA4 text file, a damaged file) gives Nothing.
     ''' </summary>
     Public Function LibraryOfCharacterFile(ByVal FileName As String) As String
         Try
@@ -167,7 +166,7 @@ Partial Public Class GCASystem
                 End If
             End Using
         Catch ex As XmlException
-            ' Not XML: no library named.
+            Return Nothing
         End Try
         Return ""
     End Function
@@ -218,6 +217,10 @@ Partial Public Class GCASystem
             Return False
         End If
         Dim LibraryPath As String = LibraryOfCharacterFile(FileName)
+        ' A .gca5 file that isn't XML: no library question; its reader reports the failed load and
+        ' no character is added.
+        Dim Unreadable As Boolean = LibraryPath Is Nothing AndAlso FileName.ToLower.EndsWith(".gca5")
+        If Unreadable Then LibraryPath = If(CurChar Is Nothing, EngineConfig.DefaultLibrary, CurChar.Library.LibraryPath & CurChar.Library.LibraryFile)
         If LibraryPath = "" OrElse Not FileExists(LibraryPath) Then
             Dim Needed As New LibraryNeededOptions
             Needed.FileName = LibraryPath
@@ -240,6 +243,7 @@ Partial Public Class GCASystem
             If LibraryPath = "" Then Return False
         End If
         Dim NewChar As New GCACharacter(Me, AddLibrary(LibraryPath), FileName, FromBackup)
+        If Unreadable Then Return False
         If AsReadOnly Then NewChar.FileName = ""
         AddNewCharacter(NewChar)
         Loaded.Characters.Add(NewChar)
@@ -247,7 +251,9 @@ Partial Public Class GCASystem
     End Function
 
     ''' <summary>
-    ''' Writes a party file: each open character's file with the GM console's data.
+    ''' Writes a party file: each open character's file, each with its own GM console cards (a
+    ''' gmconsole block inside its member element, the block FileOpen keys by that file). A character
+    ''' not yet shown in the Party view gets its card first, as the Party view gives it.
     ''' </summary>
     Public Sub WriteGCA5PartyFile(ByVal FileName As String, ByVal Console As GMConsoleManager)
         Dim Settings As New XmlWriterSettings
@@ -257,9 +263,16 @@ Partial Public Class GCASystem
             For Each c As GCACharacter In Characters
                 Writer.WriteStartElement("member")
                 Writer.WriteAttributeString("file", c.FileName)
+                If Console IsNot Nothing Then
+                    Console.AddCharacterCard(c)
+                    Dim Own As New GMConsoleManager
+                    For Each Card As GMConsoleContainer In Console.Cards
+                        If Card.Character Is c Then Own.AddCard(Card)
+                    Next
+                    Own.XMLWrite(Writer)
+                End If
                 Writer.WriteEndElement()
             Next
-            If Console IsNot Nothing Then Console.XMLWrite(Writer)
             Writer.WriteEndElement()
         End Using
     End Sub
