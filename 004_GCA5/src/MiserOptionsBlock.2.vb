@@ -1,5 +1,5 @@
 ' The rest of MiserOptionsBlock: the layout that the property setters and the Layout, Resize and
-' ControlAdded handlers call (the same routine as 002's copy).
+' ControlAdded handlers call. 002's MiserOptionsBlock builds this file too (linked in its .vbproj).
 Partial Public Class MiserOptionsBlock
 
     ''' <summary>

@@ -57,11 +57,7 @@ Partial Public Class GCALibrary
         Reader.FileOpen(FastFile, 0, False)
         For Each Trait As SystemTrait In Items
             If Trait.TagDictionary.Count > 0 Then Continue For
-            Dim TagList As String = Reader.GetLine(Trait.FilePos)
-            ReplaceAll(TagList, "<CRLF>", vbCrLf)
-            ReplaceAll(TagList, "<CR>", vbCr)
-            ReplaceAll(TagList, "<LF>", vbLf)
-            Trait.NewTagList(TagList, "")
+            Trait.NewTagList(ThreadedFastLoadReader.RestoreLineBreaks(Reader.GetLine(Trait.FilePos)), "")
         Next
         Reader.FileClose()
         RebuildItemsByType()

@@ -32,6 +32,16 @@ Public Class ThreadedFastLoadReader
         Return MyLines(Index)
     End Function
 
+    ''' <summary>
+    ''' A tag list from the fast files with the line breaks that WriteFastFile(Index) escaped made real again.
+    ''' </summary>
+    Friend Shared Function RestoreLineBreaks(ByVal Tags As String) As String
+        ReplaceAll(Tags, "<CRLF>", vbCrLf)
+        ReplaceAll(Tags, "<CR>", vbCr)
+        ReplaceAll(Tags, "<LF>", vbLf)
+        Return Tags
+    End Function
+
     Public Sub ProcessLinesThread()
         Dim Base As Long
         If MyItemType = LibraryItemType.Traits Then
@@ -46,11 +56,7 @@ Public Class ThreadedFastLoadReader
                 t.BuildIcon = CInt(Val(LineAt(Base + 4)))
                 t.FilePos = CLng(Val(LineAt(Base + 7)))
                 t.TagListLength = CInt(Val(LineAt(Base + 8)))
-                Dim Tags As String = t.ReturnFastFileTagList().TrimEnd(ChrW(0), vbCr, vbLf)
-                ReplaceAll(Tags, "<CRLF>", vbCrLf)
-                ReplaceAll(Tags, "<CR>", vbCr)
-                ReplaceAll(Tags, "<LF>", vbLf)
-                t.NewTagList(Tags, "")
+                t.NewTagList(RestoreLineBreaks(t.ReturnFastFileTagList().TrimEnd(ChrW(0), vbCr, vbLf)), "")
                 t.Name = LineAt(Base)
                 t.NameExt = LineAt(Base + 1)
                 t.Category = LineAt(Base + 6)
@@ -67,11 +73,7 @@ Public Class ThreadedFastLoadReader
                 Base = CLng(i) * 5
                 Dim m As New GCAModifier
                 m.Owner = MyOwner
-                Dim Tags As String = LineAt(Base + 4)
-                ReplaceAll(Tags, "<CRLF>", vbCrLf)
-                ReplaceAll(Tags, "<CR>", vbCr)
-                ReplaceAll(Tags, "<LF>", vbLf)
-                m.NewTagList(Tags, "")
+                m.NewTagList(RestoreLineBreaks(LineAt(Base + 4)), "")
                 m.IDKey = CLng(Val(LineAt(Base)))
                 m.Name = LineAt(Base + 1)
                 m.NameExt = LineAt(Base + 2)
