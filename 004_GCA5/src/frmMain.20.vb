@@ -116,7 +116,7 @@ Partial Public Class frmMain
     End Sub
     Public Sub NeedsCheckSelected() Handles mnuTraitsNeedsCheckSelected.Click, mnuRightClickNeedsCheckSelected.Click
         If CurChar Is Nothing OrElse MyCurrentlySelectedItems Is Nothing Then Exit Sub
-        CurChar.NeedsCheckSelected(MyCurrentlySelectedItems)
+        CurChar.NeedsCheckSelected(MyCurrentlySelectedItems, MyCurrentListType)
     End Sub
 
     ''' <summary>
