@@ -81,9 +81,17 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>Takes the selected traits out of their parents.</summary>
-    Public Sub ChildUnMake() Handles mnuTraitsParentRemoveFrom.Click, mnuRightClickParentRemoveFrom.Click
+    Public Sub ChildUnMake() Handles mnuRightClickParentRemoveFrom.Click
         ForSelectedTraits(Sub(c, t)
                               If t.ParentKey <> "" Then c.Items(t.ParentKey).RemoveChild(t)
+                          End Sub)
+    End Sub
+    ''' <summary>The Traits menu's Remove From (enabled on a selected parent) takes its children out of it.</summary>
+    Private Sub TraitsParentRemoveFrom() Handles mnuTraitsParentRemoveFrom.Click
+        ForSelectedTraits(Sub(c, t)
+                              For i As Integer = t.Children.Count To 1 Step -1
+                                  t.RemoveChild(t.Children(i))
+                              Next
                           End Sub)
     End Sub
 
