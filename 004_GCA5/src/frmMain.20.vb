@@ -67,11 +67,25 @@ Partial Public Class frmMain
     Public Sub DeActivateTraits() Handles mnuTraitsBonusesOff.Click, mnuRightClickBonusesOff.Click
         ForSelectedTraits(Sub(c, t) c.DeActivateItem(t.CollectionKey))
     End Sub
-    Public Sub EnableComponents() Handles mnuTraitsComponentEnable.Click, mnuRightClickComponentEnable.Click
+    Public Sub EnableComponents() Handles mnuRightClickComponentEnable.Click
         ForSelectedTraits(Sub(c, t) c.EnableItem(t))
     End Sub
-    Public Sub DisableComponents() Handles mnuTraitsComponentDisable.Click, mnuRightClickComponentDisable.Click
+    Public Sub DisableComponents() Handles mnuRightClickComponentDisable.Click
         ForSelectedTraits(Sub(c, t) c.DisableItem(t))
+    End Sub
+    ''' <summary>
+    ''' The Traits menu's Component items (enabled on a selected template) act on the components
+    ''' ("pkids") of the selected templates.
+    ''' </summary>
+    Private Sub TraitsComponentEnableOrDisable(sender As Object, e As EventArgs) Handles mnuTraitsComponentEnable.Click, mnuTraitsComponentDisable.Click
+        ForSelectedTraits(Sub(c, t)
+                              For Each k As String In ParseArray(t.TagItem("pkids"))
+                                  Dim Part As GCATrait = c.Items("k" & k)
+                                  If Part Is Nothing Then Continue For
+                                  If sender Is mnuTraitsComponentEnable Then c.EnableItem(Part) Else c.DisableItem(Part)
+                                  c.RefreshList(Part.ItemType) = True
+                              Next
+                          End Sub)
     End Sub
     Public Sub AddToCurrentLoadout() Handles mnuTraitsLoadoutAdd.Click, mnuRightClickLoadoutAdd.Click
         ForSelectedTraits(Sub(c, t) c.LoadOuts(c.CurrentLoadout).AddItem(t))

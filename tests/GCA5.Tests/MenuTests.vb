@@ -214,7 +214,7 @@ Public Class MenuTests
         Click("mnuRightClickComponentDisable")
         Assert.Equal("yes", Tag(Part, "disabled"))
         Pick(Part)
-        Click("mnuTraitsComponentEnable")
+        Click("mnuRightClickComponentEnable")
         Assert.Equal("", Tag(Part, "disabled"))
         Pick(Scout)
         Click("menuTraits", "mnuTraitsConvertTemplate")
