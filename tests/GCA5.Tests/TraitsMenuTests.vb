@@ -1,0 +1,116 @@
+Imports System.Reflection
+Imports GCA5Engine
+Imports Xunit
+
+' The Traits menu's Needs, Parent and Component jobs and clicks on the Classic view's rows (issue 14),
+' each on a new character through frmMain as the program made it: the menu is opened (its Click sets
+' which items are enabled), then the item is clicked.
+<Collection("Main window")>
+Public Class TraitsMenuTests
+    Private ReadOnly W As MainWindow
+    Private ReadOnly Sys As GCASystem
+
+    Public Sub New(ByVal W As MainWindow)
+        Me.W = W
+        W.Reset()
+        Sys = CType(W.Value("Sys"), GCASystem)
+        Click("menuFileNew")
+    End Sub
+
+    Private Sub Click(ByVal ParamArray Names() As String)
+        For Each Name In Names
+            Dim Item = CType(W.Value(Name), ToolStripItem)
+            W.Run(Sub() Item.PerformClick())
+        Next
+    End Sub
+
+    ''' <summary>Adds a trait of the shipped library as the library pane does and selects its row.</summary>
+    Private Function AddAndSelect(ByVal Name As String, ByVal Type As TraitTypes) As GCATrait
+        Dim T = W.Run(Function()
+                          Dim L = Sys.CurChar.Library
+                          Return W.Form.AddLibraryItemsToCharacter(New Collection From {L.Items(L.ItemPositionByNameAndExt(Name, Type, 0))})(1)
+                      End Function)
+        Pick(T)
+        Return T
+    End Function
+
+    ''' <summary>Selects the trait's row in its Unified view list box, as a click on it does.</summary>
+    Private Sub Pick(ByVal T As GCATrait)
+        Dim Found = W.Run(Function()
+                              Dim Look As Func(Of Control, Boolean) =
+                                  Function(c) c.Controls.Cast(Of Control).Any(
+                                      Function(k)
+                                          Dim L = TryCast(k, ListBox)
+                                          Dim i = If(L Is Nothing, -1, L.Items.Cast(Of Object).ToList.FindIndex(Function(f) TypeOf f Is RefField AndAlso CType(f, RefField).Data Is T))
+                                          If i >= 0 Then L.ClearSelected() : L.SetSelected(i, True)
+                                          Return i >= 0 OrElse Look(k)
+                                      End Function)
+                              Return Look(W.Form)
+                          End Function)
+        Assert.True(Found, "no row shows " & T.Name)
+    End Sub
+
+    Private Function Field(ByVal O As Object, ByVal Name As String) As Object
+        Return W.Run(Function() O.GetType.GetField(Name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(O))
+    End Function
+
+    <Fact>
+    Public Sub NeedsCheckSelectedTellsWhatTheTraitStillNeeds()
+        Dim Told = ""
+        ' The user cancels the choice of prerequisites offered as Trick Shot is added, so Bow is not.
+        W.DialogAction = Sub(f)
+                             Told &= TryCast(f, GCA5.frmMessageRTF)?.Message
+                             If TypeOf f Is GCA5.frmChoose Then CType(f, GCA5.frmChoose).btnCancel.PerformClick() Else f.DialogResult = DialogResult.Cancel
+                         End Sub
+        AddAndSelect("Trick Shot", TraitTypes.Perks)
+        Click("menuTraits", "mnuTraitsNeedsCheckSelected")
+        Assert.Contains("SK:Bow>=12", Told)
+    End Sub
+
+    <Fact>
+    Public Sub RemoveFromParentTakesTheChildrenOutOfTheSelectedParent()
+        Dim Child = AddAndSelect("Light Sleeper", TraitTypes.Perks)
+        Dim Parent = AddAndSelect("Good Posture", TraitTypes.Perks)
+        Click("menuTraits", "mnuTraitsParentAddFlag")
+        Pick(Child)
+        Click("menuTraits", "mnuTraitsParentAddTo")
+        Assert.Equal(Parent.CollectionKey, W.Run(Function() Child.ParentKey))
+        Pick(Parent)
+        Click("menuTraits", "mnuTraitsParentRemoveFrom")
+        Assert.Equal("", W.Run(Function() Child.ParentKey))
+    End Sub
+
+    <Fact>
+    Public Sub ComponentDisableAndEnableActOnTheSelectedTemplatesComponents()
+        Dim Scout = AddAndSelect("Scout", TraitTypes.Templates)
+        Dim Bow = W.Run(Function() Sys.CurChar.Items.Cast(Of GCATrait).First(Function(t) t.Name = "Bow"))
+        Click("menuTraits", "mnuTraitsComponentDisable")
+        Assert.Equal("yes", W.Run(Function() Bow.TagItem("disabled")))
+        Pick(Scout)
+        Click("menuTraits", "mnuTraitsComponentEnable")
+        Assert.Equal("", W.Run(Function() Bow.TagItem("disabled")))
+    End Sub
+
+    <Fact>
+    Public Sub ClassicListsCaptionTheirColumnsAndEditInPlace()
+        AddAndSelect("Scout", TraitTypes.Templates)
+        AddAndSelect("Arrow", TraitTypes.Equipment)
+        Click("toolbitClassicMode")
+        Dim L = W.Form.usrTraits
+        For Each Job In {"9|Level", "11|Qty"}
+            W.Call("ChangeClassicTabByTraitType", CInt(Job.Split("|"c)(0)))
+            Dim Heads = CType(Field(L, "CharSubHeads"), String()), Lefts = CType(Field(L, "CharColLefts"), Integer())
+            Assert.Equal(Heads.Length, Lefts.Length)
+            Assert.Contains(Job.Split("|"c)(1), Heads)
+            ' A click on the first row in that column starts the in-place edit there.
+            W.Run(Sub()
+                      L.lstCharList.Refresh()
+                      Dim E As New MouseEventArgs(MouseButtons.Left, 1, Lefts(Array.IndexOf(Heads, Job.Split("|"c)(1))) + 2, L.lstCharList.GetItemRectangle(0).Top + 2, 0)
+                      For Each M In {"OnMouseDown", "OnMouseUp"}
+                          GetType(Control).GetMethod(M, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(L.lstCharList, {E})
+                      Next
+                  End Sub)
+            Assert.True(W.Run(Function() L.lstCharList.Controls.OfType(Of TextBox).Any), Job & " started no edit")
+        Next
+    End Sub
+End Class
