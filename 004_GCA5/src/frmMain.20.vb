@@ -67,11 +67,25 @@ Partial Public Class frmMain
     Public Sub DeActivateTraits() Handles mnuTraitsBonusesOff.Click, mnuRightClickBonusesOff.Click
         ForSelectedTraits(Sub(c, t) c.DeActivateItem(t.CollectionKey))
     End Sub
-    Public Sub EnableComponents() Handles mnuTraitsComponentEnable.Click, mnuRightClickComponentEnable.Click
+    Public Sub EnableComponents() Handles mnuRightClickComponentEnable.Click
         ForSelectedTraits(Sub(c, t) c.EnableItem(t))
     End Sub
-    Public Sub DisableComponents() Handles mnuTraitsComponentDisable.Click, mnuRightClickComponentDisable.Click
+    Public Sub DisableComponents() Handles mnuRightClickComponentDisable.Click
         ForSelectedTraits(Sub(c, t) c.DisableItem(t))
+    End Sub
+    ''' <summary>
+    ''' The Traits menu's Component items (enabled on a selected template) act on the components
+    ''' ("pkids") of the selected templates.
+    ''' </summary>
+    Private Sub TraitsComponentEnableOrDisable(sender As Object, e As EventArgs) Handles mnuTraitsComponentEnable.Click, mnuTraitsComponentDisable.Click
+        ForSelectedTraits(Sub(c, t)
+                              For Each k As String In ParseArray(t.TagItem("pkids"))
+                                  Dim Part As GCATrait = c.Items("k" & k)
+                                  If Part Is Nothing Then Continue For
+                                  If sender Is mnuTraitsComponentEnable Then c.EnableItem(Part) Else c.DisableItem(Part)
+                                  c.RefreshList(Part.ItemType) = True
+                              Next
+                          End Sub)
     End Sub
     Public Sub AddToCurrentLoadout() Handles mnuTraitsLoadoutAdd.Click, mnuRightClickLoadoutAdd.Click
         ForSelectedTraits(Sub(c, t) c.LoadOuts(c.CurrentLoadout).AddItem(t))
@@ -81,9 +95,17 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>Takes the selected traits out of their parents.</summary>
-    Public Sub ChildUnMake() Handles mnuTraitsParentRemoveFrom.Click, mnuRightClickParentRemoveFrom.Click
+    Public Sub ChildUnMake() Handles mnuRightClickParentRemoveFrom.Click
         ForSelectedTraits(Sub(c, t)
                               If t.ParentKey <> "" Then c.Items(t.ParentKey).RemoveChild(t)
+                          End Sub)
+    End Sub
+    ''' <summary>The Traits menu's Remove From (enabled on a selected parent) takes its children out of it.</summary>
+    Private Sub TraitsParentRemoveFrom() Handles mnuTraitsParentRemoveFrom.Click
+        ForSelectedTraits(Sub(c, t)
+                              For i As Integer = t.Children.Count To 1 Step -1
+                                  t.RemoveChild(t.Children(i))
+                              Next
                           End Sub)
     End Sub
 
@@ -116,7 +138,7 @@ Partial Public Class frmMain
     End Sub
     Public Sub NeedsCheckSelected() Handles mnuTraitsNeedsCheckSelected.Click, mnuRightClickNeedsCheckSelected.Click
         If CurChar Is Nothing OrElse MyCurrentlySelectedItems Is Nothing Then Exit Sub
-        CurChar.NeedsCheckSelected(MyCurrentlySelectedItems)
+        CurChar.NeedsCheckSelected(MyCurrentlySelectedItems, MyCurrentListType)
     End Sub
 
     ''' <summary>
