@@ -450,11 +450,14 @@ Public Enum GearType
     Item = 11
 End Enum
 
+''' <summary>
+''' The trait list numbers (TraitTypes) that SystemTrait tells apart by its ItemType.
+''' </summary>
 Public Enum ItemListTraitType
-    Nil
-    Skills
-    Spells
-    Weapons
+    Nil = 0
+    Skills = 9
+    Spells = 10
+    Weapons = 11
 End Enum
 
 ''' <summary>

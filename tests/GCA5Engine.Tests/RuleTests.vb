@@ -34,6 +34,17 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub LibraryTraitTagsGiveEquipmentWeightAndSpellType()
+        ' As the fast load reads a library's traits back.
+        Dim Gear As New SystemTrait With {.ItemType = TraitTypes.Equipment}
+        Gear.NewTagList("basecost(10), baseweight(2)")
+        Assert.Equal("2", Gear.ListDisplayWeight)
+        Dim Spell As New SystemTrait With {.ItemType = TraitTypes.Spells}
+        Spell.NewTagList("points(1)")
+        Assert.Equal("IQ/H", Spell.TagItem("type"))
+    End Sub
+
+    <Fact>
     Public Sub NewCharacterBuysNoAttributeLevelsAndMinScoreStopsLowering()
         Dim C As GCACharacter = NewChar()
         For Each T As GCATrait In C.ItemsByType(TraitTypes.Stats)
