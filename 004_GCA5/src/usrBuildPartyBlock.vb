@@ -17,7 +17,7 @@ Public Class usrBuildPartyBlock
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        For Each t As ConsoleBlockType In [Enum].GetValues(GetType(ConsoleBlockType))
+        For Each t As ConsoleBlockType In [Enum].GetValues(GetType(ConsoleBlockType)).Cast(Of ConsoleBlockType).Distinct
             cboType.Items.Add(t)
         Next
         For i As Integer = 1 To 12

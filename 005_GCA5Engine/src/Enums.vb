@@ -372,9 +372,11 @@ End Enum
 ''' </summary>
 Public Enum ConsoleBlockType
     TraitList = 0
-    Attributes = 1
+    ' The default card's attribute and adjustment blocks (GMConsoleManager) are the ones the card
+    ' builder shows (PartyConsoleCharacterBlock).
+    Attributes = 4
     History = 2
-    Adjustments = 3
+    Adjustments = 5
     CharSheetAttributes = 4
     CharSheetAdjustments = 5
     CharSheetRollHistory = 6

@@ -252,15 +252,30 @@ Public Class FormTests
               End Sub)
     End Sub
     <Fact>
-    Public Sub PartyCardsShowTheHistoryBlock()
+    Public Sub PartyCardsShowTheirDefaultBlocks()
         Dim F = W.Form
-        Dim Blocks As Func(Of Control, IEnumerable(Of PartyConsoleHistoryBlock)) = Function(c) c.Controls.OfType(Of PartyConsoleHistoryBlock).Concat(c.Controls.Cast(Of Control).SelectMany(Blocks))
+        Dim Blocks As Func(Of Control, IEnumerable(Of Control)) = Function(c) c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Blocks(x)))
         W.Run(Sub() F.toolbitConsoleMode.PerformClick())
-        Dim Found = W.Run(Function() Blocks(F.partyDisplay).ToList)
+        Dim Found = W.Run(Function() Blocks(F.partyDisplay).OfType(Of PartyConsoleHistoryBlock).ToList)
         Dim Shown = W.Run(Function() Found.All(Function(b) b.ConsoleBlockData IsNot Nothing AndAlso b.lstBox.Visible))
+        ' The default card's attributes and adjustments blocks are built too.
+        Dim Others = W.Run(Function() Blocks(F.partyDisplay).Where(Function(b) TypeOf b Is PartyConsoleAttributesBlock OrElse TypeOf b Is PartyConsoleAdjustmentsBlock).Count)
+        ' Damage applied in a card's adjustments block is its attributes block's current HP.
+        Dim HP = W.Run(Function()
+                           Dim Adj = Blocks(F.partyDisplay).OfType(Of PartyConsoleAdjustmentsBlock).First, Card = Adj.ConsoleBlockData
+                           Adj.txtApplyDamage.Text = "3"
+                           Adj.btnApply.PerformClick()
+                           Dim Text = Blocks(F.partyDisplay).OfType(Of PartyConsoleAttributesBlock).First(Function(b) b.ConsoleBlockData Is Card).lblHP.Text
+                           Card.ResetAdjustments()
+                           Card.SaveDataIntoCharacter()
+                           Dim Base = Card.Character.ItemByNameAndExt("Hit Points", 1).Score
+                           Return {Base & " / " & (Base - 3), Text}
+                       End Function)
         W.Run(Sub() F.toolbitCompactMode.PerformClick())
         Assert.Equal(W.Run(Function() Sys.Characters.Count), Found.Count)
+        Assert.Equal(2 * Found.Count, Others)
         Assert.True(Shown)
+        Assert.Equal(HP(0), HP(1))
         ' Zoomed while hidden and back, each card fits its blocks at the size it had.
         Dim Sizes = Function() W.Run(Function() String.Join(" ", F.partyDisplay.flowConsole.Controls.Cast(Of Control).Select(Function(c) c.Size.ToString)))
         Dim Before = Sizes()
