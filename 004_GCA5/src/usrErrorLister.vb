@@ -127,8 +127,6 @@ Public Class usrErrorLister
         ' If the ListBox has focus, draw the focus rectangle around the selected item.
         e.DrawFocusRectangle()
 
-        g.Dispose()
-
     End Sub
     Private Sub lstErrors_MeasureItem(ByVal sender As Object, ByVal e As System.Windows.Forms.MeasureItemEventArgs) Handles lstErrors.MeasureItem
 
@@ -165,7 +163,6 @@ Public Class usrErrorLister
         End If
         e.ItemWidth = MyDocWidth                ' width must be defined, fractions not allowed.
         e.ItemHeight = MyHeight
-        g.Dispose()
 
     End Sub
 
