@@ -40,7 +40,9 @@ Public Class frmMods
             tabItems.TabPages.Clear()
             If MyItems Is Nothing Then Exit Property
             For Each itm As GCATrait In MyItems
-                Dim page As New TabPage(itm.FullNameTL) With {.Tag = itm}
+                ' Sized now: Mono leaves a page 200x100 until the dialog shows, too short for the
+                ' applied list to select the trait's new modifiers as it fills.
+                Dim page As New TabPage(itm.FullNameTL) With {.Tag = itm, .Size = tabItems.DisplayRectangle.Size}
                 Dim lists As New usrClassicModLists With {.Dock = DockStyle.Fill}
                 page.Controls.Add(lists)
                 tabItems.TabPages.Add(page)
