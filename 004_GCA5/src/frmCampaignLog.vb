@@ -75,11 +75,14 @@ Public Class frmCampaignLog
         lblTotals.Text = "  Logged points: " & points & "    Logged money: " & money
     End Sub
 
-    Private Sub gridLog_CellValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles gridLog.CellValueChanged, gridLog.RowsRemoved
+    ' Mono raises RowsRemoved as it rebuilds its new row when the grid is created, while the last
+    ' entry counts as the new row; so the totals are taken again once the log shows.
+    Private Sub gridLog_CellValueChanged(ByVal sender As Object, ByVal e As EventArgs) Handles gridLog.CellValueChanged, gridLog.RowsRemoved, Me.Shown
         If MyCampaign IsNot Nothing Then ShowTotals()
     End Sub
 
-    Private Sub gridLog_DefaultValuesNeeded(ByVal sender As Object, ByVal e As DataGridViewRowEventArgs) Handles gridLog.DefaultValuesNeeded
+    ' Mono never raises DefaultValuesNeeded; it raises UserAddedRow as the user enters the new row, with that row.
+    Private Sub gridLog_DefaultValuesNeeded(ByVal sender As Object, ByVal e As DataGridViewRowEventArgs) Handles gridLog.DefaultValuesNeeded, gridLog.UserAddedRow
         e.Row.Cells(0).Value = Now.ToShortDateString
         e.Row.Cells(3).Value = 0
         e.Row.Cells(4).Value = 0
