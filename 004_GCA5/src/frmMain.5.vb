@@ -586,6 +586,7 @@ Partial Public Class frmMain
         myDialog.Font = DisplayConfig.DisplayFont
         Me.Cursor = Cursors.Default
         myDialog.ShowDialog(Me)
+        TooBusyForLoadingCharacters = False
 
         ' On cancel the dialog settings are not saved and nothing is written.
         If myDialog.Canceled Then

@@ -41,6 +41,8 @@ Public Class StartTests
     <Fact>
     Public Sub DroppedFileOpens()
         Dim File = SavedCharacter("dropped")
+        ' Also after File → Save as Template was cancelled.
+        W.Run(Sub() W.Form.menuFileSaveAsTemplate.PerformClick())
         Dim Drop As New DataObject(DataFormats.FileDrop, New String() {File})
         W.Call("frmMain_DragDrop", W.Form, New DragEventArgs(Drop, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
         Assert.Equal(File, LastFileName())
