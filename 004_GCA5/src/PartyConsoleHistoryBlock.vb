@@ -4,18 +4,10 @@ Imports GCA5Engine
 ''' clear them all. Removing adjustments changes the current HP and FP, so AdjustmentMade is raised.
 ''' </summary>
 Public Class PartyConsoleHistoryBlock
-    Inherits UserControl
 
     Private MyChar As GCACharacter
     Private MyConsoleBlockData As GMConsoleContainer
     Private MyColorProfile As BoxSettingsTraits
-
-    Friend WithEvents pnlSurface As New Panel With {.Dock = DockStyle.Top}
-    Friend WithEvents lblHeader As New Label With {.Dock = DockStyle.Top, .AutoSize = False, .TextAlign = ContentAlignment.MiddleLeft}
-    Friend WithEvents lstBox As New ListBox With {.Dock = DockStyle.Fill, .IntegralHeight = False}
-    Friend WithEvents pnlButtons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink}
-    Friend WithEvents btnClear As New Button With {.Text = "Clear", .AutoSize = True}
-    Friend WithEvents btnDelete As New Button With {.Text = "Delete", .AutoSize = True, .Enabled = False}
 
     Public Event AdjustmentMade(ByVal sender As Object)
 
@@ -67,12 +59,11 @@ Public Class PartyConsoleHistoryBlock
     Public Property DesiredSize As New Size(0, 0)
 
     Public Sub New()
-        Me.Size = New Size(200, 150)
-        pnlButtons.Controls.AddRange(New Control() {btnClear, btnDelete})
-        pnlSurface.Controls.Add(lstBox)
-        pnlSurface.Controls.Add(pnlButtons)
-        pnlSurface.Controls.Add(lblHeader)
-        Me.Controls.Add(pnlSurface)
+
+        ' This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        ' Add any initialization after the InitializeComponent() call.
         MyColorProfile = EngineConfig.SystemBoxColors.LibraryTraitColors
     End Sub
 

@@ -4,33 +4,19 @@
 ''' another library, 4 don't load the character; 0 offers all); SelectedOption returns the bit chosen.
 ''' </summary>
 Public Class frmCharLibNotFound
-    Inherits Form
 
     Private Shared ReadOnly Answers As String() = {"Load the character with the current library.", "Choose another library for the character.", "Don't load the character."}
 
     Public Property Canceled As Boolean = True
     Public Property SelectedOption As Integer = 0
 
-    Friend WithEvents lblMessage As New Label With {.Dock = DockStyle.Top, .Height = 70, .Padding = New Padding(8)}
-    Friend WithEvents pnlOptions As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .FlowDirection = FlowDirection.TopDown, .Padding = New Padding(8, 0, 0, 0)}
-    Friend WithEvents pnlButtons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .AutoSize = True}
-    Friend WithEvents btnCancel As New Button With {.Text = "&Cancel", .DialogResult = DialogResult.Cancel}
-    Friend WithEvents btnOK As New Button With {.Text = "&OK"}
-
     Public Sub New()
-        Me.Text = "Library Not Found"
-        Me.ClientSize = New Size(420, 200)
-        Me.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedDialog
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ShowInTaskbar = False
-        Me.MinimizeBox = False
-        Me.MaximizeBox = False
-        pnlButtons.Controls.AddRange(New Control() {btnCancel, btnOK})
-        Me.Controls.Add(pnlOptions)
-        Me.Controls.Add(lblMessage)
-        Me.Controls.Add(pnlButtons)
-        Me.AcceptButton = btnOK
-        Me.CancelButton = btnCancel
+
+        ' This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        ' Add any initialization after the InitializeComponent() call.
+        ' One radio button per answer offered.
         OptionFlags = 0
     End Sub
 

@@ -5,25 +5,9 @@ Imports GCA5Engine
 ''' the page shown first and the one shown last; Canceled is False when closed with Done.
 ''' </summary>
 Public Class frmEditItemsAdvanced
-    Inherits Form
 
     Private MyItems As Collection
     Public Property Canceled As Boolean = True
-
-    Friend WithEvents tabItems As New TabControl With {.Dock = DockStyle.Fill}
-    Friend WithEvents pnlButtons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .AutoSize = True}
-    Friend WithEvents btnOK As New Button With {.Text = "&Done"}
-
-    Public Sub New()
-        Me.Text = "Advanced Edit"
-        Me.ClientSize = New Size(560, 480)
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ShowInTaskbar = False
-        Me.MinimizeBox = False
-        pnlButtons.Controls.Add(btnOK)
-        Me.Controls.Add(tabItems)
-        Me.Controls.Add(pnlButtons)
-    End Sub
 
     Public Property CurTab() As Integer
         Get

@@ -3,19 +3,17 @@
 ''' selected in the trait lists, which hand their selection over through SetSelectedItems.
 ''' </summary>
 Public Class frmFloater
-    Inherits System.Windows.Forms.Form
 
-    Private WithEvents EditTools As New usrCharacterEditTools
     Private MySelectedItems As GCA5Engine.SortedTraitCollection
 
     Public Sub New()
-        FormBorderStyle = FormBorderStyle.SizableToolWindow
-        ShowInTaskbar = False
-        Text = "Selected Traits"
+
+        ' This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        ' Add any initialization after the InitializeComponent() call.
         ' The tools' designer size shows all the buttons (their PreferredSize is tiny under Mono).
         ClientSize = EditTools.Size
-        EditTools.Dock = DockStyle.Fill
-        Controls.Add(EditTools)
         ' Zeros mean no placement was saved yet, so the default start position is kept.
         If frmMain.WindowsConfig.FloaterSize.Width > 0 AndAlso frmMain.WindowsConfig.FloaterSize.Height > 0 Then
             StartPosition = FormStartPosition.Manual

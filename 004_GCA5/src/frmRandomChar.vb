@@ -6,34 +6,9 @@ Imports GCA5Engine
 ''' template; otherwise the template goes to the current character.
 ''' </summary>
 Public Class frmRandomChar
-    Inherits Form
 
     Public Property CreateNew As Boolean = False
     Public Property Canceled As Boolean = True
-
-    Friend WithEvents lblTemplates As New Label With {.Text = "Template", .Dock = DockStyle.Top, .Height = 22}
-    Friend WithEvents lstTemplates As New ListBox With {.Dock = DockStyle.Fill, .IntegralHeight = False}
-    Friend WithEvents pnlCount As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .AutoSize = True}
-    Friend WithEvents lblCount As New Label With {.Text = "Number of new characters", .AutoSize = True, .Margin = New Padding(3, 6, 3, 3)}
-    Friend WithEvents numCount As New NumericUpDown With {.Minimum = 1, .Maximum = 50, .Value = 1, .Width = 60}
-    Friend WithEvents pnlButtons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .AutoSize = True}
-    Friend WithEvents btnCancel As New Button With {.Text = "&Cancel", .DialogResult = DialogResult.Cancel}
-    Friend WithEvents btnOK As New Button With {.Text = "&OK"}
-
-    Public Sub New()
-        Me.Text = "Randomized Template"
-        Me.ClientSize = New Size(380, 380)
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ShowInTaskbar = False
-        Me.MinimizeBox = False
-        pnlCount.Controls.AddRange(New Control() {lblCount, numCount})
-        pnlButtons.Controls.AddRange(New Control() {btnCancel, btnOK})
-        Me.Controls.Add(lstTemplates)
-        Me.Controls.Add(lblTemplates)
-        Me.Controls.Add(pnlCount)
-        Me.Controls.Add(pnlButtons)
-        Me.CancelButton = btnCancel
-    End Sub
 
     Private Class TemplateLine
         Public ReadOnly Trait As SystemTrait

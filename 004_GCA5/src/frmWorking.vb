@@ -3,22 +3,6 @@
 ''' thread. It paints itself as soon as it is shown, since the caller keeps the thread busy.
 ''' </summary>
 Public Class frmWorking
-    Inherits Form
-
-    Friend WithEvents lblWorking As New Label With {.Text = "Working, please wait...", .Dock = DockStyle.Fill, .TextAlign = ContentAlignment.MiddleCenter}
-    Friend WithEvents barProgress As New ProgressBar With {.Dock = DockStyle.Bottom, .Style = ProgressBarStyle.Marquee, .Height = 12}
-
-    Public Sub New()
-        Me.FormBorderStyle = Windows.Forms.FormBorderStyle.FixedToolWindow
-        Me.ControlBox = False
-        Me.ShowInTaskbar = False
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.Text = "Working"
-        Me.ClientSize = New Size(260, 70)
-        Me.Padding = New Padding(8)
-        Me.Controls.Add(lblWorking)
-        Me.Controls.Add(barProgress)
-    End Sub
 
     Private Sub frmWorking_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
         If Not Me.Visible Then Exit Sub
