@@ -48,10 +48,10 @@ Partial Class frmSplash
         'frmSplash
         '
         Me.BackColor = System.Drawing.Color.White
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.ClientSize = New System.Drawing.Size(420, 140)
         Me.Controls.Add(Me.lblCopyright)
         Me.Controls.Add(Me.lblTitle)
-        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.Name = "frmSplash"
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
