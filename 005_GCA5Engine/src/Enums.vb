@@ -135,7 +135,7 @@ End Enum
     IgnoreStringsInQuotes = Quotes
     CommaOutsideQuotes = Quotes
     CaseInsensitive = None
-    AND_CONDITION = None
+    AND_CONDITION = Braces
 End Enum
 
 <Flags()> Public Enum MatchContainers
