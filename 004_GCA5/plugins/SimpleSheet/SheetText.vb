@@ -3,7 +3,7 @@ Imports GCA5Engine
 ''' <summary>
 ''' The lines of the plain text sheet: a character's name, player and points, then each trait list
 ''' with its visible traits (attributes, skills and spells with their score, equipment with its count)
-''' and their points. Each line comes with its trait, or Nothing for a heading.
+''' and their points (left out when ShowPoints is False). Each line comes with its trait, or Nothing for a heading.
 ''' </summary>
 Friend Module SheetText
 
@@ -18,7 +18,7 @@ Friend Module SheetText
         Return Result
     End Function
 
-    Public Function Lines(ByVal c As GCACharacter) As List(Of KeyValuePair(Of String, GCATrait))
+    Public Function Lines(ByVal c As GCACharacter, Optional ByVal ShowPoints As Boolean = True) As List(Of KeyValuePair(Of String, GCATrait))
         Dim Result As New List(Of KeyValuePair(Of String, GCATrait))
         Result.Add(New KeyValuePair(Of String, GCATrait)(c.Name, Nothing))
         Result.Add(New KeyValuePair(Of String, GCATrait)("Player: " & c.Player, Nothing))
@@ -33,13 +33,14 @@ Friend Module SheetText
                     Heading = True
                 End If
                 Dim Text As String = t.DisplayName
+                Dim Points As String = If(ShowPoints, " [" & t.Points & "]", "")
                 Select Case ListNum
                     Case TraitTypes.Stats, TraitTypes.Skills, TraitTypes.Spells
-                        Text &= " " & t.DisplayScore & " [" & t.Points & "]"
+                        Text &= " " & t.DisplayScore & Points
                     Case TraitTypes.Equipment
                         If t.DisplayScore <> "" Then Text = t.DisplayScore & " x " & Text
                     Case Else
-                        Text &= " [" & t.Points & "]"
+                        Text &= Points
                 End Select
                 Result.Add(New KeyValuePair(Of String, GCATrait)("  " & Text, t))
             Next

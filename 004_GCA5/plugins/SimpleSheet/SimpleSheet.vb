@@ -31,6 +31,8 @@ Public Class SimpleSheet
     End Sub
 
     Public Sub CreateOptions(ByVal Options As SheetOptionsManager) Implements IBasicPlugin.CreateOptions
+        Options.AddOption(New SheetOption("TraitLines", OptionType.oHeader, "Trait lines"))
+        Options.AddOption(New SheetOption("ShowPoints", OptionType.oTrueFalse, "Show each trait's points?"))
     End Sub
 
     Public Function GeneratePrinterDocument(ByVal Party As Party, ByVal PageSettings As C1PageSettings, ByVal Options As SheetOptionsManager) As C1PrintDocument Implements IPrinterSheet.GeneratePrinterDocument
@@ -47,7 +49,7 @@ Public Class SimpleSheet
         For Each c In SheetText.Characters(Party)
             Dim CurPage As Page = Nothing
             Dim Y As Double = Bottom
-            For Each Line In SheetText.Lines(c)
+            For Each Line In SheetText.Lines(c, Options.ValueTrueFalse("ShowPoints"))
                 If Y + LineHeight > Bottom Then
                     CurPage = New Page
                     Doc.Pages.Add(CurPage)
