@@ -540,7 +540,7 @@ Public Class frmManageLibrary
                 If TempName.EndsWith("\") Then
                     TempName = RemoveFromEnd(TempName, "\", True)
                 End If
-                PathArray = Split(TempName, "\")
+                PathArray = Split(Replace(TempName, "/", "\"), "\")
                 TempName = PathArray.Last
                 CurrentBook = New BookInfo
                 CurrentBook.Name = "back to '" & TempName & "'"
@@ -598,7 +598,7 @@ Public Class frmManageLibrary
                 If TempName.EndsWith("\") Then
                     TempName = RemoveFromEnd(TempName, "\", True)
                 End If
-                PathArray = Split(TempName, "\")
+                PathArray = Split(Replace(TempName, "/", "\"), "\")
                 TempName = PathArray.Last
                 CurrentBook = New BookInfo
                 CurrentBook.Name = "back to '" & TempName & "'"

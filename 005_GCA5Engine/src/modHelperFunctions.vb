@@ -335,8 +335,8 @@ Public Module modHelperFunctions
         '   FilePath = path portion
         Dim d As Integer        ' index
 
-        ' Find the last '\'
-        d = InstrBack(-1, FileNameWithPath, "\")
+        ' Find the last '\' or '/' (paths under Mono have '/')
+        d = Math.Max(InstrBack(-1, FileNameWithPath, "\"), InstrBack(-1, FileNameWithPath, "/"))
         If d > 0 Then
             ' Yes, we have a path
             FileName = Mid(FileNameWithPath, d + 1)
