@@ -26,11 +26,12 @@ Public Enum LoggingPanePosition
 End Enum
 
 ''' <summary>
-''' The weapon modes an attack box lists; a box's start-up mode is this number as text.
+''' The weapon modes an attack box lists; a box's start-up mode is this number as text, and the
+''' party card's two attack boxes are given it as their ItemType (100 and 101).
 ''' </summary>
 Public Enum AttackType
-    Melee = 0
-    Ranged = 1
+    Melee = 100
+    Ranged = 101
 End Enum
 
 ''' <summary>
