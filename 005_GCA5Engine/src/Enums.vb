@@ -306,12 +306,13 @@ Public Enum FOType
 End Enum
 
 ''' <summary>
-''' Same values as System.Drawing.StringAlignment, which the field objects store.
+''' Index in the field object builder's alignment list: inside left, outside left, inside right,
+''' outside right (the last one, OutsideEndOfColumn).
 ''' </summary>
 Public Enum FOColumnAlignment
     InsideColumnLeft = 0
     InsideBeginningOfColumn = 0
-    OutsideEndOfColumn = 2
+    OutsideEndOfColumn = 3
 End Enum
 
 Public Enum TargetStatus
