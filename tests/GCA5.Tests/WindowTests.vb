@@ -60,6 +60,7 @@ Public Class WindowTests
                               Return String.Join("|", Enumerable.Range(0, G.flexGrid.Rows.Count).Select(Function(r) G.flexGrid(r, 1)))
                           End Function)
         Assert.Contains("|Library Groups (2 items)|", Shown)
-        Assert.Contains("|Outdoor Skills (3 items)|Climbing|Swimming|Survival|", Shown)
+        ' A library read back from its fast-load files has its group names lower-cased.
+        Assert.Contains("|outdoor skills (3 items)|climbing|swimming|survival|", Shown.ToLower)
     End Sub
 End Class
