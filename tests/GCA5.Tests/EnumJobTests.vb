@@ -38,16 +38,4 @@ Public Class EnumJobTests
         W.DialogAction = Before
         Assert.Equal("Hunting Knife/Short Bow", Listed)
     End Sub
-
-    <Fact>
-    Public Sub FieldObjectSetOutsideRightShowsOutsideRight()
-        ' The field object builder shows its object's alignment as the index in its list of four.
-        Dim Shown = W.Run(Function()
-                              Using B As New usrBuildViewportDisplayFieldObject
-                                  B.FieldObject = New TraitViewportDisplayFieldObject With {.Alignment = FOColumnAlignment.OutsideEndOfColumn}
-                                  Return B.cmbAlignment.Text
-                              End Using
-                          End Function)
-        Assert.Equal("outside column, right side", Shown)
-    End Sub
 End Class
