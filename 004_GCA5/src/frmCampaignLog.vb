@@ -5,35 +5,9 @@ Imports GCA5Engine
 ''' totals are shown as the rows change.
 ''' </summary>
 Public Class frmCampaignLog
-    Inherits Form
 
     Private MyCampaign As CampaignInfo
     Public Property Canceled As Boolean = True
-
-    Friend WithEvents gridLog As New DataGridView With {.Dock = DockStyle.Fill, .AllowUserToAddRows = True, .AllowUserToDeleteRows = True, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill, .RowHeadersWidth = 24}
-    Friend WithEvents lblTotals As New Label With {.Dock = DockStyle.Bottom, .Height = 24, .TextAlign = ContentAlignment.MiddleLeft}
-    Friend WithEvents pnlButtons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .AutoSize = True}
-    Friend WithEvents btnCancel As New Button With {.Text = "&Cancel", .DialogResult = DialogResult.Cancel}
-    Friend WithEvents btnOK As New Button With {.Text = "&OK"}
-
-    Public Sub New()
-        Me.Text = "Campaign Log"
-        Me.ClientSize = New Size(700, 380)
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ShowInTaskbar = False
-        Me.MinimizeBox = False
-        gridLog.Columns.Add("EntryDate", "Entry Date")
-        gridLog.Columns.Add("CampaignDate", "Campaign Date")
-        gridLog.Columns.Add("Caption", "Caption")
-        gridLog.Columns.Add("CharPoints", "Points")
-        gridLog.Columns.Add("CharMoney", "Money")
-        gridLog.Columns.Add("Notes", "Notes")
-        pnlButtons.Controls.AddRange(New Control() {btnCancel, btnOK})
-        Me.Controls.Add(gridLog)
-        Me.Controls.Add(lblTotals)
-        Me.Controls.Add(pnlButtons)
-        Me.CancelButton = btnCancel
-    End Sub
 
     Public Property CampaignInfo() As CampaignInfo
         Get

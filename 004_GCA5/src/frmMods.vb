@@ -6,29 +6,9 @@ Imports GCA5Engine
 ''' dialog was closed with Done.
 ''' </summary>
 Public Class frmMods
-    Inherits Form
 
     Private MyItems As Collection
     Public Property Canceled As Boolean = True
-
-    Friend WithEvents tabItems As New TabControl With {.Dock = DockStyle.Fill}
-    Friend WithEvents pnlBottom As New Panel With {.Dock = DockStyle.Bottom, .Height = 36}
-    Friend WithEvents lblCost As New Label With {.AutoSize = True, .Location = New Point(8, 10)}
-    Friend WithEvents btnOK As New Button With {.Text = "&Done", .Anchor = AnchorStyles.Right Or AnchorStyles.Top, .DialogResult = DialogResult.OK}
-
-    Public Sub New()
-        Me.Text = "Modifiers"
-        Me.ClientSize = New Size(760, 520)
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ShowInTaskbar = False
-        Me.MinimizeBox = False
-        btnOK.Location = New Point(pnlBottom.Width - btnOK.Width - 8, 6)
-        pnlBottom.Controls.Add(lblCost)
-        pnlBottom.Controls.Add(btnOK)
-        Me.Controls.Add(tabItems)
-        Me.Controls.Add(pnlBottom)
-        Me.AcceptButton = btnOK
-    End Sub
 
     ''' <summary>The traits (GCATrait) whose modifiers are edited.</summary>
     Public Property Items() As Collection

@@ -3,29 +3,9 @@
 ''' each plugin's IsDisabled follows its box and Plugins hands the list back; Canceled otherwise.
 ''' </summary>
 Public Class frmPlugins
-    Inherits Form
 
     Private MyPlugins As Collection
     Public Property Canceled As Boolean = True
-
-    Friend WithEvents lstPlugins As New CheckedListBox With {.Dock = DockStyle.Fill, .CheckOnClick = True, .IntegralHeight = False, .DisplayMember = "PluginName"}
-    Friend WithEvents lblInfo As New Label With {.Dock = DockStyle.Bottom, .Height = 60, .Padding = New Padding(4)}
-    Friend WithEvents pnlButtons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .AutoSize = True}
-    Friend WithEvents btnCancel As New Button With {.Text = "&Cancel", .DialogResult = DialogResult.Cancel}
-    Friend WithEvents btnOK As New Button With {.Text = "&OK"}
-
-    Public Sub New()
-        Me.Text = "Plugins"
-        Me.ClientSize = New Size(460, 400)
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ShowInTaskbar = False
-        Me.MinimizeBox = False
-        pnlButtons.Controls.AddRange(New Control() {btnCancel, btnOK})
-        Me.Controls.Add(lstPlugins)
-        Me.Controls.Add(lblInfo)
-        Me.Controls.Add(pnlButtons)
-        Me.CancelButton = btnCancel
-    End Sub
 
     ''' <summary>The plugins (PluginReference), keyed by class name.</summary>
     Public Property Plugins() As Collection

@@ -7,7 +7,6 @@ Imports C1.C1Preview
 ''' Print opens the print dialog of the shown document.
 ''' </summary>
 Public Class frmPreview
-    Inherits Form
 
     Public Property AvailablePlugins As Collection
     Public Property PrinterSheets As PrintSheetManager
@@ -18,23 +17,6 @@ Public Class frmPreview
 
     Private Doc As C1PrintDocument
     Private Filling As Boolean = False
-
-    Friend WithEvents pnlTop As New Panel With {.Dock = DockStyle.Top, .Height = 32}
-    Friend WithEvents cboProfiles As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList, .Location = New Point(6, 5), .Width = 280}
-    Friend WithEvents btnPrint As New Button With {.Text = "&Print...", .Location = New Point(292, 4)}
-    Friend WithEvents btnClose As New Button With {.Text = "&Close", .Location = New Point(372, 4), .DialogResult = DialogResult.Cancel}
-    Friend WithEvents PreviewPane As New C1.Win.C1Preview.C1PreviewPane With {.Dock = DockStyle.Fill}
-
-    Public Sub New()
-        Me.Text = "Print Preview"
-        Me.ClientSize = New Size(700, 800)
-        Me.StartPosition = FormStartPosition.CenterScreen
-        Me.ShowInTaskbar = False
-        pnlTop.Controls.AddRange(New Control() {cboProfiles, btnPrint, btnClose})
-        Me.Controls.Add(PreviewPane)
-        Me.Controls.Add(pnlTop)
-        Me.CancelButton = btnClose
-    End Sub
 
     ''' <summary>Fills the profile list and shows the sheet of PrinterSheetProfile.</summary>
     Public Sub Go()

@@ -5,35 +5,12 @@ Imports GCA5Engine
 ''' plugin are in SelectedProfile and SelectedPlugin and Canceled is False.
 ''' </summary>
 Public Class frmSelectExport
-    Inherits Form
 
     Private MyPlugins As Collection
 
     Public Property Canceled As Boolean = True
     Public Property SelectedProfile As ProfileName
     Public Property SelectedPlugin As PluginReference
-
-    Friend WithEvents lstProfiles As New ListBox With {.Dock = DockStyle.Fill, .IntegralHeight = False}
-    Friend WithEvents lblDescription As New Label With {.Dock = DockStyle.Bottom, .AutoSize = False, .Height = 60, .Padding = New Padding(4)}
-    Friend WithEvents pnlBottom As New Panel With {.Dock = DockStyle.Bottom, .Height = 36}
-    Friend WithEvents btnOK As New Button With {.Text = "&Export", .Anchor = AnchorStyles.Top Or AnchorStyles.Right}
-    Friend WithEvents btnCancel As New Button With {.Text = "&Cancel", .Anchor = AnchorStyles.Top Or AnchorStyles.Right, .DialogResult = DialogResult.Cancel}
-
-    Public Sub New()
-        Me.Text = "Export"
-        Me.ClientSize = New Size(380, 340)
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ShowInTaskbar = False
-        Me.MinimizeBox = False
-        btnCancel.Location = New Point(pnlBottom.Width - btnCancel.Width - 6, 6)
-        btnOK.Location = New Point(btnCancel.Left - btnOK.Width - 6, 6)
-        pnlBottom.Controls.AddRange(New Control() {btnOK, btnCancel})
-        Me.Controls.Add(lstProfiles)
-        Me.Controls.Add(lblDescription)
-        Me.Controls.Add(pnlBottom)
-        Me.AcceptButton = btnOK
-        Me.CancelButton = btnCancel
-    End Sub
 
     Private Class ExportItem
         Public ReadOnly Profile As New ProfileName

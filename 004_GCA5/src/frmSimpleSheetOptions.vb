@@ -4,7 +4,6 @@ Imports GCA5Engine
 ''' Defaults. Values are edited in place; Cancel puts back the values the dialog started with.
 ''' </summary>
 Public Class frmSimpleSheetOptions
-    Inherits Form
 
     Private MyOptions As SheetOptionsManager
     Private StartValues As New List(Of Object)
@@ -12,26 +11,6 @@ Public Class frmSimpleSheetOptions
     Public Property Canceled As Boolean = True
     Public Property Plugin As Object
     Public Property AlwaysStartWithDefaultSettings As Boolean = False
-
-    Friend WithEvents lblCaption As New Label With {.Dock = DockStyle.Top, .AutoSize = False, .Height = 30, .Padding = New Padding(6)}
-    Friend WithEvents pnlOptions As New usrSheetOptionsPanel With {.Dock = DockStyle.Fill}
-    Friend WithEvents pnlButtons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .AutoSize = True}
-    Friend WithEvents btnCancel As New Button With {.Text = "&Cancel", .DialogResult = DialogResult.Cancel}
-    Friend WithEvents btnOK As New Button With {.Text = "&OK"}
-    Friend WithEvents btnDefaults As New Button With {.Text = "&Defaults"}
-
-    Public Sub New()
-        Me.Text = "Options"
-        Me.ClientSize = New Size(460, 480)
-        Me.StartPosition = FormStartPosition.CenterParent
-        Me.ShowInTaskbar = False
-        Me.MinimizeBox = False
-        pnlButtons.Controls.AddRange(New Control() {btnCancel, btnOK, btnDefaults})
-        Me.Controls.Add(pnlOptions)
-        Me.Controls.Add(lblCaption)
-        Me.Controls.Add(pnlButtons)
-        Me.CancelButton = btnCancel
-    End Sub
 
     Public Property Title() As String
         Get

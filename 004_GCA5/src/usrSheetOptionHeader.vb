@@ -1,17 +1,10 @@
 ' A sheet option header: the prompt shown in bold as a section title over the options that follow. It holds no value.
 Public Class usrSheetOptionHeader
-    Inherits UserControl
     Implements Interfaces.ISheetOptionControl
 
     Public Event ValueChanged(ByVal sender As Interfaces.ISheetOptionControl) Implements Interfaces.ISheetOptionControl.ValueChanged
 
     Private MyOption As New GCA5Engine.SheetOption
-    Friend WithEvents lblHeader As New Label With {.AutoSize = False, .Location = New Point(3, 6)}
-
-    Public Sub New()
-        Me.Size = New Size(400, 28)
-        Me.Controls.Add(lblHeader)
-    End Sub
 
     Public Property SheetOption() As GCA5Engine.SheetOption Implements Interfaces.ISheetOptionControl.SheetOption
         Get

@@ -1,20 +1,11 @@
 ' A sheet option caption with an image. The prompt reads "[image=file]caption text": the file (a path, or a name in
 ' the program folder) is shown above the caption text. It holds no value.
 Public Class usrSheetOptionImageCaption
-    Inherits UserControl
     Implements Interfaces.ISheetOptionControl
 
     Public Event ValueChanged(ByVal sender As Interfaces.ISheetOptionControl) Implements Interfaces.ISheetOptionControl.ValueChanged
 
     Private MyOption As New GCA5Engine.SheetOption
-    Friend WithEvents picImage As New PictureBox With {.SizeMode = PictureBoxSizeMode.Zoom, .Location = New Point(3, 3), .Size = New Size(0, 0)}
-    Friend WithEvents lblCaption As New Label With {.AutoSize = False}
-
-    Public Sub New()
-        Me.Size = New Size(400, 28)
-        Me.Controls.Add(picImage)
-        Me.Controls.Add(lblCaption)
-    End Sub
 
     Public Property SheetOption() As GCA5Engine.SheetOption Implements Interfaces.ISheetOptionControl.SheetOption
         Get

@@ -1,6 +1,5 @@
 ' A sheet option editor for a true/false value: Yes/No radio buttons (AsYesNo) or a single check box.
 Public Class usrSheetOptionTrueFalse
-    Inherits UserControl
     Implements Interfaces.ISheetOptionControl
 
     Public Event ValueChanged(ByVal sender As Interfaces.ISheetOptionControl) Implements Interfaces.ISheetOptionControl.ValueChanged
@@ -8,14 +7,13 @@ Public Class usrSheetOptionTrueFalse
     Private MyOption As New GCA5Engine.SheetOption
     Private pAsYesNo As Boolean = False
     Private Loading As Boolean = False
-    Friend WithEvents lblPrompt As New Label With {.AutoSize = False, .Location = New Point(3, 6)}
-    Friend WithEvents chkValue As New CheckBox With {.AutoSize = True}
-    Friend WithEvents radYes As New RadioButton With {.Text = "Yes", .AutoSize = True}
-    Friend WithEvents radNo As New RadioButton With {.Text = "No", .AutoSize = True}
 
     Public Sub New()
-        Me.Size = New Size(400, 30)
-        Me.Controls.AddRange(New Control() {lblPrompt, chkValue, radYes, radNo})
+
+        ' This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        ' Add any initialization after the InitializeComponent() call.
         ArrangeControls()
     End Sub
 
