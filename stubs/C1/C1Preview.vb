@@ -108,7 +108,7 @@ Namespace C1.C1Preview
         Public Property Landscape As Boolean
         Friend PaperWidth As Double = 8.5, PaperHeight As Double = 11 ' inches, portrait
 
-        Friend Shared Function Inches(ByVal length As Object) As Double
+        Public Shared Function Inches(ByVal length As Object) As Double
             Dim s = Convert.ToString(length, CultureInfo.InvariantCulture).Trim.ToLowerInvariant
             Dim n = Val(s)
             If s.EndsWith("mm") Then Return n / 25.4

@@ -42,9 +42,9 @@ Public Class SimpleSheet
         ' own page settings can't be read where no printer is installed).
         Dim ps As C1PageSettings = Doc.PageLayout.PageSettings
         Dim Width As Double = If(ps.Landscape, 11, 8.5) * 300, Height As Double = If(ps.Landscape, 8.5, 11) * 300
-        Dim LeftEdge As Double = Units(ps.LeftMargin), Top As Double = Units(ps.TopMargin)
-        Dim LineWidth As Double = Width - LeftEdge - Units(ps.RightMargin)
-        Dim Bottom As Double = Height - Units(ps.BottomMargin)
+        Dim LeftEdge As Double = C1PageSettings.Inches(ps.LeftMargin) * 300, Top As Double = C1PageSettings.Inches(ps.TopMargin) * 300
+        Dim LineWidth As Double = Width - LeftEdge - C1PageSettings.Inches(ps.RightMargin) * 300
+        Dim Bottom As Double = Height - C1PageSettings.Inches(ps.BottomMargin) * 300
 
         For Each c In SheetText.Characters(Party)
             Dim CurPage As Page = Nothing
@@ -67,15 +67,6 @@ Public Class SimpleSheet
         Next
         Doc.Generate()
         Return Doc
-    End Function
-
-    ''' <summary>A margin such as "0.5in", "12mm", "1cm" or "36pt" in document units.</summary>
-    Private Shared Function Units(ByVal Length As Object) As Double
-        Dim s As String = LCase(Trim(CStr(Length)))
-        If s.EndsWith("mm") Then Return Val(s) * 300 / 25.4
-        If s.EndsWith("cm") Then Return Val(s) * 300 / 2.54
-        If s.EndsWith("pt") Then Return Val(s) * 300 / 72
-        Return Val(s) * 300
     End Function
 
 End Class
