@@ -203,17 +203,18 @@ Partial Public Class frmMain
 #Region "Help"
     ''' <summary>Opens the first PDF in the program folder whose name holds "guide".</summary>
     Private Sub menuHelpGuide_Click(sender As Object, e As EventArgs) Handles menuHelpGuide.Click
-        For Each FileName As String In IO.Directory.GetFiles(Application.StartupPath)
+        For Each FileName As String In IO.Directory.GetFiles(EngineConfig.BaseProgramFolder)
             If IO.Path.GetFileName(FileName).ToLower Like "*guide*.pdf" Then
                 Try
-                    Process.Start(FileName)
+                    ' Mono's shell execute doesn't hand a document to the desktop's opener (xdg-open): it is started here.
+                    If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", """" & IO.Path.GetFullPath(FileName) & """") Else Process.Start(FileName)
                 Catch ex As Exception
                     Notify("Couldn't open the user guide '" & FileName & "': " & ex.Message, Priority.Med)
                 End Try
                 Exit Sub
             End If
         Next
-        MsgBox("The user guide isn't in the program folder (" & Application.StartupPath & ").", MsgBoxStyle.Information, "User Guide")
+        MsgBox("The user guide isn't in the program folder (" & EngineConfig.BaseProgramFolder & ").", MsgBoxStyle.Information, "User Guide")
     End Sub
 
     Private Sub menuHelpAbout_Click(sender As Object, e As EventArgs) Handles menuHelpAbout.Click

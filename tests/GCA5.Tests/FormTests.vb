@@ -221,13 +221,13 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub CreditsAreShown()
+    Public Sub CreditsShowTheProgramsCredits()
         Dim Text = ""
-        Drive(Of frmCredits)(Sub() W.Form.ShowCredits(), Sub(F)
-                                                             Text = F.txtCredits.Text
-                                                             F.btnClose.PerformClick()
-                                                         End Sub)
-        Assert.NotEqual("", Text)
+        Drive(Of frmCredits)(Sub() W.Form.menuHelpCredits.PerformClick(), Sub(F)
+                                                                          Text = F.txtCredits.Text
+                                                                          F.btnClose.PerformClick()
+                                                                      End Sub)
+        Assert.Equal(GCA5.My.Resources.Resources.gca5_credits, Text)
     End Sub
     <Fact>
     Public Sub SheetOptionsShowImageCaptionHeaderAndTrueFalse()

@@ -272,7 +272,7 @@ Public Class MenuTests
 
     <Fact>
     Public Sub HelpMenu()
-        Opens("menuHelpAbout", "About", "menuHelpCredits", "Credits", "menuHelpGuide", "User Guide")
+        Opens("menuHelpAbout", "About", "menuHelpGuide", "User Guide")
         ' Updates start the updater (002) from the program folder; from an empty one the user is told it
         ' is missing, after the check was noted as done today. Saved characters aren't asked about.
         Dim Config = CType(W.Value("EngineConfig"), ConfigEngine)
@@ -284,10 +284,20 @@ Public Class MenuTests
                   Config.BaseProgramFolder = W.Folder
                   Config.LastUpdateCheck = New Date(2000, 1, 1)
               End Sub)
+        ' A guide there is handed to the desktop's opener (a stand-in on the PATH notes the file).
+        Dim Path = Environment.GetEnvironmentVariable("PATH"), Guide = W.Folder & "User Guide.pdf", Opened = W.Folder & "opened"
+        IO.File.WriteAllText(Guide, "")
+        IO.File.WriteAllText(W.Folder & "xdg-open", "#!/bin/sh" & vbLf & "echo ""$1"" > '" & Opened & "'" & vbLf)
+        Process.Start("chmod", "+x """ & W.Folder & "xdg-open""").WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", W.Folder & ":" & Path)
         Try
             Opens("menuHelpUpdate", "GCA5")
             Assert.Equal(Today, Config.LastUpdateCheck)
+            Assert.Equal("|", Click("menuHelpGuide"))
+            Assert.True(Threading.SpinWait.SpinUntil(Function() IO.File.Exists(Opened) AndAlso IO.File.ReadAllText(Opened) <> "", 10000), "the guide was not opened")
+            Assert.Equal(Guide, IO.File.ReadAllText(Opened).Trim)
         Finally
+            Environment.SetEnvironmentVariable("PATH", Path)
             Config.BaseProgramFolder = Program
         End Try
         ' Found, the updater starts (the program then ends, so the step is called here) from a copy in a

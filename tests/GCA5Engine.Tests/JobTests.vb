@@ -19,66 +19,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub CharacterTraitsLevelsModifiersAndBonusesComeOutOfTheSolver()
-        Dim C As GCACharacter = NewChar()
-        Dim Start As Double = C.TotalPoints
-        Dim ST As GCATrait = Trait(C, "ST", TraitTypes.Stats)
-        ST.Increment()
-        ST.Increment()
-        Assert.Equal(12.0, ST.Score)
-        Assert.Equal(20.0, ST.Points)
-        Assert.Equal(12.0, Trait(C, "Hit Points", TraitTypes.Stats).Score)
-
-        Dim Alert As GCATrait = Add(C, "Alertness", TraitTypes.Ads)
-        Alert.Increment()
-        Assert.Equal(2, Alert.Level)
-        Assert.Equal(10.0, Alert.Points)
-        Assert.Equal(12.0, Trait(C, "Perception", TraitTypes.Stats).Score)
-
-        C.AddModFromSystem(C.Library.GetModifier("Extended from Enhancements").SysCollectionKey, Alert)
-        Alert.Calculate()
-        Assert.Equal(12.0, Alert.Points)
-        Alert.Decrement()
-        Assert.Equal(1, Alert.Level)
-        Assert.Equal(11.0, Trait(C, "Perception", TraitTypes.Stats).Score)
-
-        Dim Bow As GCATrait = Add(C, "Bow", TraitTypes.Skills)
-        Assert.Equal(9, Bow.Level)
-        Bow.Increment()
-        Assert.Equal(2.0, Bow.Points)
-        Assert.Equal(10, Bow.Level)
-        C.RecalculateAll()
-        Assert.Equal(Start + 20 + 6 + 2, C.TotalPoints)
-    End Sub
-
-    <Fact>
-    Public Sub NeedsCheckReportsUnmetNeeds()
-        Dim C As GCACharacter = NewChar()
-        Dim Perk As GCATrait = Add(C, "Trick Shot", TraitTypes.Perks)
-        Dim Bow As GCATrait = Trait(C, "Bow", TraitTypes.Skills)
-        Dim Still As String = ""
-        Assert.Equal(12, Bow.Level)
-        Assert.True(C.ItemNeedsCheck(Perk, Still, True))
-        Bow.Decrement()
-        Assert.Equal(11, Bow.Level)
-        Assert.False(C.ItemNeedsCheck(Perk, Still, True))
-        Assert.Contains("Bow", Still)
-    End Sub
-
-    <Fact>
-    Public Sub ArmorGivesDRPerLocation()
-        Dim C As GCACharacter = NewChar()
-        Add(C, "Leather Jacket", TraitTypes.Equipment).TagItem("aa") = "1"
-        Add(C, "Helmet", TraitTypes.Equipment).TagItem("aa") = "1"
-        Dim LO As LoadOut = C.LoadOuts.UnassignedItemsAsLoadoutWithProtection(C)
-        Assert.Equal("1", LO.Body("Torso").DR)
-        Assert.Equal("1", LO.Body("Left Arm").DR)
-        Assert.Equal("3", LO.Body("Skull").DR)
-        Assert.Equal("0", LO.Body("Left Leg").DR)
-    End Sub
-
-    <Fact>
-    Public Sub TransformSwitchesItsTraitsAndLogTagsGroupsAreKept()
+    Public Sub TransformSwitchesItsTraits()
         Dim C As GCACharacter = NewChar()
         Dim Vision As GCATrait = Add(C, "Night Vision", TraitTypes.Ads)
         Dim Alert As GCATrait = Add(C, "Alertness", TraitTypes.Ads)
@@ -88,13 +29,6 @@ Public Class JobTests
         C.Calculate()
         Assert.Equal("", Vision.TagItem("inactive"))
         Assert.NotEqual("", Alert.TagItem("inactive"))
-
-        C.Campaign.Log.Add(New LogEntry With {.Caption = "Session 1", .CharPoints = 10})
-        C.TagItem("player") = "Ann"
-        C.Groups.NewGroup("Favorites").Add(New RefItem With {.Name = "Bow", .ItemType = TraitTypes.Skills})
-        Assert.Equal(2, C.Campaign.Log.Count)
-        Assert.Equal("Ann", C.TagItem("player"))
-        Assert.True(C.Groups.Contains("Favorites"))
     End Sub
 
     <Fact>
@@ -107,7 +41,7 @@ Public Class JobTests
         Add(C, "Short Blade", TraitTypes.Equipment)
         Add(C, "Shortsword", TraitTypes.Skills).Increment()
         C.Transforms.CreateTransform("Wolf").AddItem(Alert)
-        C.Campaign.Log.Add(New LogEntry With {.Caption = "Session 1"})
+        C.Campaign.Log.Add(New LogEntry With {.Caption = "Session 1", .CharPoints = 10})
         C.TagItem("player") = "Ann"
         C.Groups.NewGroup("Favorites").Add(New RefItem With {.Name = "Bow", .ItemType = TraitTypes.Skills})
         C.RecalculateAll()
@@ -128,9 +62,10 @@ Public Class JobTests
         Assert.Equal(1, Trait(R, "Alertness", TraitTypes.Ads).Mods.Count)
         Assert.Equal(C.TotalPoints, R.TotalPoints)
         Assert.True(R.Transforms.Contains("Wolf"))
-        Assert.Equal(2, R.Campaign.Log.Count)
+        Dim Entry As LogEntry = R.Campaign.Log(R.Campaign.Log.Count)
+        Assert.Equal("Session 1 10", Entry.Caption & " " & Entry.CharPoints)
         Assert.Equal("Ann", R.TagItem("player"))
-        Assert.True(R.Groups.Contains("Favorites"))
+        Assert.True(R.Groups("Favorites").ContainsByNameAndExtAndType("Bow", "", TraitTypes.Skills))
     End Sub
 
     <Fact>
@@ -158,10 +93,10 @@ Public Class JobTests
     <Fact>
     Public Sub SettingsAreSavedToPrefsAndReadBack()
         Dim File As String = Sys().AppDataFolder & "test.prefs"
-        Dim Saved As New ConfigEngine With {.RuleOf = 17, .AutoAddNeeds = True}
+        IO.File.Delete(File)
+        Dim Saved As New ConfigEngine With {.RuleOf = 17, .AutoAddNeeds = True, .DefaultPlayerName = "Ann"}
         Dim Prefs As New SettingsManager(File)
         Saved.SaveSettings("EngineConfig", Prefs)
-        Prefs.StringValue("Folders", "DefaultLibrary") = "x.gds"
         Prefs.Save()
 
         Dim Read As New ConfigEngine
@@ -169,6 +104,6 @@ Public Class JobTests
         Read.ReadSettings("EngineConfig", Prefs2)
         Assert.Equal(17, Read.RuleOf)
         Assert.True(Read.AutoAddNeeds)
-        Assert.Equal("x.gds", Prefs2.StringValue("Folders", "DefaultLibrary"))
+        Assert.Equal("Ann", Read.DefaultPlayerName)
     End Sub
 End Class

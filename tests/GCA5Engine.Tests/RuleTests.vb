@@ -143,10 +143,13 @@ Public Class RuleTests
         Assert.Equal(11, Bow.Level)
         Dim Tough As GCATrait = Add(C, "Tough Skin", TraitTypes.Ads)
         Tough.Increment()
+        ' Worn armor covers its own locations; the skin's DR adds to every one.
         Add(C, "Leather Jacket", TraitTypes.Equipment).TagItem("aa") = "1"
+        Add(C, "Helmet", TraitTypes.Equipment).TagItem("aa") = "1"
         Dim LO As LoadOut = C.LoadOuts.UnassignedItemsAsLoadoutWithProtection(C)
         Assert.Equal("2", LO.Body("Left Leg").DR)
         Assert.Equal("3", LO.Body("Torso").DR)
+        Assert.Equal("5", LO.Body("Skull").DR)
         C.RemoveItem(Eye.CollectionKey)
         Assert.Equal(9, Bow.Level)
     End Sub
@@ -162,6 +165,13 @@ Public Class RuleTests
         IQ.Decrement()
         Assert.False(C.ItemNeedsCheck(Tactics, Still, True))
         Assert.Contains("IQ", Still)
+        ' A skill need: Bow comes with Trick Shot at the level it needs.
+        Dim Shot As GCATrait = Add(C, "Trick Shot", TraitTypes.Perks)
+        Dim Bow As GCATrait = Trait(C, "Bow", TraitTypes.Skills)
+        Assert.True(C.ItemNeedsCheck(Shot, Still, True))
+        Bow.Decrement()
+        Assert.False(C.ItemNeedsCheck(Shot, Still, True))
+        Assert.Contains("Bow", Still)
         Dim Jet As GCATrait = Add(C, "Flame Jet", TraitTypes.Spells)
         Assert.NotNull(Trait(C, "Spark", TraitTypes.Spells))
         Assert.True(C.ItemNeedsCheck(Jet, Still, True))

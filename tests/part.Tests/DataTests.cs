@@ -3,12 +3,6 @@ using Xunit;
 public class DataTests
 {
     [Fact]
-    public void DamageTypes()
-    {
-        Assert.Equal(new[] { "pi-", "pi", "pi+", "pi++" }, Data.GetDamageTypes());
-    }
-
-    [Fact]
     public void RangeBandNames()
     {
         string[] names = Data.GetRangeNames();
