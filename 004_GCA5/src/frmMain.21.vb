@@ -214,7 +214,7 @@ Partial Public Class frmMain
                 Exit Sub
             End If
         Next
-        MsgBox("The user guide isn't in the program folder (" & EngineConfig.BaseProgramFolder & ").", MsgBoxStyle.Information, "User Guide")
+        MsgBox("The user guide isn't in the program folder (" & Application.StartupPath & ").", MsgBoxStyle.Information, "User Guide")
     End Sub
 
     Private Sub menuHelpAbout_Click(sender As Object, e As EventArgs) Handles menuHelpAbout.Click
