@@ -203,10 +203,11 @@ Partial Public Class frmMain
 #Region "Help"
     ''' <summary>Opens the first PDF in the program folder whose name holds "guide".</summary>
     Private Sub menuHelpGuide_Click(sender As Object, e As EventArgs) Handles menuHelpGuide.Click
-        For Each FileName As String In IO.Directory.GetFiles(Application.StartupPath)
+        For Each FileName As String In IO.Directory.GetFiles(EngineConfig.BaseProgramFolder)
             If IO.Path.GetFileName(FileName).ToLower Like "*guide*.pdf" Then
                 Try
-                    Process.Start(FileName)
+                    ' Mono's shell execute doesn't hand a document to the desktop's opener (xdg-open): it is started here.
+                    If Environment.OSVersion.Platform = PlatformID.Unix Then Process.Start("xdg-open", """" & IO.Path.GetFullPath(FileName) & """") Else Process.Start(FileName)
                 Catch ex As Exception
                     Notify("Couldn't open the user guide '" & FileName & "': " & ex.Message, Priority.Med)
                 End Try
