@@ -961,9 +961,10 @@ Public Class BoxAttackModes_Plugin
         ' All column positions are computed against this width.
         WorkspaceWidth = lstBox.ClientSize.Width
 
-        ' While the list is hidden because there are no traits, measurement is done on the title
-        ' label instead.
-        If lstBox.Visible = False Then
+        ' While the list is hidden because there are no traits, or has no window yet, measurement is
+        ' done on the title label instead: under Mono a list window made before its panel's (as
+        ' CreateGraphics does) stays outside the box if the list is hidden when the panel shows.
+        If lstBox.Visible = False OrElse Not lstBox.IsHandleCreated Then
             SetTagColumnWidths(lblCharacterItems)
         Else
             SetTagColumnWidths(lstBox)

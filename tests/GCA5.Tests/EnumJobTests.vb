@@ -32,7 +32,8 @@ Public Class EnumJobTests
                                W.Form.toolbitConsoleMode.PerformClick()
                                Dim Card = CType(Console.Cards.Cast(Of GMConsoleContainer).First(Function(c) c.Character Is Sys.CurChar).CurrentControl, PartyConsoleCharacterBlock)
                                Card.OpenCardDesignerToolStripMenuItem.PerformClick()
-                               Dim Names = Function(B As BoxAttackModes_Plugin) String.Join(",", B.lstBox.Items.Cast(Of Object).Select(Function(f) CType(CType(f, DisplayFieldCompound).Data, GCATrait).Name).Distinct)
+                               ' The names a list holds, and whether the list shows in its box on the card, not off it.
+                               Dim Names = Function(B As BoxAttackModes_Plugin) String.Join(",", B.lstBox.Items.Cast(Of Object).Select(Function(f) CType(CType(f, DisplayFieldCompound).Data, GCATrait).Name).Distinct) & If(B.lstBox.PointToScreen(Point.Empty) = B.pnlSurface.PointToScreen(B.lstBox.Location), "", " (off the card)")
                                Return Names(Card.AttacksBlock.boxMeleeAttacks) & "/" & Names(Card.AttacksBlock.boxRangedAttacks)
                            End Function)
         W.DialogAction = Before
