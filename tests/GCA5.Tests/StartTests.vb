@@ -65,7 +65,11 @@ Public Class StartTests
         Assert.Equal(1, W.Run(Function() F.tabUserView.SelectedIndex))
         Assert.True(W.Run(Function() F.usrTraits.Parent Is F.tabTraits.SelectedTab), "classic lists")
         Dim Strip = F.usrTraits.pnlWarning
-        Assert.True(W.Run(Function() Strip.Visible AndAlso Strip.Controls.Cast(Of Control).All(Function(l) l.Height = Strip.Height)), "warning strip")
+        ' Once the window has handled its pending events (under load the labels' own heights show until then).
+        Assert.True(W.Run(Function()
+                              Application.DoEvents()
+                              Return Strip.Visible AndAlso Strip.Controls.Cast(Of Control).All(Function(l) l.Height = Strip.Height)
+                          End Function), "warning strip")
         W.Run(Sub()
                   Sys.CurChar.Cats = Cats
                   Sys.CurChar.InitCombinedCatList()
