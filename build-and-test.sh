@@ -5,4 +5,10 @@ cd "$(dirname "$0")"
 dotnet build GCA5.sln -c Release -nologo -v q
 packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
-MONO_IOMAP=all xvfb-run -a mono "$runner" tests/*/bin/Release/net48/*.Tests.dll -parallel none
+# A native crash fails the run instead of hanging it: with no-gdb-backtrace Mono prints its crash report and aborts,
+# skipping the crash telemetry that forks while the crashed code holds malloc's lock. timeout ends any other hang,
+# with KILL for its whole process group (xvfb-run, Xvfb, mono); the trap passes a Ctrl-C on to that group.
+MONO_IOMAP=all MONO_DEBUG="${MONO_DEBUG:+$MONO_DEBUG,}no-gdb-backtrace" \
+  timeout -s KILL 20m xvfb-run -a mono "$runner" tests/*/bin/Release/net48/*.Tests.dll -parallel none &
+trap 'kill $! 2>/dev/null' INT TERM
+wait $!

@@ -228,6 +228,7 @@ Imports System.Windows.Forms.Design.Behavior
             MyCalcedHeight = MyCalcedHeight + Me.Size.Height - Me.ClientSize.Height
         End If
         MyBaseline = bb.Baseline(Me.Font) + 1
+        g.Dispose()
     End Sub
     Public Sub New()
         InitializeComponent()

@@ -482,6 +482,7 @@ Public Class BoxAttackModes_Plugin
             MyFont = New Font(Me.Font.FontFamily, Me.Font.Size + 1.0!, FontStyle.Bold)
         End If
         curstuff = mysurface.MeasureString(Me.Title, MyFont).Height
+        mysurface.Dispose()
         ' This must match DrawHeaderLabel: the measured title height, a 1-pixel gap, one
         ' LineHeight header row, then 1 pixel more. Change both together.
         pnlTop.Height = curstuff + 1 + LineHeight + 1
@@ -1082,6 +1083,7 @@ Public Class BoxAttackModes_Plugin
         LargestHundred = Int(textSize.Width)
         textSize = mysurface.MeasureString("[1,2,3]", Me.Font, maxWidth, defStringFormat)
         LargestNotes = Int(textSize.Width)
+        mysurface.Dispose()
 
         Dim LargestHeader As Integer = LargestBig
         ' When symbols are shown, the mode column must hold the widest symbol set plus the sample
@@ -1261,6 +1263,7 @@ Public Class BoxAttackModes_Plugin
         Dim rect As Rectangle = New Rectangle(lblCharacterItems.Location, lblCharacterItems.Size)
         Dim pewpew As PaintEventArgs = New PaintEventArgs(grapix, rect)
         DrawHeaderLabel(WeaponType, Title, LineHeight, ellipsisWidth, lblCharacterItems, pewpew, True)
+        grapix.Dispose()
     End Sub
 
     ''' <summary>

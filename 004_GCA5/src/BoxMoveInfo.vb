@@ -422,6 +422,7 @@ Public Class BoxMoveInfo
             maxHeight = Me.Height
             cmbLoadouts.Visible = False
             Me.ResumeLayout()
+            g.Dispose()
             Exit Sub
         End If
 
@@ -886,6 +887,7 @@ Public Class BoxMoveInfo
             ' Drawing failures are shown in a message box and not rethrown.
             MsgBox("BoxMoveInfo: " & Err.Number & ": " & ex.Message & vbCrLf & "Stack Trace: " & vbCrLf & ex.StackTrace, MsgBoxStyle.OkOnly)
         End Try
+        g.Dispose()
     End Sub
 
     Private Sub BuildGrid()

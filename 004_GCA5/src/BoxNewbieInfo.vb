@@ -186,6 +186,7 @@ Public Class BoxNewbieInfo
              (g, New Rectangle(lblTitle.Location, _
                 lblTitle.Size))
         DrawHeaderLabel(MyTitle, MyColorProfile, lblTitle, e)
+        g.Dispose()
     End Sub
     Public Sub Rebuild()
         AdjustLayout()

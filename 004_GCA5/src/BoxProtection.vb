@@ -1413,6 +1413,7 @@ Public Class BoxProtection
         Catch ex As Exception
             MsgBox("UpdateBackerImage: " & Err.Number & ": " & ex.Message & vbNewLine & "Stack Trace: " & vbNewLine & ex.StackTrace)
         End Try
+        g.Dispose()
     End Sub
 
     Private Sub CreateBackerImage()
@@ -1865,6 +1866,7 @@ Public Class BoxProtection
             ColLefts(nColumn) = CInt(ColLefts(nColumn - 1) + ColWidths(nColumn - 1))
             ColWidths(nColumn) = nListBoxWidth - ColLefts(nColumn)
         Next
+        g.Dispose()
 
     End Sub
 
@@ -1933,6 +1935,7 @@ Public Class BoxProtection
         LayersColWidths(1) = cw
         LayersColLefts(2) = LayersColLefts(1) + LayersColWidths(1)
         LayersColWidths(2) = nListBoxWidth - LayersColLefts(2)
+        g.Dispose()
 
     End Sub
 
@@ -1980,6 +1983,7 @@ Public Class BoxProtection
 
         ShieldColLefts(0) = ShieldIconColLeft + ShieldIconColWidth
         ShieldColWidths(0) = nListBoxWidth - cw - ShieldColLefts(0)
+        g.Dispose()
 
     End Sub
 

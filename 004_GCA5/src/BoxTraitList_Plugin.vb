@@ -1681,6 +1681,7 @@ Public Class BoxTraitList_Plugin
                 Next
             End If
         End If
+        g.Dispose()
     End Sub
 #End Region
 
@@ -2076,6 +2077,7 @@ Public Class BoxTraitList_Plugin
         G = lblCharacterItems.CreateGraphics
         E = New PaintEventArgs(G, New Rectangle(lblCharacterItems.Location, lblCharacterItems.Size))
         modFuncs.DrawHeaderLabel(MyChar, MyItemType, MyTitle, CharSortCol, CharColLefts, CharColWidths, CharSubHeads, LineHeight, ellipsisWidth, MyColorProfile, lblCharacterItems, E, True)
+        G.Dispose()
 
     End Sub
 
@@ -2098,6 +2100,7 @@ Public Class BoxTraitList_Plugin
         g = lblCharacterItems.CreateGraphics
         f = New Font(Me.Font.FontFamily, Me.Font.Size + 1, FontStyle.Bold)
         HeaderHeight = CInt(g.MeasureString(Title, f).Height)
+        g.Dispose()
 
         pnlTop.Height = HeaderHeight + 1 + LineHeight + 1
 
@@ -3333,6 +3336,7 @@ Public Class BoxTraitList_Plugin
                 lstBox.Invalidate(New Rectangle(0, curField.Top - Top, maxWidth, curField.Bottom - curField.Top))
             End If
         Next
+        g.Dispose()
         If lstBox.SelectedItems.Count > 0 Then
             ShowCharacterInfo()
         End If

@@ -297,6 +297,7 @@ Public Class MiserBBCodeLabel
         End If
         ' Save the baseline from the last font used.
         MyBaseline = bb.Baseline(Me.Font) + 1
+        ScreenGraphics.Dispose()
     End Sub
 #End Region
 

@@ -354,6 +354,7 @@ SkipAddDeleted:
             TraitColLefts(1) = TraitColLefts(0) + TraitColWidths(0)
             TraitColWidths(1) = TraitColLefts(2) - TraitColLefts(1)
         End If
+        g.Dispose()
     End Sub
     ''' <summary>
     ''' This uses the same layout rules as ResetTraitsListSizes, measured on lstDeleted. Keep the
@@ -422,6 +423,7 @@ SkipAddDeleted:
             DeletedColLefts(1) = DeletedColLefts(0) + DeletedColWidths(0)
             DeletedColWidths(1) = DeletedColLefts(2) - DeletedColLefts(1)
         End If
+        g.Dispose()
     End Sub
 
 #End Region

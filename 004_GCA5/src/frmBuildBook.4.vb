@@ -52,6 +52,7 @@ Partial Public Class frmBuildBook
         ModColLefts(1) = ModColLefts(0) + ModColWidths(0)
         ModColWidths(1) = ModColLefts(2) - ModColLefts(1)
 
+        g.Dispose()
     End Sub
 
     ''' <summary>
@@ -92,6 +93,7 @@ Partial Public Class frmBuildBook
         DeletedModColLefts(1) = DeletedModColLefts(0) + DeletedModColWidths(0)
         DeletedModColWidths(1) = DeletedModColLefts(2) - DeletedModColLefts(1)
 
+        g.Dispose()
     End Sub
 
     Private Sub LeaveTextBox(ByVal sender As Object, ByVal e As System.EventArgs) Handles _

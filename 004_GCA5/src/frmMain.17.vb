@@ -419,6 +419,11 @@ Partial Public Class frmMain
         If UpdaterNEW_DoUpdater(ForceCheck) = False Then
             CleanUpUpdaterFiles()
         Else
+            ' End finalizes every live object, in no set order (Mono finalizing still-open Windows
+            ' Forms controls that way throws), so the open forms are disposed first.
+            For Each OpenForm As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                OpenForm.Dispose()
+            Next
             End
         End If
     End Sub

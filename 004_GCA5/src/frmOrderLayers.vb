@@ -672,6 +672,7 @@ Public Class frmOrderLayers
         ' The last column takes whatever width remains.
         ColWidths(1) = totalWidth - ColLefts(1)
 
+        gr.Dispose()
     End Sub
 
     Public Sub ShowCharacterInfo()

@@ -249,6 +249,7 @@ Partial Public Class frmProtection
         ' The last column gets the rest of the client width. It goes to zero or below if the icon
         ' and DR columns already fill the list.
         OtherColWidths(1) = intTotWidth - OtherColLefts(1)
+        objGraphics.Dispose()
     End Sub
 
     ' Set the value for font, row height, and column left and width for lstLayers
@@ -301,6 +302,7 @@ Partial Public Class frmProtection
         LayersColWidths(1) = intMaxZero
         LayersColLefts(2) = LayersColLefts(1) + LayersColWidths(1)
         LayersColWidths(2) = intTotWidth - LayersColLefts(2)
+        objGraphics.Dispose()
     End Sub
 
     ' Set the value for font, row height, and column left and width
@@ -354,6 +356,7 @@ Partial Public Class frmProtection
         ColWidths(0) = intMaxZero
         ColLefts(1) = ColLefts(0) + ColWidths(0)
         ColWidths(1) = intTotWidth - ColLefts(1)
+        objGraphics.Dispose()
     End Sub
 
     Private Sub CreateArmorList()

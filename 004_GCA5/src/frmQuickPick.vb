@@ -267,6 +267,7 @@ Public Class frmQuickPick
         sz = g.MeasureString("...", CaptionFont)
         ellipsisWidth = CType(Int(sz.Width) + 1, Integer)
 
+        g.Dispose()
     End Sub
 
     Private Sub RefreshList()

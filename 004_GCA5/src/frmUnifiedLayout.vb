@@ -576,6 +576,7 @@ Public Class frmUnifiedLayout
     s = g.MeasureString("...", lstBox.Font)
     ellipsisWidth = CInt(Int(s.Width) + 1)
     lstBox.ItemHeight = LineHeight
+    g.Dispose()
   End Sub
 
   ''' <summary>

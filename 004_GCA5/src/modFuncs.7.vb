@@ -266,6 +266,7 @@ Partial Public Module modFuncs
         ColWidths(1) = ColLefts(2) - ColLefts(1)
     End Select
 
+    myTextDraw.Dispose()
   End Sub
 
   ''' <summary>
@@ -367,6 +368,7 @@ Partial Public Module modFuncs
     i = i + 1
     ColLefts(i) = ColLefts(curBuf) + ColWidths(curBuf)
     ColWidths(i) = TagWidth
+    myTextDraw.Dispose()
   End Sub
 
   ''' <summary>
@@ -482,6 +484,7 @@ Partial Public Module modFuncs
         ColWidths(1) = ColLefts(2) - ColLefts(1)
     End Select
 
+    myTextDraw.Dispose()
   End Sub
 
   ''' <summary>

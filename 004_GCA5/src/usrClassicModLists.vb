@@ -946,6 +946,7 @@ Public Class usrClassicModLists
         ColWidths(1) = ColLefts(2) - ColLefts(1)
 
 
+        g.Dispose()
     End Sub
 
     Public Sub ResetCharacterModifiersListSizes(ByRef LineHeight As Integer, ByRef ColLefts() As Integer, ByRef ColWidths() As Integer, ByRef ellipsisWidth As Integer, ByVal sender As Object)
@@ -985,6 +986,7 @@ Public Class usrClassicModLists
         ColLefts(1) = ColLefts(0) + ColWidths(0)
         ColWidths(1) = ColLefts(2) - ColLefts(1)
 
+        g.Dispose()
     End Sub
 
     Private Sub ClearSearchBuffer()

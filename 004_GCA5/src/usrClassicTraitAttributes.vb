@@ -1299,9 +1299,11 @@ Public Class usrClassicTraitAttributes
         RectX = New Rectangle(Me.lblCharacterItems.Location, Me.lblCharacterItems.Size)
         eventarge = New System.Windows.Forms.PaintEventArgs(Me.lblCharacterItems.CreateGraphics(), RectX)
         Call DrawHeaderLabel(MyCharacter, MyBaseItemType, LongListName, SortCol, MainColLefts, MainColWidths, SubHeads, LineHeight, ellipsisWidth, MyCharColorProfile, Me.lblCharacterItems, eventarge, False)
+        eventarge.Graphics.Dispose()
         RectX = New Rectangle(Me.lblAllCharacterItems.Location, Me.lblAllCharacterItems.Size)
         eventarge = New System.Windows.Forms.PaintEventArgs(Me.lblAllCharacterItems.CreateGraphics(), RectX)
         Call DrawHeaderLabel(MyCharacter, MyBaseItemType, AllLongListName, SortCol, AllColLefts, AllColWidths, SubHeads, LineHeight, ellipsisWidth, MyCharColorProfile, Me.lblAllCharacterItems, eventarge, False)
+        eventarge.Graphics.Dispose()
         RefreshGenInfo()
         Call ShowCharacterInfo()
     End Sub

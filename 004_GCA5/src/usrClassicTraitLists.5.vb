@@ -502,6 +502,7 @@ skip_children:
         Dim Fakee As New PaintEventArgs(lblLibraryItems.CreateGraphics, New Rectangle(lblLibraryItems.Location, lblLibraryItems.Size))
         DrawLibraryHeaderLabel(MyCurrentListType, cat, 0, SysHeaderColLefts, SysColWidths, _
                 SysSubHeads, LineHeight, ellipsisWidth, MySysColorProfile, lblLibraryItems, Fakee, False)
+        Fakee.Graphics.Dispose()
         UpdateNoShowCats(DoNotRebuildNoShowCatListBox)
         pnlNoShowCats.Enabled = True
     End Sub
@@ -582,6 +583,7 @@ skip_children:
         Dim Fakee As New PaintEventArgs(lblCharacterItems.CreateGraphics, New Rectangle(lblCharacterItems.Location, lblCharacterItems.Size))
         DrawHeaderLabel(MyCharacter, MyCurrentListType, "Character " & LongListName, CharSortCol, CharColLefts, _
                 CharColWidths, CharSubHeads, LineHeight, ellipsisWidth, MyCharColorProfile, lblCharacterItems, Fakee, False)
+        Fakee.Graphics.Dispose()
 
         If SelectAdding Then
             ShowCharacterInfo()
@@ -633,6 +635,7 @@ skip_children:
             End If
             lstCharList.Invalidate(New Rectangle(0, curField.Top - thisTop, lstCharList.Width, curField.Bottom - curField.Top))
         Next
+        g.Dispose()
         If needsReBuild Then
             Call ReBuildCharItems(True)
         End If
@@ -641,6 +644,7 @@ skip_children:
         Dim fakee As New PaintEventArgs(lblCharacterItems.CreateGraphics, New Rectangle(lblCharacterItems.Location, lblCharacterItems.Size))
         DrawHeaderLabel(MyCharacter, MyCurrentListType, "Character " & LongListName, CharSortCol, CharColLefts, _
                 CharColWidths, CharSubHeads, LineHeight, ellipsisWidth, MyCharColorProfile, lblCharacterItems, fakee, False)
+        fakee.Graphics.Dispose()
         ShowCharacterInfo()
 
         ' When the sort key reads values an edit can change (level or points, or for type 11

@@ -774,6 +774,7 @@ Partial Public Class usrClassicTraitLists
         ' The border is drawn straight onto the control and is not kept, so the next repaint
         ' erases it. Width and height minus one keep the rectangle inside the visible area.
         g.DrawRectangle(myPen, Location.X, Location.Y, Size.Width - 1, Size.Height - 1)
+        g.Dispose()
     End Sub
 
 #Region " Column&Sort "

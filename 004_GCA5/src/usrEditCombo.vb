@@ -639,6 +639,7 @@ Public Class usrEditCombo
 
         ColLefts(1) = ColLefts(0) + ColWidths(0)
         ColWidths(1) = ColLefts(2) - ColLefts(1)
+        tmpgraphic.Dispose()
     End Sub
     Public Function GetIncludedAttacks() As Collection
         Dim tmpcol As Collection

@@ -797,6 +797,7 @@ Public Class usrLibraryPanel
                 TraitColWidths(1) = TraitColLefts(2) - TraitColLefts(1)
         End Select
 
+        g.Dispose()
         Return
     End Sub
 

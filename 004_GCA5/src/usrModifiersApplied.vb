@@ -1067,6 +1067,7 @@ Public Class usrModifiersApplied
                         iA)
             Next
         End If
+        curGraphics.Dispose()
     End Sub
     Private Sub ClearPhantomButtons()
         m_HilitingObject = Nothing
@@ -1163,6 +1164,7 @@ Public Class usrModifiersApplied
         ColLefts(1) = ColLefts(0) + ColWidths(0)
         ColWidths(1) = ColLefts(2) - ColLefts(1)
 
+        FnG.Dispose()
     End Sub
     Private Sub UpdateHeader()
         If MyOwner Is Nothing Then
@@ -1176,6 +1178,7 @@ Public Class usrModifiersApplied
         ee = New PaintEventArgs(lblCharacterItems.CreateGraphics, New Rectangle(lblCharacterItems.Location, lblCharacterItems.Size))
 
         DrawHeaderLabel(MyTitle, CharSortCol, CharColLefts, CharColWidths, CharSubHeads, LineHeight, ellipsisWidth, MyColorProfile, lblCharacterItems, ee)
+        ee.Graphics.Dispose()
     End Sub
     Private Sub AdjustLayout()
         If MyColorProfile Is Nothing Then Exit Sub
@@ -1241,6 +1244,7 @@ Public Class usrModifiersApplied
             lblNothing.Show()
             lstBox.Hide()
         End If
+        g.Dispose()
     End Sub
     Private Sub CreateFieldObjects()
 

@@ -703,6 +703,7 @@ Public Class usrProtectionPart
             End If
         End If
         Dim BoxSize As SizeF = MeasurementGraphics.MeasureString(TitleName, TraitFont, pnlContent.ClientSize.Width, DF)
+        MeasurementGraphics.Dispose()
         MyTitleHeight = CInt(BoxSize.Height)
         If MyTitleHeight < 18 Then MyTitleHeight = 18
     End Sub

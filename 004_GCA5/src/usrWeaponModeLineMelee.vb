@@ -274,6 +274,7 @@ Public Class usrWeaponModeLineMelee
       SS = G.MeasureString(ColValues(X), Me.Font, ColWidths(X), Me.tf)
       If maxLineHeight < SS.Height Then maxLineHeight = SS.Height
     Next
+    G.Dispose()
 
     BasedOnHeights = 0
 

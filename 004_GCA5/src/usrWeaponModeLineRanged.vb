@@ -317,6 +317,7 @@ End Sub
             ' A value that wraps within its column width makes the whole row taller.
             If maxLineHeight < Req.Height Then maxLineHeight = Req.Height
         Next r
+        hGr.Dispose()
 
         'Second line: Based on
         BasedOnHeights = 0
