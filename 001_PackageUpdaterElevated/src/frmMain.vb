@@ -132,7 +132,7 @@ Public Class frmMain
                 Loc = InStr(Line, "[TO]")
                 If Loc > 0 Then
                     Source = Mid(Line, 1, Loc - 1).Trim
-                    Dest = Mid(Line, Loc + 5).Trim
+                    Dest = Mid(Line, Loc + 4).Trim
 
                     Try
                         My.Computer.FileSystem.CopyFile(Source, Dest, True)
