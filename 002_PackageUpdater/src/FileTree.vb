@@ -49,9 +49,12 @@ Public Class FileTree
         Dim sourceChild As FileTree
         Dim item As FileTree
 
-        ' ClearData resets ParentObject, so the caller links the copy to its parent afterwards.
+        ' ParentObject is kept across ClearData, so a copy linked to its parent beforehand gets
+        ' file paths through the full parent chain.
         ' SourceExists is not copied; AddBranch checks the file again.
+        Dim keptParent As FileTree = ParentObject
         ClearData()
+        ParentObject = keptParent
 
         Name = Source.Name
         IsFolder = Source.IsFolder
@@ -59,15 +62,15 @@ Public Class FileTree
 
         For Each item In Source.Folders
             sourceChild = New FileTree
-            sourceChild.CopyFrom(item)
             sourceChild.ParentObject = Me
+            sourceChild.CopyFrom(item)
             AddBranch(sourceChild)
         Next
 
         For Each item In Source.Files
             sourceChild = New FileTree
-            sourceChild.CopyFrom(item)
             sourceChild.ParentObject = Me
+            sourceChild.CopyFrom(item)
             AddBranch(sourceChild)
         Next
     End Sub
@@ -369,9 +372,8 @@ Public Class FileTree
         End If
 
         For Each child In Folders
-           	' Descendants are always queried with the defaults, so below this level only folders
-           	' with files somewhere under them are listed.
-           	ChildCollection = child.GetAllFolderPaths()
+           	' Descendants are queried with the same IncludeEmptyFolders setting as this level.
+           	ChildCollection = child.GetAllFolderPaths(IncludeEmptyFolders)
            	For Each childPath In ChildCollection
            		NewCollection.Add(childPath, childPath)
            	Next
