@@ -14,8 +14,7 @@ Imports System.Windows.Forms.Design.Behavior
     Dim MyDrawLineRules As Boolean = False
     Dim MyDrawTextBounds As Boolean = False
     ''' <summary>
-    ''' Height from the last SizeMe measurement, including the border thickness when a border is
-    ''' shown. ResizeText reads it right after SizeMe sets it.
+    ''' Height from the last SizeMe measurement. ResizeText reads it right after SizeMe sets it.
     ''' </summary>
     Private MyCalcedHeight As Integer = 0
     ''' <summary>
@@ -223,10 +222,6 @@ Imports System.Windows.Forms.Design.Behavior
         ' CInt rounds to nearest, so add 1 to avoid cutting the last pixel row. For example, 20.4
         ' becomes 20, then 21.
         MyCalcedHeight = CInt(bb.MeasuredHeight) + 1
-        ' Add the border thickness, taken as Size minus ClientSize. For example, 54 - 50 adds 4.
-        If (Not (Me.BorderStyle = BorderStyle.None)) Then
-            MyCalcedHeight = MyCalcedHeight + Me.Size.Height - Me.ClientSize.Height
-        End If
         MyBaseline = bb.Baseline(Me.Font) + 1
         g.Dispose()
     End Sub
