@@ -294,6 +294,7 @@ Description("The color of the box frame.")> _
     ''' The font sets the title and prompt heights, so recompute the geometry and repaint.
     ''' </summary>
     Private Sub usrOptionsBlock_FontChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.FontChanged
+        ResizeContents()
         AdjustLayout()
         Invalidate()
     End Sub
@@ -327,6 +328,7 @@ Description("The color of the box frame.")> _
         MyBrush = New SolidBrush(MyContentBackColor)
         MainBoxRect = New RectangleF(MyContentBoxLocation, MyContentBoxSize)
         MyGraphics.FillRectangle(MyBrush, MainBoxRect)
+        MyBrush.Dispose()
 
         ' This Section Draws the Title
         If (SubduedTitle = True) Then
@@ -339,14 +341,18 @@ Description("The color of the box frame.")> _
         MyBrush = New SolidBrush(MyBoxColor)
         MainBoxRect = New RectangleF(MyTitleBarLocation, MyTitleBarSize)
         MyGraphics.FillRectangle(MyBrush, MainBoxRect)
+        MyBrush.Dispose()
         ' Draw the Interior of the Title Bar
         MyBrush = New SolidBrush(MyTitleBackColor)
         MainBoxRect = New RectangleF(MyTitleTextLocation, MyTitleTextSize)
         MyGraphics.FillRectangle(MyBrush, MainBoxRect)
+        MyBrush.Dispose()
         ' Draw the Title Text
         MyBrush = New SolidBrush(MyTitleForeColor)
         MainBoxRect = New RectangleF(MyTitleTextLocation, MyTitleTextSize)
         MyGraphics.DrawString(MyTitle, MyFont, MyBrush, MainBoxRect, MyTextFormat)
+        MyBrush.Dispose()
+        If (SubduedTitle = False) Then MyFont.Dispose()
         ' This Section Draws the Image
         If (MyShowImage AndAlso MyPictureBox.Image IsNot Nothing) Then
             Dim attr As New System.Drawing.Imaging.ImageAttributes
@@ -364,9 +370,10 @@ Description("The color of the box frame.")> _
                     ImagePoint = New Point(MyTitleBarLocation.X + MyTitleBarSize.Width - MyPictureBox.Width - InternalPadding, MyTitleTextLocation.Y)
             End Select
             MyImage = New Bitmap(MyPictureBox.Image)
-            ' Drawn at the bitmap's own pixel size. The PictureBox width is used only for the
-            ' right-aligned position.
-            MyGraphics.DrawImage(MyImage, New Rectangle(ImagePoint.X, ImagePoint.Y, MyImage.Width, MyImage.Height), 0, 0, MyImage.Width, MyImage.Height, GraphicsUnit.Pixel, attr)
+            ' Drawn at the PictureBox's display size, which is also used for the right-aligned
+            ' position.
+            MyGraphics.DrawImage(MyImage, New Rectangle(ImagePoint.X, ImagePoint.Y, MyPictureBox.Width, MyPictureBox.Height), 0, 0, MyImage.Width, MyImage.Height, GraphicsUnit.Pixel, attr)
+            MyImage.Dispose()
         End If
         ' This section draws the prompt
         If (MyPrompt <> "") Then
@@ -376,12 +383,15 @@ Description("The color of the box frame.")> _
             MyBrush = New SolidBrush(MyContentBackColor)
             MainBoxRect = New RectangleF(MyPromptBarLocation, MyPromptBarSize)
             MyGraphics.FillRectangle(MyBrush, MainBoxRect)
+            MyBrush.Dispose()
             MyBrush = New SolidBrush(MyPromptBackColor)
             MainBoxRect = New RectangleF(MyPromptTextLocation, MyPromptTextSize)
             MyGraphics.FillRectangle(MyBrush, MainBoxRect)
+            MyBrush.Dispose()
             MyBrush = New SolidBrush(MyPromptForeColor)
             MainBoxRect = New RectangleF(MyPromptTextLocation, MyPromptTextSize)
             MyGraphics.DrawString(MyPrompt, MyFont, MyBrush, MainBoxRect, MyTextFormat)
+            MyBrush.Dispose()
         End If
 
     End Sub
