@@ -116,14 +116,17 @@ Public Class PackageUpdaterInstructions
 
         ' Parse the file.
         Try
-            ' Any parse or conversion error is swallowed and True is returned. Fields read before
+            ' Any parse or conversion error returns False. Fields read before
             ' the error keep their values, and the rest keep their defaults.
             Using reader2 As XmlReader = XmlReader.Create(FileToOpen, settings)
                 XMLRead(reader2)
             End Using
         Catch e As XmlSchemaException
+            Return False
         Catch e As XmlException
+            Return False
         Catch e As Exception
+            Return False
         End Try
         Return True
     End Function
@@ -139,11 +142,10 @@ Public Class PackageUpdaterInstructions
                 Writer.Flush()
             End Using
         Catch e As IO.IOException
-            If Err.Number = 57 Then ' Device IO Error: Usually caused by already being open in excel.
-                ' On error 57 the save retries by calling itself, without any message. Other
+            If Err.Number = 57 AndAlso Not IsARetry Then ' Device IO Error: Usually caused by already being open in excel.
+                ' On error 57 the save retries once by calling itself, without any message. Other
                 ' errors return False.
-                FileSave(FileNameWithPath, True)
-                Return True
+                Return FileSave(FileNameWithPath, True)
             Else
                 Return False
             End If
