@@ -92,16 +92,17 @@ Public Class PackageUpdaterSettings
             End Using
         Catch e As IO.IOException
             If Err.Number = 57 Then ' Device IO Error: Usually caused by already being open in excel.
-                If IsARetry Then '  your already a retry so just show one dot and call this again.
+                If IsARetry Then '  your already a retry so just show one dot.
                     Notify(".", Priority.Orange, False)
                 Else
                     Notify("Please wait...", Priority.Orange, False)
                 End If
                 NotifyRefresh()
-                ' The retry passes IsARetry, so the 'Saving file' header is not repeated and each
-                ' further error 57 adds one more dot.
-                FileSave(FileNameWithPath, True)
-                Return True
+                ' The retry passes IsARetry, so the 'Saving file' header is not repeated; an error 57
+                ' on the retry adds a dot and is reported.
+                If Not IsARetry Then Return FileSave(FileNameWithPath, True)
+                Notify("Error saving: " & Err.Number & ": " & e.Message, Priority.Red, True)
+                Return False
             Else
                 Notify("Error saving: " & Err.Number & ": " & e.Message & vbCrLf & "Stack Trace: " & vbCrLf & e.StackTrace, Priority.Red, True)
                 Return False
