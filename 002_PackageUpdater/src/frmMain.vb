@@ -314,8 +314,8 @@ Public Class frmMain
             Exit Sub
         End Try
         ProgressAdd(2)
-        Replace(ManifestList, vbCrLf, vbLf)
-        Replace(ManifestList, vbCr, vbLf)
+        ManifestList = Replace(ManifestList, vbCrLf, vbLf)
+        ManifestList = Replace(ManifestList, vbCr, vbLf)
         ManifestListArray = Split(ManifestList, vbLf)
 
         allfiles = New Collection
@@ -522,6 +522,7 @@ Public Class frmMain
                         NonCopyBotInstructions.Add("[COPY] " & FileLine & " [TO] " & toFile)
                     End If
                 Next
+                myZip.Close()
             Catch ex As Exception
                 Me.Notify("Unable to open and extract ZIP file: " & myzipfile, Priority.Red)
                 curAct.FileNotFound = True
@@ -2196,7 +2197,7 @@ Public Class frmMain
             curSid = MyCatalog.Comparison(i)
             ContainsFileAlready.Clear()
             For Each curOldFile In curSid.InstalledFilesNoLongerInManifest
-                For ii = i To MyCatalog.Count
+                For ii = 1 To MyCatalog.Count
                     newMan = MyCatalog(ii)
                     If MyCatalog.WillBeUpdated(newMan.CollectionKey) OrElse MyCatalog.WillBeInstalled(newMan.CollectionKey) Then
 
@@ -2908,7 +2909,11 @@ Public Class frmMain
     End Sub
 
     Private Function GetFileVersionInfo(ByVal filename As String) As Version
-        Return Version.Parse(FileVersionInfo.GetVersionInfo(filename).FileVersion)
+        Try
+            Return Version.Parse(FileVersionInfo.GetVersionInfo(filename).FileVersion)
+        Catch ex As Exception
+            Return New Version(0, 0)
+        End Try
     End Function
 
 #End Region
