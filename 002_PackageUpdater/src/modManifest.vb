@@ -320,12 +320,15 @@ Public Class UpdateManifest
         Catch Exp As System.Xml.Schema.XmlSchemaException
             MsgBox("FileLoad: XMLSchemaException: " & Err.Number & ": " & Exp.Message & vbCrLf & " Line: " & Exp.LineNumber & vbCrLf & "Stack Trace: " & vbCrLf & Exp.StackTrace)
             Notify("FileLoad: XMLSchemaException: " & Err.Number & ": " & Exp.Message & vbCrLf & " Line: " & Exp.LineNumber & vbCrLf & "Stack Trace: " & vbCrLf & Exp.StackTrace, Priority.None, True)
+            Return False
         Catch Exp As System.Xml.XmlException
             MsgBox("FileLoad: XML.Exception: " & Err.Number & ": " & Exp.Message & vbCrLf & " Line: " & Exp.LineNumber & vbCrLf & "Stack Trace: " & vbCrLf & Exp.StackTrace)
             Notify("FileLoad: XML.Exception: " & Err.Number & ": " & Exp.Message & vbCrLf & " Line: " & Exp.LineNumber & vbCrLf & "Stack Trace: " & vbCrLf & Exp.StackTrace, Priority.None, True)
+            Return False
         Catch Exp As Exception
             MsgBox("FileLoad: " & Err.Number & ": " & Exp.Message & vbCrLf & "Stack Trace: " & vbCrLf & Exp.StackTrace)
             Notify("FileLoad: " & Err.Number & ": " & Exp.Message & vbCrLf & "Stack Trace: " & vbCrLf & Exp.StackTrace, Priority.None, True)
+            Return False
         End Try
         Return True
     End Function
@@ -344,7 +347,7 @@ Public Class UpdateManifest
                 xmlWrtr.Flush()
             End Using
         Catch ioExp As System.IO.IOException
-            ' Only error 57 is retried. Any other IOException is reported and returns False.
+            ' Only error 57 is retried, once. Any other IOException is reported and returns False.
             If Err.Number = 57 Then
                 ' a network error occured, usually the network hasn't loaded all the way yet
                 ' so try again
@@ -354,8 +357,7 @@ Public Class UpdateManifest
                     Notify("Please wait...", Priority.Orange, False)
                 End If
                 NotifyRefresh()
-                FileSave(FileNameWithPath, True)
-                Return True
+                If Not IsARetry Then Return FileSave(FileNameWithPath, True)
             End If
             Notify("Error saving: " & Err.Number & ": " & ioExp.Message & vbCrLf & "Stack Trace: " & vbCrLf & ioExp.StackTrace, Priority.Red, True)
             Return False
