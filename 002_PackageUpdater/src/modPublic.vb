@@ -104,20 +104,24 @@ Module modPublic
         ' Returns the file's SHA-256 hash (Base64) and its size in bytes.
         Dim ReturnValue As New clsHashAndSize
         Dim MyFileStream As FileStream
-        Dim MyHasher As SHA256CryptoServiceProvider
+        Dim MyHasher As SHA256CryptoServiceProvider = Nothing
         Dim FileHash() As Byte
 
         If My.Computer.FileSystem.FileExists(FileNameWithPath) Then
             ' Hash the app file
             MyFileStream = New FileStream(FileNameWithPath, FileMode.Open, FileAccess.Read, FileShare.Read, 8192)
-            MyFileStream.Position = 0
-            MyHasher = New SHA256CryptoServiceProvider
-            FileHash = MyHasher.ComputeHash(MyFileStream)
-            ReturnValue.Hash = Convert.ToBase64String(FileHash)
-            ' CInt throws an OverflowException for files larger than 2,147,483,647 bytes.
-            ReturnValue.Size = CInt(MyFileStream.Length)
-            ' Then close the file so it's not locked.
-            MyFileStream.Close()
+            Try
+                MyFileStream.Position = 0
+                MyHasher = New SHA256CryptoServiceProvider
+                FileHash = MyHasher.ComputeHash(MyFileStream)
+                ReturnValue.Hash = Convert.ToBase64String(FileHash)
+                ' CInt throws an OverflowException for files larger than 2,147,483,647 bytes.
+                ReturnValue.Size = CInt(MyFileStream.Length)
+            Finally
+                ' Then close the file so it's not locked.
+                MyFileStream.Close()
+                If MyHasher IsNot Nothing Then MyHasher.Clear()
+            End Try
         End If
 
         Return ReturnValue
@@ -186,8 +190,8 @@ Module modPublic
         End Try
         If ProgramVersion.Major <> StoredVersion.Major Then Return StoredVersion.Major > ProgramVersion.Major
         If ProgramVersion.Minor <> StoredVersion.Minor Then Return StoredVersion.Minor > ProgramVersion.Minor
-        If ProgramVersion.Build >= StoredVersion.Build Then Return False
-        Return True
+        If ProgramVersion.Build <> StoredVersion.Build Then Return StoredVersion.Build > ProgramVersion.Build
+        Return StoredVersion.Revision > ProgramVersion.Revision
     End Function
 
 End Module
