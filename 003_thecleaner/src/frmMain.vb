@@ -106,7 +106,11 @@ Public Class frmMain
             Exit Sub
         End If
         ' No progress dialog is shown, only errors. The folder goes to the Recycle Bin.
-        My.Computer.FileSystem.DeleteDirectory(BaseUserDataFolder, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
+        Try
+            My.Computer.FileSystem.DeleteDirectory(BaseUserDataFolder, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
+        Catch ex As OperationCanceledException
+        Catch ex As System.IO.IOException
+        End Try
         RefreshData()
     End Sub
 
@@ -114,7 +118,11 @@ Public Class frmMain
         If MsgBox("This folder will be deleted (and sent to the Recycle Bin):" & vbNewLine & vbNewLine & BaseProgramDataFolder & vbNewLine & vbNewLine & "Are you sure?", CType(MsgBoxStyle.OkCancel + MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.Critical + MsgBoxStyle.Question, MsgBoxStyle), "Delete Folder") <> MsgBoxResult.Yes Then
             Exit Sub
         End If
-        My.Computer.FileSystem.DeleteDirectory(BaseProgramDataFolder, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
+        Try
+            My.Computer.FileSystem.DeleteDirectory(BaseProgramDataFolder, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
+        Catch ex As OperationCanceledException
+        Catch ex As System.IO.IOException
+        End Try
         RefreshData()
     End Sub
 
