@@ -367,7 +367,7 @@ Public Class BBCodeSurfaceEngine
         'indent.
         'This method uses a 'Three Stage' process: 1. Assemble, 2. Measure, and 3.Allocate.
         'Once measured and specified as to font, color, shading, the text is finally printed.
-        XNEW_RunAssembler(Text)
+        XNEW_RunAssembler(Text, FirstLineIndent)
         ' Order matters: the measurer reads the AllRuns built by the assembler, and the printer
         ' reads the TextLines built by the measurer. Both should get the same FitRect.
         XNEW_RunMeasurer(FitRect)
@@ -377,7 +377,7 @@ Public Class BBCodeSurfaceEngine
     Public Sub XNEW_MeasureBBPrint(ByVal Text As String, ByVal FitRect As RectangleF, _
                        Optional ByVal FirstLineIndent As Single = 0)
         'Used only for measurement, does not Allocate and Print to Surface.
-        XNEW_RunAssembler(Text)
+        XNEW_RunAssembler(Text, FirstLineIndent)
         XNEW_RunMeasurer(FitRect)
 
     End Sub
@@ -437,6 +437,7 @@ Public Class BBCodeSurfaceEngine
                 ' Shade is filled under the text. The extra unit closes gaps left when fractional
                 ' run edges are rounded to integer rectangle coordinates.
                 MyGraphics.FillRectangle(MyBrush, New Rectangle(RTRect.X, RTRect.Y, RTRect.Width + 1, RTRect.Height + 1))
+                MyBrush.Dispose()
 
                 'Trace the text
                 If DrawTextBounds Then
@@ -455,6 +456,7 @@ Public Class BBCodeSurfaceEngine
                         ThisHilite = MyTextRun.ApplicableHilites.Item(Ht)
                         HBrush = New SolidBrush(ThisHilite)
                         MyGraphics.FillRectangle(HBrush, New Rectangle(RTRect.X, RTRect.Y, RTRect.Width + 1, RTRect.Height + 1))
+                        HBrush.Dispose()
                     Next
                 End If
 
@@ -603,9 +605,15 @@ Public Class BBCodeSurfaceEngine
 
     End Sub
 
-    Public Sub XNEW_RunAssembler(ByVal Text As String)
+    Public Sub XNEW_RunAssembler(ByVal Text As String, Optional ByVal FirstLineIndent As Single = 0)
 
         AllRuns = New TextRunManager(Me)
+        If FirstLineIndent <> 0 Then
+            Dim IndentRun As New TextRun
+            IndentRun.Width = FirstLineIndent
+            IndentRun.Shade = Color.Transparent
+            AllRuns.Runs.Add(IndentRun)
+        End If
         Dim BsCode As String
         Dim Limit As String
         Dim n As Integer
@@ -803,6 +811,12 @@ Public Class BBCodeSurfaceEngine
         Dim ThisTextFit As String
         Dim LineSz As SizeF
 
+        If curTextLine Is Nothing Then
+            curTextLine = New TextLine
+            If TextLines Is Nothing Then TextLines = New Collection
+            TextLines.Add(curTextLine)
+        End If
+
         While True
             'This loop is going to try to fit our text into one line of the area
             If TestPoint.Y + LH > FitRect.Bottom Then
@@ -845,7 +859,7 @@ Public Class BBCodeSurfaceEngine
             If Text = "" Then Exit While
 
             ' Only the first line is indented.
-            TestPoint = New PointF(FitLeft, PrintedHeight)
+            TestPoint = New PointF(FitLeft, FitRect.Top + PrintedHeight)
             TestSize = New SizeF(FitWidth, LH)
             TestRect = New RectangleF(TestPoint, TestSize)
             curTextLine = New TextLine
@@ -998,7 +1012,7 @@ Public Class BBCodeSurfaceEngine
 
                     ' "+n" and "-n" change the current size, and only the minus form is held at 4
                     ' or more. Size 12 with "[size=-10]" gives 4. Val of a non-number is 0, so
-                    ' "[size=+x]" keeps the size.
+                    ' "[size=+x]", "[size=x]" and "[size=0]" keep the size.
                     oldFontSize.Add(FontSize)
                     'see if plus or minus preceeding it
                     If Left(BBCode, 1) = "+" Then
@@ -1009,7 +1023,7 @@ Public Class BBCodeSurfaceEngine
                         OldValue = Mid(BBCode, 2).Trim
                         FontSize -= Val(OldValue)
                         If FontSize < 4 Then FontSize = 4
-                    Else
+                    ElseIf Val(BBCode) > 0 Then
                         FontSize = Val(BBCode)
                     End If
 
