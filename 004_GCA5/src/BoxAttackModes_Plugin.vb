@@ -483,6 +483,7 @@ Public Class BoxAttackModes_Plugin
         End If
         curstuff = mysurface.MeasureString(Me.Title, MyFont).Height
         mysurface.Dispose()
+        If MyFont IsNot Me.Font Then MyFont.Dispose()
         ' This must match DrawHeaderLabel: the measured title height, a 1-pixel gap, one
         ' LineHeight header row, then 1 pixel more. Change both together.
         pnlTop.Height = curstuff + 1 + LineHeight + 1
@@ -1645,6 +1646,7 @@ Public Class BoxAttackModes_Plugin
                     Dim MyFont As Font = sender.font
                     MyFont = New Font(MyFont.FontFamily, MyFont.Size - 2, FontStyle.Bold)
                     TheGraphic.DrawString(CellContents, MyFont, MyFB, BoundingRect, sf)
+                    MyFont.Dispose()
                 Else
                     TheGraphic.DrawString(CellContents, CType(sender.Font, System.Drawing.Font), MyFB, BoundingRect, sf)
                 End If
@@ -1706,14 +1708,17 @@ Public Class BoxAttackModes_Plugin
             ' A change in the break, malf or LC settings changes the set of columns, so it forces
             ' a rebuild.
             If ShowBreak <> MyChar.Settings.ShowBreak Then
+                ShowBreak = MyChar.Settings.ShowBreak
                 Rebuild()
                 Exit Sub
             End If
             If ShowMalf <> MyChar.Settings.ShowMalf Then
+                ShowMalf = MyChar.Settings.ShowMalf
                 Rebuild()
                 Exit Sub
             End If
             If ShowLC <> MyChar.Settings.ShowLC Then
+                ShowLC = MyChar.Settings.ShowLC
                 Rebuild()
                 Exit Sub
             End If
@@ -1721,6 +1726,7 @@ Public Class BoxAttackModes_Plugin
 
         ' A rebuild is needed when a shown trait stops qualifying, when it changes its number of
         ' qualifying modes, or when a trait not shown starts to qualify.
+        If MyChar Is Nothing Then Exit Sub
         For Each curItem In MyChar.Items
             If MyActiveTraitKeys.Contains(curItem.CollectionKey) Then
                 If ValidTrait(curItem) Then
