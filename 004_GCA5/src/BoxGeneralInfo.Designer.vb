@@ -453,8 +453,8 @@ Partial Public Class BoxGeneralInfo
         Me.Table2.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 33.33333!))
         Me.Table2.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 33.33333!))
         Me.Table2.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 33.33333!))
-        Me.Table2.Controls.Add(Me.blockSwing, 1, 0)
-        Me.Table2.Controls.Add(Me.blockThrust, 0, 0)
+        Me.Table2.Controls.Add(Me.blockSwing, 2, 0)
+        Me.Table2.Controls.Add(Me.blockThrust, 1, 0)
         Me.Table2.Controls.Add(Me.blockLift, 0, 0)
         Me.Table2.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Table2.Location = New System.Drawing.Point(3, 3)
