@@ -236,13 +236,17 @@ Public Class BoxGeneralInfo
         location = New Point(MarginLeft, ypos)
         boxsize = New SizeF(maxWidth - MarginLeft, LineHeight)
         rect = New RectangleF(location, boxsize)
+        aBrush.Dispose()
         aBrush = New SolidBrush(MyColorProfile.TitleForeColor)
         Dim boldFont As Font = New Font(Me.Font.FontFamily, Me.Font.Size + 1, FontStyle.Bold)
         g.DrawString(Title, boldFont, aBrush, rect, formatter)
 
         ypos += LineHeight + Padding.Bottom + Padding.Top + 1
 
-        g.Dispose()
+        aBrush.Dispose()
+        aPen.Dispose()
+        boldFont.Dispose()
+        formatter.Dispose()
 
         lblName.ForeColor = MyColorProfile.PromptForeColor
         lblPlayer.ForeColor = MyColorProfile.PromptForeColor
