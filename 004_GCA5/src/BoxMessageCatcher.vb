@@ -88,6 +88,8 @@ Public Class BoxMessageCatcher
 
         graphicsObj.FillRectangle(brush2, myRectangleF)
         graphicsObj.DrawRectangle(pen2, MarginLeft, YCoordinate, Size.Width, Size.Height)
+        brush2.Dispose()
+        pen2.Dispose()
 
         Location = New Point(MarginLeft, YCoordinate)
         Size = New SizeF(maxWidth - MarginLeft, LineHeight)
@@ -97,6 +99,8 @@ Public Class BoxMessageCatcher
         Dim myFont As New Font(Me.Font.FontFamily, Me.Font.Size + 1, FontStyle.Bold)
 
         graphicsObj.DrawString(Me.Title, myFont, brush2, myRectangleF, MyStringFormat)
+        brush2.Dispose()
+        myFont.Dispose()
 
         Dim MessageControl As BoxMessageCatcherMessage
         Dim Message As Object
@@ -112,7 +116,7 @@ Public Class BoxMessageCatcher
 
             MyStringFormat.Alignment = StringAlignment.Near
             graphicsObj.DrawString("No messages.", Me.Font, Brushes.Black, myRectangleF, MyStringFormat)
-            graphicsObj.Dispose()
+            MyStringFormat.Dispose()
             Exit Sub
         End If
 
@@ -134,7 +138,7 @@ Public Class BoxMessageCatcher
             Next
         End If
 
-        graphicsObj.Dispose()
+        MyStringFormat.Dispose()
     End Sub
 
     Private Sub AdjustLayout()
@@ -162,7 +166,12 @@ Public Class BoxMessageCatcher
         Me.SuspendLayout()
         maxHeight = LineHeight
         ' Every message control is recreated, so the list mirrors MyChar.Messages at call time.
+        Dim OldControls(Me.pnlInfo.Controls.Count - 1) As System.Windows.Forms.Control
+        Me.pnlInfo.Controls.CopyTo(OldControls, 0)
         Me.pnlInfo.Controls.Clear()
+        For Each OldControl As System.Windows.Forms.Control In OldControls
+            OldControl.Dispose()
+        Next
 
         Me.pnlInfo.Width = Me.Width
         Me.pnlInfo.Height = 0
