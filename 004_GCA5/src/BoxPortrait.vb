@@ -93,9 +93,14 @@ Public Class BoxPortrait
         ps = New Point(MarginLeft, y)
         lSize = New SizeF(maxWidth - MarginLeft, LineHeight)
         Dim MyRectangle As New RectangleF(ps, lSize)
+        MyBrush.Dispose()
         MyBrush = New SolidBrush(MyColorProfile.TitleForeColor)
         Dim MyFont As New Font(Font.FontFamily, Font.Size + 1, FontStyle.Bold)
         MyGraphics.DrawString(Title, MyFont, MyBrush, MyRectangle, MyStringFormat)
+        MyFont.Dispose()
+        MyBrush.Dispose()
+        MyPen.Dispose()
+        MyStringFormat.Dispose()
         y += LineHeight + Padding.Bottom + Padding.Top + 1
 
         ' Runs on every paint, so the grey, white or red set by AdjustLayout is replaced here by
@@ -148,10 +153,11 @@ Public Class BoxPortrait
                 End Try
                 picPicture.BackColor = Color.White
             ElseIf MyChar.PortraitImage IsNot Nothing Then
-                ' Built from a new GDI bitmap handle, so the box holds its own Bitmap rather than
-                ' the character's image object.
-                Dim bm As Bitmap = Bitmap.FromHbitmap(MyChar.PortraitImage.GetHbitmap())
+                ' A copy, so the box holds its own Bitmap rather than the character's image object.
+                Dim bm As New Bitmap(MyChar.PortraitImage)
+                Dim oldImage As Image = picPicture.Image
                 picPicture.Image = bm
+                If oldImage IsNot Nothing Then oldImage.Dispose()
             Else
                 picPicture.Image = Nothing
                 ' Red marks a character with neither a portrait file on disk nor a stored image.
