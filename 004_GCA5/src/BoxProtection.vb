@@ -92,7 +92,7 @@ Public Class BoxProtection
     Dim GlowBorderExtension As Integer
     Dim GlowBorderMaxTransparency As Integer
     '+++++ traits variables
-    Dim Fields As Collection
+    Dim Fields As Collection = New Collection
     Dim BackerImage As Bitmap
     ''' <summary>
     ''' Per-row heights written by MeasureItem, indexed by list position and shared by lstArmor and
@@ -317,7 +317,10 @@ Public Class BoxProtection
             OK = False
         End Try
 
-        If OK = False Then Exit Sub
+        If OK = False Then
+            bmp.Dispose()
+            Exit Sub
+        End If
 
         Clipboard.SetImage(bmp)
     End Sub
@@ -1050,8 +1053,6 @@ Public Class BoxProtection
         UpdateBackerImage()
         g.DrawImage(BackerImage, 0, 0)
 
-        g.Dispose()
-
     End Sub
 
     ''' <summary>
@@ -1257,6 +1258,7 @@ Public Class BoxProtection
                 ThisItemAsGCATrait.Name = "No applicable traits in this loadout."
                 LayerItemAsLayerItem.Item = ThisItemAsGCATrait
                 lstLayers.Items.Add(LayerItemAsLayerItem)
+                xHeight += ListHeights(0)
                 lstLayers.Enabled = False
             End If
             lstLayers.ResumeLayout()
@@ -1301,6 +1303,7 @@ Public Class BoxProtection
                 ThisItemAsGCATrait.IDKey = 0
                 ThisItemAsGCATrait.Name = "No applicable traits in this loadout."
                 lstArmor.Items.Add(ThisItemAsGCATrait)
+                xHeight += ListHeights(0)
                 lstArmor.Enabled = False
             End If
             lstArmor.ResumeLayout()
@@ -1511,7 +1514,9 @@ Public Class BoxProtection
         ScreenGraphics = Me.CreateGraphics
         ' The backer is sized to the whole control, created compatible with the screen's Graphics,
         ' and replaced on every call.
+        Dim PreviousBackerImage As Bitmap = BackerImage
         BackerImage = New Bitmap(Me.Width, Me.Height, ScreenGraphics)
+        If PreviousBackerImage Is Nothing = False Then PreviousBackerImage.Dispose()
         g = Graphics.FromImage(BackerImage)
         g.Clear(MyColorProfile.BackColor)
         ScreenGraphics.Dispose()
@@ -1567,6 +1572,7 @@ Public Class BoxProtection
             r = New RectangleF(DrawBrushLoc, DrawBrushSize)
             myBack = New SolidBrush(MyColorProfile.TraitForeColor)
             g.DrawString("No character loaded.", Me.Font, myBack, r, TextLabel)
+            g.Dispose()
             Exit Sub
         End If
 
@@ -2185,7 +2191,7 @@ Public Class BoxProtection
         If e.Index > (lstShields.Items.Count - 1) Then Exit Sub
 
         '------------------ Get the Item from the ListItem object.
-        nColCount = UBound(ColLefts)
+        nColCount = UBound(ShieldColLefts)
 
         ArmorItemAsGCATrait = CType(lstShields.Items.Item(e.Index), GCATrait)
 
@@ -2250,9 +2256,9 @@ Public Class BoxProtection
 
         FontSize = g.MeasureString(sText, sender.Font)
         If FontSize.Width > nColWidth Then
-            FontSize = g.MeasureString(sText, sender.Font, nColWidth - ellipsisWidth, TextFormat)
+            FontSize = g.MeasureString(sText, sender.Font, nColWidth - ShieldEllipsisWidth, TextFormat)
             DrawBrushSize = New SizeF(FontSize.Width, CType(ShieldLineHeight, Single))
-            g.DrawString("...", sender.font, myFore, New RectangleF(New Point(CType((nColLeft + DrawBrushSize.Width), Int32), nTop), New SizeF(CType(ellipsisWidth, Single), ShieldLineHeight)), DRNoteFormat)
+            g.DrawString("...", sender.font, myFore, New RectangleF(New Point(CType((nColLeft + DrawBrushSize.Width), Int32), nTop), New SizeF(CType(ShieldEllipsisWidth, Single), ShieldLineHeight)), DRNoteFormat)
         End If
         r = New RectangleF(DrawBrushLoc, DrawBrushSize)
         g.DrawString(sText, sender.Font, myFore, r, TextFormat)
@@ -2333,9 +2339,9 @@ Public Class BoxProtection
         DrawBrushSize = New SizeF(CType(nColWidth, Single), CType(ShieldTitleHeight, Single))
 
         If FontSize.Width > nColWidth Then
-            FontSize = g.MeasureString(sText, sender.Font, nColWidth - ellipsisWidth, TextFormat)
+            FontSize = g.MeasureString(sText, sender.Font, nColWidth - ShieldEllipsisWidth, TextFormat)
             DrawBrushSize = New SizeF(FontSize.Width, CType(ShieldTitleHeight, Single))
-            g.DrawString("...", sender.font, myFore, New RectangleF(New Point(CType((nColLeft + DrawBrushSize.Width), Int32), nTop), New SizeF(CType(ellipsisWidth, Single), ShieldTitleHeight)), DRNoteFormat)
+            g.DrawString("...", sender.font, myFore, New RectangleF(New Point(CType((nColLeft + DrawBrushSize.Width), Int32), NonTitleRowHeight), New SizeF(CType(ShieldEllipsisWidth, Single), ShieldTitleHeight)), DRNoteFormat)
         End If
 
         r = New RectangleF(DrawBrushLoc, DrawBrushSize)
@@ -2390,7 +2396,7 @@ Public Class BoxProtection
         If e.Index > (lstShields.Items.Count - 1) Then Exit Sub
 
         '------------------ Get the Item from the ListItem object.
-        nColCount = UBound(ColLefts)
+        nColCount = UBound(ShieldColLefts)
         ArmorItemAsGCATrait = CType(lstShields.Items.Item(e.Index), GCATrait)
         g = e.Graphics
         sngMaxHeight = 0
