@@ -254,7 +254,7 @@ Public Class BoxProtectionShell_Plugin
     ''' in both cases.
     ''' </summary>
     Private Sub usrProtectionBox_EditArmor(ArmorItem As GCATrait, sender As Object) Handles usrProtectionBox.EditArmor
-        If SelectedArmor.IDKey <> ArmorItem.IDKey Then
+        If SelectedArmor Is Nothing OrElse SelectedArmor.IDKey <> ArmorItem.IDKey Then
             SelectedArmor = ArmorItem
             RaiseEvent TraitsSelected(Me)
         End If
