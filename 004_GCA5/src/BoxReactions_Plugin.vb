@@ -330,12 +330,14 @@ Partial Public Class BoxReactions_Plugin
         'Draw header
         boxbrush = New SolidBrush(MyColorProfile.TitleBackColor)
         If MyColorProfile.TitleBackColor = Color.Empty OrElse MyColorProfile.TitleBackColor = Color.Transparent Then
+            boxbrush.Dispose()
             boxbrush = New SolidBrush(MyColorProfile.HeaderBackColor)
         End If
 
         borderpen = New Pen(MyColorProfile.TitleBorderColor)
         ' The border uses the same fallback, from title border to header border.
         If MyColorProfile.TitleBorderColor = Color.Empty OrElse MyColorProfile.TitleBorderColor = Color.Transparent Then
+            borderpen.Dispose()
             borderpen = New Pen(MyColorProfile.HeaderBorderColor)
         End If
 
@@ -346,6 +348,8 @@ Partial Public Class BoxReactions_Plugin
 
         mypainter.FillRectangle(boxbrush, drawbounds)
         mypainter.DrawRectangle(borderpen, padleft, nexttop, boxsize.Width, boxsize.Height)
+        boxbrush.Dispose()
+        borderpen.Dispose()
 
         'Draw the title
         originpoint = New Point(padleft, nexttop)
@@ -357,6 +361,9 @@ Partial Public Class BoxReactions_Plugin
         mytitlefont = New Font(Me.Font.FontFamily, Me.Font.Size + 1, FontStyle.Bold)
 
         mypainter.DrawString(Title, mytitlefont, boxbrush, drawbounds, sf)
+        boxbrush.Dispose()
+        mytitlefont.Dispose()
+        sf.Dispose()
     End Sub
 
     Private Sub btnOptions_Click(sender As Object, e As EventArgs) Handles btnOptions.Click
@@ -370,6 +377,7 @@ Partial Public Class BoxReactions_Plugin
     ''' The tick is set each time the menu opens, so it always matches the current mode.
     ''' </summary>
     Private Sub ContextMenuStrip1_Opening(sender As Object, e As CancelEventArgs) Handles ContextMenuStrip1.Opening
+        If BonusesByLineToolStripMenuItem.Image IsNot Nothing Then BonusesByLineToolStripMenuItem.Image.Dispose()
         If ShowBonusesByLine Then
             BonusesByLineToolStripMenuItem.Image = New Bitmap(My.Resources.alpha_24_tick)
         Else
