@@ -313,6 +313,7 @@ Public Class ConfigUI
         TargetCopy.LockToolbars = LockToolbars
         TargetCopy.AllowMultiRowTraitTabs = AllowMultiRowTraitTabs
         TargetCopy.LoadoutDialogFrozenColumns = LoadoutDialogFrozenColumns
+        TargetCopy.ShowEnhancedMoveInMoveBox = ShowEnhancedMoveInMoveBox
         TargetCopy.TransformDialogFrozenColumns = TransformDialogFrozenColumns
         TargetCopy.ScaleProtectImageToFit = ScaleProtectImageToFit
 
@@ -375,6 +376,7 @@ Public Class ConfigUI
         MyUserSettings.BooleanValue(SectionName, "HideResyncExplainer", False) = HideResyncExplainer
         MyUserSettings.BooleanValue(SectionName, "HideHitLocationsExplainer", False) = HideHitLocationsExplainer
         MyUserSettings.BooleanValue(SectionName, "HideEditModesExplainer", False) = HideEditModesExplainer
+        MyUserSettings.BooleanValue(SectionName, "HideSystemColorsExplainer", False) = HideSystemColorsExplainer
         MyUserSettings.BooleanValue(SectionName, "HideProtectOptionsExplainer", False) = HideProtectOptionsExplainer
 
         ' Stored as the enum's integer value. Renumbering StartupModes members would change what
@@ -483,6 +485,7 @@ Public Class ConfigUI
         HideResyncExplainer = MyUserSettings.BooleanValue(SectionName, "HideResyncExplainer", HideResyncExplainer)
         HideHitLocationsExplainer = MyUserSettings.BooleanValue(SectionName, "HideHitLocationsExplainer", HideHitLocationsExplainer)
         HideEditModesExplainer = MyUserSettings.BooleanValue(SectionName, "HideEditModesExplainer", HideEditModesExplainer)
+        HideSystemColorsExplainer = MyUserSettings.BooleanValue(SectionName, "HideSystemColorsExplainer", HideSystemColorsExplainer)
         HideProtectOptionsExplainer = MyUserSettings.BooleanValue(SectionName, "HideProtectOptionsExplainer", HideProtectOptionsExplainer)
 
         ' CType from Integer to an enum does no range check. Any stored integer becomes a
