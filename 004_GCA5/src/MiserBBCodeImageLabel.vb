@@ -136,7 +136,7 @@ Public Class MiserBBCodeImageLabel
         picImage.Location = New Point(Me.Padding.Left, Me.Padding.Top)
 
         ' Set the beginning point of the inner right-side image
-        picImageRight.Location = New Point(Me.ClientSize.Width - picImageRight.Width, Me.Padding.Top)
+        picImageRight.Location = New Point(Me.ClientSize.Width - picImageRight.Width - Me.Padding.Right, Me.Padding.Top)
 
         If MyScaleImage = True Then
             Dim ImageScale As Double
@@ -164,11 +164,15 @@ Public Class MiserBBCodeImageLabel
             picImage.Visible = False
             picImage.Width = 1
             picImage.Height = 1
+        Else
+            picImage.Visible = True
         End If
         If picImageRight.Image Is Nothing Then
             picImageRight.Visible = False
             picImageRight.Width = 1
             picImageRight.Height = 1
+        Else
+            picImageRight.Visible = True
         End If
 
         ' Set the text into the label
