@@ -602,6 +602,9 @@ Public Class MiserCheckBlock
     Private Sub lblCheckBoxes_MouseDown(sender As System.Object, e As System.Windows.Forms.MouseEventArgs) Handles lblCheckBoxes.MouseDown
         If e.Button = System.Windows.Forms.MouseButtons.Left Then
             m_MouseDown = True
+            m_MouseBoxStart = 0
+            m_MouseBoxEnd = 0
+            m_MouseBoxCurrent = 0
             ' Boxes are indexed from 1. The first box whose rectangle holds the point becomes
             ' start, end and current. The edges are inclusive, so on a shared edge the lower index
             ' wins.
@@ -1203,15 +1206,15 @@ Public Class MiserCheckBlock
 
         Loading = True
 
-        Bmp = New Bitmap(My.Resources.alpha_16_checkbox_ticked)
+        Bmp = CopyResourceBitmap(My.Resources.alpha_16_checkbox_ticked)
 
         TextFormat = New StringFormat
         TextFormat.Alignment = StringAlignment.Near
         TextFormat.LineAlignment = StringAlignment.Near
         TextFormat.FormatFlags = StringFormatFlags.FitBlackBox Or StringFormatFlags.NoWrap
 
-        ' Boxes are laid out for the width of the area being painted.
-        W = g.ClipBounds.Width
+        ' Boxes are laid out for the full width of the check box area.
+        W = lblCheckBoxes.ClientSize.Width
         If MyCheckboxesBackColor = Color.Empty OrElse MyCheckboxesBackColor = Color.Transparent Then
             g.Clear(Me.BackColor)
         Else
@@ -1231,6 +1234,7 @@ Public Class MiserCheckBlock
             For I = 1 To MyDisplaySections - 1
                 P = New Pen(MySectionLineColor)
                 g.DrawLine(P, New Point(0, MySectionBreaks(I)), New Point(CInt(W), MySectionBreaks(I)))
+                P.Dispose()
             Next
         End If
         For I = 1 To UBound(MyBoxes)
@@ -1243,6 +1247,7 @@ Public Class MiserCheckBlock
             If DrawSelected Then
                 DragSelectionBackgroundBrush = New SolidBrush(MySelectionColor)
                 g.FillRectangle(DragSelectionBackgroundBrush, New Rectangle(MyBoxes(I).Location, MyBoxes(I).Size))
+                DragSelectionBackgroundBrush.Dispose()
             End If
 
             'Draw the unfilled area:
@@ -1259,31 +1264,35 @@ Public Class MiserCheckBlock
             If Not DrawSelected Then
                 c = New SolidBrush(MyBoxes(I).BoxStyle.ShadeColor)
                 g.FillRectangle(c, RS)
+                c.Dispose()
                 c = New SolidBrush(MyBoxes(I).BoxStyle.FillColor)
                 g.FillRectangle(c, R)
+                c.Dispose()
             End If
             g.DrawRectangle(P, R)
+            P.Dispose()
 
             If MyBoxes(I).Checked Then
+                Bmp.Dispose()
                 ' Larger boxes use the 24-pixel images. A TickStyle other than Cross or CrossGray
                 ' draws the plain tick.
                 If MyUseLargerBoxes Then
                     Select Case MyBoxes(I).BoxStyle.TickStyle
                         Case BoxFieldStyle.TickMarkType.Cross
-                            Bmp = New Bitmap(My.Resources.alpha_24_cross)
+                            Bmp = CopyResourceBitmap(My.Resources.alpha_24_cross)
                         Case BoxFieldStyle.TickMarkType.CrossGray
-                            Bmp = New Bitmap(My.Resources.alpha_24_cross_disabled)
+                            Bmp = CopyResourceBitmap(My.Resources.alpha_24_cross_disabled)
                         Case Else
-                            Bmp = New Bitmap(My.Resources.alpha_24_tick)
+                            Bmp = CopyResourceBitmap(My.Resources.alpha_24_tick)
                     End Select
                 Else
                     Select Case MyBoxes(I).BoxStyle.TickStyle
                         Case BoxFieldStyle.TickMarkType.Cross
-                            Bmp = New Bitmap(My.Resources.alpha_16_cross)
+                            Bmp = CopyResourceBitmap(My.Resources.alpha_16_cross)
                         Case BoxFieldStyle.TickMarkType.CrossGray
-                            Bmp = New Bitmap(My.Resources.alpha_16_cross_disabled)
+                            Bmp = CopyResourceBitmap(My.Resources.alpha_16_cross_disabled)
                         Case Else
-                            Bmp = New Bitmap(My.Resources.alpha_16_tick)
+                            Bmp = CopyResourceBitmap(My.Resources.alpha_16_tick)
                     End Select
                 End If
                 g.DrawImage(Bmp, MyBoxes(I).Location)
@@ -1299,13 +1308,23 @@ Public Class MiserCheckBlock
                 TextBox = New Rectangle(New Point(MyBoxes(I).Left, MyBoxes(I).Top), TextSize.ToSize)
                 g.FillEllipse(DragNumberBackgroundBrush, TextBox)
                 g.DrawString(DragNumber, Me.Font, DragNumberTextBrush, TextBox.Location, TextFormat)
+                DragNumberBackgroundBrush.Dispose()
+                DragNumberTextBrush.Dispose()
             End If
 
 
         Next
 
+        Bmp.Dispose()
+        TextFormat.Dispose()
         Loading = False
     End Sub
+
+    Private Function CopyResourceBitmap(ByVal Source As Bitmap) As Bitmap
+        Using Source
+            Return New Bitmap(Source)
+        End Using
+    End Function
 
     Private Sub RefreshMyBoxes()
         If NoRefresh Then Exit Sub
@@ -1675,7 +1694,7 @@ Public Class MiserCheckBlock
             Else
                 TagVal = CInt(GCA5Engine.modEval.Evaluate(TagData))
             End If
-            If BoxStyles.ContainsKey(TagName) Then TagStyle = BoxStyles.Item(TagName)
+            If BoxStyles.ContainsKey(TagName) Then TagStyle = BoxStyles.Item(TagName) Else TagStyle = BoxStyles("red")
             ' Negative results are ignored. A later rule with the same value replaces the style
             ' set by an earlier one.
             If TagVal >= 0 AndAlso Not TagStyle Is Nothing Then
@@ -1706,6 +1725,8 @@ Public Class MiserCheckBlock
         Else
             RaiseEvent SettingsChanged(Me)
         End If
+        RemoveHandler dialog.ValueChanged, AddressOf GridPropertyChanged
+        dialog.Dispose()
     End Sub
 
     Private Sub GridPropertyChanged(ByVal GridObject As Object)
