@@ -74,7 +74,7 @@ Public Class MiserCheckedListbox 'a bit like the bult-in version, but allows dis
     End Sub
 
     Private Sub lstBox_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstBox.DoubleClick
-        ChangeItemStatus()
+        If AllowSingleClickChecking = False Then ChangeItemStatus()
     End Sub
 
     Private Sub lstBox_DrawItem(ByVal sender As Object, ByVal e As System.Windows.Forms.DrawItemEventArgs) Handles lstBox.DrawItem
@@ -129,6 +129,8 @@ Public Class MiserCheckedListbox 'a bit like the bult-in version, but allows dis
                     Dim bgPen As Pen = New Pen(AltRowColor)
                     g.FillRectangle(bgBrush, New RectangleF(pt, sx))
                     g.DrawRectangle(bgPen, pt.X, pt.Y, sx.Width - bgPen.Width, sx.Height - bgPen.Width)
+                    bgBrush.Dispose()
+                    bgPen.Dispose()
                 End If
         End Select
 
@@ -163,21 +165,23 @@ Public Class MiserCheckedListbox 'a bit like the bult-in version, but allows dis
         attr.SetColorKey(Color.Magenta, Color.Magenta)
         If UseRoundBoxes Then
             If MyRowItems(RowIndex).Checked = True Then
-                img = New Bitmap(My.Resources.alpha_16_checkround_ticked)
+                img = My.Resources.alpha_16_checkround_ticked
                 g.DrawImage(img, New Rectangle(pt.X, pt.Y, img.Width, img.Height), 0, 0, img.Width, img.Height, GraphicsUnit.Pixel, attr)
             Else
-                img = New Bitmap(My.Resources.alpha_16_checkround_clear)
+                img = My.Resources.alpha_16_checkround_clear
                 g.DrawImage(img, New Rectangle(pt.X, pt.Y, img.Width, img.Height), 0, 0, img.Width, img.Height, GraphicsUnit.Pixel, attr)
             End If
         Else
             If MyRowItems(RowIndex).Checked = True Then
-                img = New Bitmap(My.Resources.alpha_16_checkbox_ticked)
+                img = My.Resources.alpha_16_checkbox_ticked
                 g.DrawImage(img, New Rectangle(pt.X, pt.Y, img.Width, img.Height), 0, 0, img.Width, img.Height, GraphicsUnit.Pixel, attr)
             Else
-                img = New Bitmap(My.Resources.alpha_16_checkbox_clear)
+                img = My.Resources.alpha_16_checkbox_clear
                 g.DrawImage(img, New Rectangle(pt.X, pt.Y, img.Width, img.Height), 0, 0, img.Width, img.Height, GraphicsUnit.Pixel, attr)
             End If
         End If
+        If img IsNot Nothing Then img.Dispose()
+        If Enabled = False AndAlso brsh IsNot System.Drawing.SystemBrushes.HighlightText Then brsh.Dispose()
         e.DrawFocusRectangle()
 
     End Sub
@@ -212,8 +216,8 @@ Public Class MiserCheckedListbox 'a bit like the bult-in version, but allows dis
         Dim RowIndex As Integer = lstBox.SelectedIndex + 1
         Dim ri As RowItem = DirectCast(MyRowItems(RowIndex), RowItem)
         ri.Checked = Not ri.Checked
-        ' Repaints only the icon cell of this row; e.g. row 3 with LineHeight 16 starts at y 32.
-        Dim rc As New Rectangle(0, LineHeight * (RowIndex - 1), IconColWidth, LineHeight)
+        ' Repaints only the icon cell of this row, at its current scrolled position.
+        Dim rc As New Rectangle(0, lstBox.GetItemRectangle(RowIndex - 1).Top, IconColWidth, LineHeight)
         lstBox.Invalidate(rc)
         RaiseEvent CheckChanged(RowIndex, Me)
 
@@ -314,7 +318,7 @@ Public Class MiserCheckedListbox 'a bit like the bult-in version, but allows dis
     Public Sub SetItemChecked(ByVal ItemIndex As Integer, Optional ByVal IsChecked As Boolean = True)
         MyRowItems.Item(ItemIndex).Checked = IsChecked
         If UpdatesSuspended = False Then
-            Dim rc As New Rectangle(0, LineHeight * (ItemIndex - 1), IconColWidth, LineHeight)
+            Dim rc As New Rectangle(0, lstBox.GetItemRectangle(ItemIndex - 1).Top, IconColWidth, LineHeight)
             lstBox.Invalidate(rc)
         End If
     End Sub
@@ -342,6 +346,7 @@ Public Class MiserCheckedListbox 'a bit like the bult-in version, but allows dis
 
         MyItems = New Collection
         MyRowItems = New Collection
+        lstBox.Items.Clear()
     End Sub
 
     Public Sub BeginUpdate()
