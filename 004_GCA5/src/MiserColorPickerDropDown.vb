@@ -159,6 +159,9 @@ Public Class MiserColorPickerDropDown
         size = New SizeF(width, height)
         rectF = New RectangleF(point, size)
         g.DrawString(myClr.Name, Me.Font, mySolidBrush, rectF, strf)
+        If (e.State And DrawItemState.Selected) <> DrawItemState.Selected Then
+            mySolidBrush.Dispose()
+        End If
 
         myFillBrush = New SolidBrush(myClr.Color)
         myPen = New Pen(myFillBrush)
@@ -170,6 +173,9 @@ Public Class MiserColorPickerDropDown
         rect = New Rectangle(point, New Size(20, height - 1))
 
         g.FillRectangle(myFillBrush, rect)
+        myPen.Dispose()
+        myFillBrush.Dispose()
+        strf.Dispose()
 
         ' The focus rectangle is drawn last so it sits on top of the text and swatch.
         e.DrawFocusRectangle()
