@@ -309,10 +309,13 @@ Partial Public Class MiserOptionsBlock
     End Sub
 
     Private Sub usrOptionsBlock_ControlRemoved(ByVal sender As Object, ByVal e As System.Windows.Forms.ControlEventArgs) Handles Me.ControlRemoved
+        RemoveHandler e.Control.VisibleChanged, New EventHandler(AddressOf HandleVisibleChanged)
+        RemoveHandler e.Control.SizeChanged, New EventHandler(AddressOf HandleSizeChanged)
         AdjustLayout()
     End Sub
 
     Private Sub usrOptionsBlock_FontChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.FontChanged
+        If MyScaleImage Then ResizeContents()
         AdjustLayout()
         Invalidate()
     End Sub
@@ -353,6 +356,7 @@ Partial Public Class MiserOptionsBlock
         rect.Location = MyContentBoxLocation
         rect.Size = MyContentBoxSize
         graph.FillRectangle(bgbrush, rect)
+        bgbrush.Dispose()
 
         If SubduedTitle Then
             drawFont = Me.Font
@@ -367,18 +371,22 @@ Partial Public Class MiserOptionsBlock
         rect.Location = MyTitleBarLocation
         rect.Size = MyTitleBarSize
         graph.FillRectangle(bgbrush, rect)
+        bgbrush.Dispose()
 
         'draw the title text background
         bgbrush = New SolidBrush(MyTitleBackColor)
         rect.Location = MyTitleTextLocation
         rect.Size = MyTitleTextSize
         graph.FillRectangle(bgbrush, rect)
+        bgbrush.Dispose()
 
         'draw the title text foreground
         fgbrush = New SolidBrush(MyTitleForeColor)
         rect.Location = MyTitleTextLocation
         rect.Size = MyTitleTextSize
         graph.DrawString(MyTitle, drawFont, fgbrush, rect, sb)
+        fgbrush.Dispose()
+        If Not SubduedTitle Then drawFont.Dispose()
 
         'draw the image (if specified)
         If MyShowImage Then
@@ -399,9 +407,11 @@ Partial Public Class MiserOptionsBlock
             End Select
 
             ' ShowImage needs Image set, because constructing a Bitmap from Nothing throws during
-            ' paint. The image is drawn at the bitmap's own pixel size.
+            ' paint. The image is drawn at the picture box's display size.
             bmp = New Bitmap(MyPictureBox.Image)
-            graph.DrawImage(bmp, New Rectangle(PicLoc.X, PicLoc.Y, bmp.Width, bmp.Height), 0, 0, bmp.Width, bmp.Height, GraphicsUnit.Pixel, attributes)
+            graph.DrawImage(bmp, New Rectangle(PicLoc.X, PicLoc.Y, MyPictureBox.Width, MyPictureBox.Height), 0, 0, bmp.Width, bmp.Height, GraphicsUnit.Pixel, attributes)
+            bmp.Dispose()
+            attributes.Dispose()
         End If
 
 
@@ -417,15 +427,20 @@ Partial Public Class MiserOptionsBlock
             rect.Location = MyPromptBarLocation
             rect.Size = MyPromptBarSize
             graph.FillRectangle(bgbrush, rect)
+            bgbrush.Dispose()
             bgbrush = New SolidBrush(MyPromptBackColor)
             rect.Location = MyPromptTextLocation
             rect.Size = MyPromptTextSize
             graph.FillRectangle(bgbrush, rect)
+            bgbrush.Dispose()
             fgbrush = New SolidBrush(MyPromptForeColor)
             rect.Location = MyPromptTextLocation
             rect.Size = MyPromptTextSize
             graph.DrawString(MyPrompt, drawFont, fgbrush, rect, sb)
+            fgbrush.Dispose()
         End If
+        sb.Dispose()
+        sf.Dispose()
 
     End Sub
 
