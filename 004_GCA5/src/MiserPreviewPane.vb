@@ -394,12 +394,25 @@ Public Class MiserPreviewPane
         c.Enabled = False
         If c.Parent Is Nothing Then
             eo.EditControl = Nothing
+            DisposeEditControl(c, eo.ActionField, Nothing)
             Exit Sub
         End If
+        Dim ownFont As Font = Nothing
+        If c.Font IsNot c.Parent.Font AndAlso c.Font IsNot Control.DefaultFont Then ownFont = c.Font
         If c.Parent.Controls.Contains(c) Then
             c.Parent.Controls.Remove(c)
         End If
         eo.EditControl = Nothing
+        DisposeEditControl(c, eo.ActionField, ownFont)
+    End Sub
+
+    Private Sub DisposeEditControl(ByVal c As Control, ByVal saf As GCA5Engine.SheetActionField, ByVal ownFont As Font)
+        Dim img As Image = Nothing
+        Dim b As ButtonBase = TryCast(c, ButtonBase)
+        If b IsNot Nothing AndAlso b.Image IsNot Nothing AndAlso (saf Is Nothing OrElse b.Image IsNot saf.Image) Then img = b.Image
+        c.Dispose()
+        If img IsNot Nothing Then img.Dispose()
+        If ownFont IsNot Nothing Then ownFont.Dispose()
     End Sub
     Private Sub GatherTextFromControls(ByVal eo As EditObjectField)
         GatherTextFromControl(eo)
@@ -623,7 +636,9 @@ Public Class MiserPreviewPane
         If c IsNot Nothing Then
             ' The font is rebuilt from 8.25 pt times the zoom on each redraw. At zoom 2 this gives
             ' 16.5 pt.
+            Dim oldFont As Font = c.Font
             c.Font = New Font(c.Font.Name, 8.25 * Me.ZoomFactor)
+            If oldFont IsNot Control.DefaultFont AndAlso (c.Parent Is Nothing OrElse oldFont IsNot c.Parent.Font) Then oldFont.Dispose()
             ArrangeControl(c, rectf)
             If TypeOf c Is Label Then
                 ' An empty saf.Text means the label shows the tag item, or "Error" when reading it
