@@ -7,6 +7,7 @@ Public Class MiserSimpleRTFEditor
     Public Event ContentsChanged(ByVal sender As Object, ByVal e As System.EventArgs)
 
     Private CurrentFont As Font
+    Private LabelFont As Font
     ''' <summary>
     ''' Red is applied until the user picks another colour.
     ''' </summary>
@@ -107,6 +108,7 @@ Public Class MiserSimpleRTFEditor
     Dim myRect As New Rectangle(myPoint, New Size(16, myHeight))
 
     g.FillRectangle(myBrush, myRect)
+    myBrush.Dispose()
 
   End Sub
 
@@ -161,7 +163,10 @@ Public Class MiserSimpleRTFEditor
     ' For example, a 10.5 pt Arial font shows as "10.5pt Arial" and 12 pt as "12pt Arial".
     Me.toolFontLabel.Text = Format$(ActiveFont.Size, "#0.##") & "pt " & ActiveFont.Name
     ' The label previews the face at a fixed 10 pt, so it does not grow with the chosen size.
-    Me.toolFontLabel.Font = New Font(ActiveFont.Name, 10)
+    Dim oldLabelFont As Font = LabelFont
+    LabelFont = New Font(ActiveFont.Name, 10)
+    Me.toolFontLabel.Font = LabelFont
+    If Not oldLabelFont Is Nothing Then oldLabelFont.Dispose()
     If (ActiveFont.Bold) Then
       Me.toolBoldButton.Checked = True
     Else
@@ -181,17 +186,18 @@ Public Class MiserSimpleRTFEditor
     Dim dropPoint As New Point(Me.toolColorSplit.Bounds.Left, Me.toolColorSplit.Bounds.Bottom)
     Dim p As Point = Me.PointToScreen(dropPoint)
 
-    Dim CPic As New frmColorPicker
-    CPic.Color = CurrentTextColor
-    CPic.Font = MyBase.Font
-    CPic.Location = p
-    CPic.ShowDialog(frmMain)
+    Using CPic As New frmColorPicker
+      CPic.Color = CurrentTextColor
+      CPic.Font = MyBase.Font
+      CPic.Location = p
+      CPic.ShowDialog(frmMain)
 
-    ' A cancelled picker leaves the colour unchanged and applies nothing.
-    If CPic.Canceled Then Return
+      ' A cancelled picker leaves the colour unchanged and applies nothing.
+      If CPic.Canceled Then Return
 
-    CurrentTextColor = CPic.Color
-    ApplyColor()
+      CurrentTextColor = CPic.Color
+      ApplyColor()
+    End Using
   End Sub
 
   Private Sub PickAndChangeFont()
@@ -212,14 +218,14 @@ Public Class MiserSimpleRTFEditor
           CurrentFont = fntDlg.Font
         Catch ex As Exception
         End Try
+        Me.rtfBox.SelectionFont = CurrentFont
       End If
     Catch ex As Exception
       ' If the dialog itself fails, the editor box's own font is used instead.
       CurrentFont = rtfBox.Font
+      Me.rtfBox.SelectionFont = CurrentFont
     End Try
-
-    ' This also runs after Cancel, so the selection is set to CurrentFont either way.
-    Me.rtfBox.SelectionFont = CurrentFont
+    fntDlg.Dispose()
 
     RefreshFont()   'refresh the toolbar based on the new fonts
     rtfBox.Focus()
