@@ -144,9 +144,9 @@ Partial Public Class MiserWarningLabel
         End If
 
         ' With a 256-pixel-wide client, a 24-pixel image and no padding, the label gets 256 - 24 -
-        ' 0 - 1 = 231 pixels.
+        ' 0 - 0 - 1 = 231 pixels.
         intLabelWidth = Me.ClientSize.Width - picImage.Width - _
-                        Me.Padding.Right - 1
+                        Me.Padding.Left - Me.Padding.Right - 1
 
         If MyImageAlign = HorizontalAlignment.Left Then
             lblLabel.Location = New Point(picImage.Right + 1, Me.Padding.Top)
