@@ -106,6 +106,7 @@ Public Class PackageUpdaterInstructions
         Dim books As New System.Xml.Schema.XmlSchemaSet
         Dim catalogSchema As New System.Xml.Schema.XmlSchema
         Dim r As System.Xml.XmlReader = System.Xml.XmlReader.Create(FileToOpen)
+        r.Close()
         Dim booksSettings = New System.Xml.XmlReaderSettings()
         booksSettings.Schemas = books
         booksSettings.ValidationType = Xml.ValidationType.None
@@ -116,8 +117,11 @@ Public Class PackageUpdaterInstructions
                 XMLRead(booksReader)
             End Using
         Catch e As System.Xml.Schema.XmlSchemaException
+            Return False
         Catch ex As XmlException
+            Return False
         Catch ex2 As Exception
+            Return False
         End Try
         Return True
     End Function
@@ -140,8 +144,7 @@ Public Class PackageUpdaterInstructions
                 If IsARetry = True Then
                     Return False
                 End If
-                FileSave(FileNameWithPath, True)
-                Return True
+                Return FileSave(FileNameWithPath, True)
             End If
             Return False
         Catch ex2 As Exception
