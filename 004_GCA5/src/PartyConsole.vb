@@ -207,6 +207,7 @@ Public Class PartyConsole
         If MsgBox("Are you sure you want to delete the card for '" & mydata.Title & "'?", MsgBoxStyle.YesNoCancel, "Delete Card?") = MsgBoxResult.Yes Then
             mydata.CurrentControl = Nothing
             Me.flowConsole.Controls.Remove(mybox)
+            Me.BeginInvoke(New MethodInvoker(AddressOf mybox.Dispose))
             Me.flowConsole.PerformLayout()
             Me.MyConsoleManager.RemoveCard(mydata)
         End If
@@ -250,6 +251,9 @@ Public Class PartyConsole
 
         'REMOVE CONTROLS WHOSE CONTAINERS ARE MISSING
         If Me.MyConsoleManager.Cards.Count = 0 Then
+            Do While Me.flowConsole.Controls.Count > 0
+                Me.flowConsole.Controls(0).Dispose()
+            Loop
             Me.flowConsole.Controls.Clear()
             Me.Cursor = Cursors.Default
             Exit Sub
@@ -275,6 +279,7 @@ Public Class PartyConsole
             MissingControl.ConsoleBlockData.CurrentControl = Nothing
             MissingControl.ConsoleBlockData = Nothing
             Me.flowConsole.Controls.Remove(MissingControl)
+            MissingControl.Dispose()
         Next
 
         Me.Cursor = Cursors.Default
@@ -324,7 +329,7 @@ Public Class PartyConsole
     End Sub
 
     Private Sub SetFlow()
-        If Me.MyConsoleManager Is Nothing Then Exit Sub
+        If Me.DisplayConfig Is Nothing Then Exit Sub
         flowConsole.WrapContents = DisplayConfig.PartyFlowWrap
         flowConsole.FlowDirection = DisplayConfig.PartyFlowDirection
         flowConsole.PerformLayout()
