@@ -29,6 +29,7 @@ Public Class PartyConsoleAdjustmentsBlock
             MyConsoleBlockData = value
             ' With Nothing, the character, colours and layout stay as they were.
             If MyConsoleBlockData Is Nothing Then Exit Property
+            btnApply.Enabled = True
             MyChar = MyConsoleBlockData.Character
             MyColorProfile = GCA5Engine.modConstants.EngineConfig.SystemBoxColors.LibraryTraitColors
             AdjustLayout()
