@@ -180,7 +180,7 @@ Public Class PartyConsoleAttributesBlock
             ReactionText = ""
             ' Without a bonus list the trait counts as level 0. Unappealing fills the left side
             ' and Appealing the right, so syslevels of -2 and 3 read "-2/+3".
-            If ReactionItem.TagItem("bonuslist") <> "" Then
+            If ReactionItem IsNot Nothing AndAlso ReactionItem.TagItem("bonuslist") <> "" Then
                 ReactionValue = CInt(ReactionItem.TagItem("syslevels"))
                 If ReactionValue >= 0 Then
                     ReactionText &= "+" & ReactionValue
@@ -194,7 +194,7 @@ Public Class PartyConsoleAttributesBlock
             ReactionName = "Appealing"
             ReactionItem = MyChar.ItemByNameAndExt(ReactionName, 1, 0)
             'If there is no base score, don't show the options
-            If ReactionItem.TagItem("bonuslist") <> "" Then
+            If ReactionItem IsNot Nothing AndAlso ReactionItem.TagItem("bonuslist") <> "" Then
                 ReactionValue = CInt(ReactionItem.TagItem("syslevels"))
                 If ReactionValue >= 0 Then
                     ReactionText &= "/+" & ReactionValue
