@@ -38,7 +38,10 @@ Public Class PartyConsoleAttributesBlock2Col
             MyConsoleBlockData = value
 
             'if no char is loaded then
-            If MyConsoleBlockData Is Nothing Then Return
+            If MyConsoleBlockData Is Nothing Then
+                MyChar = Nothing
+                Return
+            End If
 
             'stash a copy of the char
             MyChar = MyConsoleBlockData.Character
@@ -110,6 +113,7 @@ Public Class PartyConsoleAttributesBlock2Col
 
         ' AdjustLayout rewrites both boxes, so adjustments are not applied during a refresh.
         If Refreshing Then Return
+        If MyConsoleBlockData Is Nothing Then Return
 
         Dim MyAdjust As Integer = 0
         Dim MySource As TextBox
