@@ -129,7 +129,7 @@ Public Class PartyConsoleAttributesBlockHorizontal
             ' "-2/+4", and an empty bonuslist counts as "+0".
             t = MyChar.ItemByNameAndExt(charname, 1, 0)
             reaction = ""
-            If t.TagItem("bonuslist") <> "" Then
+            If t IsNot Nothing AndAlso t.TagItem("bonuslist") <> "" Then
                 i = CInt(t.TagItem("syslevels"))
                 If i >= 0 Then
                     reaction = reaction & "+" & CStr(i)
@@ -142,7 +142,7 @@ Public Class PartyConsoleAttributesBlockHorizontal
 
             charname = "Appealing"
             t = MyChar.ItemByNameAndExt(charname, 1, 0)
-            If t.TagItem("bonuslist") <> "" Then
+            If t IsNot Nothing AndAlso t.TagItem("bonuslist") <> "" Then
                 i = CInt(t.TagItem("syslevels"))
                 If i >= 0 Then
                     reaction = reaction & "/+" & CStr(i)
