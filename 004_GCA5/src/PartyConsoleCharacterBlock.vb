@@ -120,7 +120,9 @@ Public Class PartyConsoleCharacterBlock
     ''' creates new block controls, which take up the new font from this card.
     ''' </summary>
     Private Sub PartyConsoleCharacterBlock_FontChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.FontChanged
+        Dim OldNameFont As Font = Me.lblName.Font
         Me.lblName.Font = New Font(Me.Font.Name, CSng(Me.Font.Size * 1.2))
+        If OldNameFont IsNot Me.Font AndAlso OldNameFont IsNot pnlHeader.Font Then OldNameFont.Dispose()
         lblName.Height = lblName.Height + 1
         Me.Invalidate()
         RefreshForm()
@@ -402,6 +404,9 @@ Public Class PartyConsoleCharacterBlock
 
 
         Me.pnlContent.SuspendLayout()
+        Do While pnlContent.Controls.Count > 0
+            pnlContent.Controls(0).Dispose()
+        Loop
         pnlContent.Controls.Clear()
 
         Dim EBS As Integer = 0
