@@ -142,6 +142,7 @@ Public Class PartyConsoleRollHistoryBlock
         '//SET UP STRING ALIGNMENT FOR TEXT DRAWING//
         Dim ST As New StringFormat
         Dim S As New StringFormat
+        Dim drawTools As New List(Of IDisposable)
 
         Dim pnSizeF As SizeF
         Dim textSize As SizeF
@@ -185,13 +186,13 @@ Public Class PartyConsoleRollHistoryBlock
 
             If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
                 '//SET UP BRUSH AND TEXT COLOR FOR SELECTED LISTBOX ITEM//
-                brsh = New SolidBrush(MyColorProfile.SelectedTraitForeColor)
+                brsh = New SolidBrush(MyColorProfile.SelectedTraitForeColor) : drawTools.Add(brsh)
                 fontColor = Color.FromArgb(COL, MyColorProfile.SelectedTraitForeColor)
-                hitBrsh = New SolidBrush(fontColor)
+                hitBrsh = New SolidBrush(fontColor) : drawTools.Add(hitBrsh)
 
-                ItemColor = New SolidBrush(MyColorProfile.SelectedTraitBackColor)
+                ItemColor = New SolidBrush(MyColorProfile.SelectedTraitBackColor) : drawTools.Add(ItemColor)
 
-                pn = New Pen(MyColorProfile.SelectedTraitBorderColor)
+                pn = New Pen(MyColorProfile.SelectedTraitBorderColor) : drawTools.Add(pn)
                 g.FillRectangle(ItemColor, New RectangleF(pnSize, pnSizeF))
                 ' Width and height are reduced by the pen width so the right and bottom edges stay
                 ' inside the item bounds.
@@ -199,21 +200,21 @@ Public Class PartyConsoleRollHistoryBlock
 
             Else
                 '//SET UP BRUSH AND TEXT COLOR FOR NON-SELECTED LISTBOX ITEM//
-                brsh = New SolidBrush(MyColorProfile.TraitForeColor)
+                brsh = New SolidBrush(MyColorProfile.TraitForeColor) : drawTools.Add(brsh)
                 fontColor = Color.FromArgb(COL, MyColorProfile.TraitForeColor)
-                hitBrsh = New SolidBrush(fontColor)
+                hitBrsh = New SolidBrush(fontColor) : drawTools.Add(hitBrsh)
 
                 ' Real division differs from integer division only when the index is odd, so rows
                 ' 1, 3, 5 and so on get the alternate shading.
-                If e.Index / 2 <> e.Index \ 2 Then
+                If _ShadeAltLines AndAlso e.Index / 2 <> e.Index \ 2 Then
                     '//ITEM IS ODD, SO WE SHADE IT.
-                    brsh = New SolidBrush(MyColorProfile.AltTraitForeColor)
+                    brsh = New SolidBrush(MyColorProfile.AltTraitForeColor) : drawTools.Add(brsh)
                     fontColor = Color.FromArgb(COL, MyColorProfile.AltTraitForeColor)
-                    hitBrsh = New SolidBrush(fontColor)
+                    hitBrsh = New SolidBrush(fontColor) : drawTools.Add(hitBrsh)
 
-                    ItemColor = New SolidBrush(MyColorProfile.AltTraitBackColor)
+                    ItemColor = New SolidBrush(MyColorProfile.AltTraitBackColor) : drawTools.Add(ItemColor)
 
-                    pn = New Pen(MyColorProfile.AltTraitBorderColor)
+                    pn = New Pen(MyColorProfile.AltTraitBorderColor) : drawTools.Add(pn)
 
                     g.FillRectangle(ItemColor, New RectangleF(pnSize, pnSizeF))
                     g.DrawRectangle(pn, pnSize.X, pnSize.Y, pnSizeF.Width - pn.Width, pnSizeF.Height - pn.Width)
@@ -225,7 +226,7 @@ Public Class PartyConsoleRollHistoryBlock
                 If MyHighlightTrait IsNot Nothing AndAlso MyHighlightTrait.CollectionKey = rollKey Then
                     brsh = Brushes.Black
                     fontColor = Color.FromArgb(COL, Color.Black)
-                    hitBrsh = New SolidBrush(fontColor)
+                    hitBrsh = New SolidBrush(fontColor) : drawTools.Add(hitBrsh)
 
                     ItemColor = Brushes.Yellow
 
@@ -305,6 +306,11 @@ Public Class PartyConsoleRollHistoryBlock
 
         End If
 
+        For Each tool As IDisposable In drawTools
+            tool.Dispose()
+        Next
+        ST.Dispose()
+        S.Dispose()
 
     End Sub
     Private Sub lstBox_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstBox.SizeChanged
