@@ -89,8 +89,8 @@ Public Class PartyConsoleTraitList
             ' may have changed in the underlying trait, we
             ' are not going to find that here
             If Not value Is Nothing AndAlso Not MySelectedItem Is Nothing Then
-                ' Reselecting a trait with the same IDKey does nothing and raises no event.
-                If MySelectedItem.IDKey = value.IDKey Then
+                ' Reselecting a trait with the same IDKey that is still highlighted does nothing and raises no event.
+                If MySelectedItem.IDKey = value.IDKey AndAlso lstBox.SelectedIndex >= 0 Then
                     Exit Property
                 End If
             End If
@@ -327,10 +327,16 @@ Public Class PartyConsoleTraitList
         ' now lets see if we are supposed to shade alternating lines
         If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
             ' selected item colors
+            myForeBrush.Dispose()
+            myBackBrush.Dispose()
+            myBorderPen.Dispose()
             myForeBrush = New Drawing.SolidBrush(MyColorProfile.SelectedTraitForeColor)
             myBackBrush = New SolidBrush(MyColorProfile.SelectedTraitBackColor)
             myBorderPen = New Pen(MyColorProfile.SelectedTraitBorderColor)
-        ElseIf ((e.Index / 2) <> (e.Index \ 2)) Then
+        ElseIf ShadeAltLines AndAlso ((e.Index / 2) <> (e.Index \ 2)) Then
+            myForeBrush.Dispose()
+            myBackBrush.Dispose()
+            myBorderPen.Dispose()
             myForeBrush = New Drawing.SolidBrush(MyColorProfile.AltTraitForeColor)
             myBackBrush = New SolidBrush(MyColorProfile.AltTraitBackColor)
             myBorderPen = New Pen(MyColorProfile.AltTraitBorderColor)
@@ -408,6 +414,11 @@ Public Class PartyConsoleTraitList
 
         ' OK we are finished drawing
         e.DrawFocusRectangle()
+        myForeBrush.Dispose()
+        myBackBrush.Dispose()
+        myBorderPen.Dispose()
+        nearFormat.Dispose()
+        farFormat.Dispose()
     End Sub
 
 #End Region
@@ -588,12 +599,16 @@ Public Class PartyConsoleTraitList
                 ' Every button first goes back to the die image. Then stored rolls restore totals,
                 ' so a trait without a stored roll shows the die.
                 bitMe.Text = ""
-                bitMe.Image = New Bitmap(My.Resources.alpha_16_die_one)
+                Dim oldImage As Image = bitMe.Image
+                Using dieImage As Bitmap = My.Resources.alpha_16_die_one
+                    bitMe.Image = New Bitmap(dieImage)
+                End Using
+                If oldImage IsNot Nothing Then oldImage.Dispose()
             Next
 
-            ' MyButtons exists only after BuildForm, which needs MyChar. MyChar is set only from a
-            ' non-null ConsoleBlockData, so MyConsoleBlockData is set here.
-            If MyConsoleBlockData.Rolls.Count > 0 Then
+            ' MyButtons exists only after BuildForm, which needs MyChar. ConsoleBlockData may have
+            ' been cleared since then, so MyConsoleBlockData is checked here.
+            If MyConsoleBlockData IsNot Nothing AndAlso MyConsoleBlockData.Rolls.Count > 0 Then
                 ' Several rolls for one trait key overwrite each other in order, so the last one
                 ' in Rolls is shown. Rolls whose key has no button are skipped.
                 For Each anObj In MyConsoleBlockData.Rolls
@@ -605,6 +620,7 @@ Public Class PartyConsoleTraitList
                         Dim bitMe As Button = DirectCast(MyButtons(aRoll.RollTraitKey), Button)
 
                         ' make the button show the roll results
+                        If bitMe.Image IsNot Nothing Then bitMe.Image.Dispose()
                         bitMe.Image = Nothing
                         bitMe.Text = aRoll.RollTotal
                     End If
@@ -626,6 +642,13 @@ Public Class PartyConsoleTraitList
         pnlButtons.SuspendLayout()
         ' Old buttons are removed here because a fresh button is created for each listed trait
         ' below.
+        Dim oldIndex As Integer
+        For oldIndex = pnlButtons.Controls.Count - 1 To 0 Step -1
+            Dim oldButton As Button = DirectCast(pnlButtons.Controls(oldIndex), Button)
+            RemoveHandler oldButton.Click, AddressOf RollButton_Click
+            If oldButton.Image IsNot Nothing Then oldButton.Image.Dispose()
+            oldButton.Dispose()
+        Next
         pnlButtons.Controls.Clear()
 
         Dim doWeAlternateColors As Boolean = False
