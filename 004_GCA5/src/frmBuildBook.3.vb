@@ -679,7 +679,7 @@ SkipAddDeleted:
         aDialog.FileName = newName
         aDialog.AddExtension = True
         aDialog.DefaultExt = "gds"
-        aDialog.InitialDirectory = MyEngineConfig.UserLibraryBin
+        aDialog.InitialDirectory = newPath
         aDialog.RestoreDirectory = True
 
         If aDialog.ShowDialog(frmMain) = Windows.Forms.DialogResult.OK Then
@@ -888,7 +888,7 @@ SkipAddDeleted:
                 catcount = catcount + 1
                 .Add(ModGroups.Item(x))
                 If CurModDisplayCat = ModGroups.Item(x) Then
-                    curitem = catcount
+                    curitem = catcount - 1
                 End If
             Next x
         End With
