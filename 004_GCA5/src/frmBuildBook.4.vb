@@ -348,7 +348,11 @@ Partial Public Class frmBuildBook
             F.Show(Me)
         End If
         BookAsLibrary = MySystem.AddLibrary_NoFastLoad(BookAsLibraryFilename)
-        If BookAsLibrary Is Nothing Then Exit Sub
+        If BookAsLibrary Is Nothing Then
+            F.Close()
+            Me.Cursor = Cursors.Default
+            Exit Sub
+        End If
 
         If AutoSwitchedLibrary = False Then
             If BookAsLibrary.ReferenceLibrary = "" Then
@@ -369,7 +373,7 @@ Partial Public Class frmBuildBook
             End If
         End If
 
-        SwitchSettings()
+        If Not (MyLibrary Is Nothing) Then SwitchSettings()
 
         F.Close()
 
