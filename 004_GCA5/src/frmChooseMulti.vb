@@ -324,10 +324,11 @@ Public Class frmChooseMulti
                 For Each Choice In MyListItems
                     Choice.Selected = False
                 Next
-                ' Times runs from MinNumber to MinNumber + MaxNumber - 1. For example, min 2 and
+                ' Times runs from MinNumber to MinNumber + MaxNumber - 1 (the list size stands in
+                ' for a MaxNumber of zero when only the cost is checked). For example, min 2 and
                 ' max 3 give 2 to 4 draws. Draws can repeat, so fewer items may end up selected,
                 ' and the outer loop then retries.
-                Times = MyOptions.MinNumber + Int(MyOptions.MaxNumber * Rnd())
+                Times = MyOptions.MinNumber + Int(If(MyOptions.MaxNumber = 0 AndAlso (MyOptions.SelectByNumberOrByCost And ByNumber) = 0, InList, MyOptions.MaxNumber) * Rnd())
                 For X = 1 To Times
                     ' Pick is 0 to InList - 1; the +1 on the next line suits the 1-based
                     ' Collection.
