@@ -139,6 +139,8 @@ Public Class frmDuplicatePartyCard
         If MyDuplicationRules.DuplicateInsertAtBack = True Then radInsertAtBack.Checked = True
         If MyDuplicationRules.DuplicateInsertAtFront = True Then radInsertAtFront.Checked = True
 
+        chkClearHistory.Checked = MyDuplicationRules.ClearHistory
+
         Refreshing = False
     End Sub
 End Class
