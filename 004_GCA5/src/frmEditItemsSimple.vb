@@ -66,6 +66,7 @@ Public Class frmEditItemsSimple
             ' CreateTabs reselects curTab.
             CreateTabs()
         End If
+        frmNew.Dispose()
     End Sub
     Private Sub usrEditArea_ValidData(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles usrEditArea.ItemNameChanged
         btnOK.Enabled = True
@@ -118,6 +119,7 @@ Public Class frmEditItemsSimple
         modsForm.Font = Font
         Cursor = Cursors.Default
         modsForm.ShowDialog(frmMain)
+        modsForm.Dispose()
         'Signal a change in the affect list for this trait
         curItem.Owner.RefreshList(curItem.ItemType) = True
         'Refresh calling edit area
