@@ -161,8 +161,16 @@ Public Class frmFolders
 
         ' Set the warning block invisible until we find out otherwise
         blockWarning.Visible = False
-        ' Removes the labels from earlier calls, and the designer's lblWarning, so warnings don't
-        ' pile up; each call rebuilds them.
+        ' Removes and disposes the labels from earlier calls, and the designer's lblWarning, so
+        ' warnings don't pile up; each call rebuilds them.
+        Do While blockWarning.Controls.Count > 0
+            Dim oldLabel As Control = blockWarning.Controls(0)
+            Dim oldWarning As MiserWarningLabel = TryCast(oldLabel, MiserWarningLabel)
+            Dim oldImage As Image = Nothing
+            If oldWarning IsNot Nothing Then oldImage = oldWarning.Image
+            oldLabel.Dispose()
+            If oldImage IsNot Nothing Then oldImage.Dispose()
+        Loop
         blockWarning.Controls.Clear()
 
 
