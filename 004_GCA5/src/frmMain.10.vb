@@ -138,6 +138,8 @@ Partial Public Class frmMain
 			Next
 		End If
 
+		dlgEditItems.Dispose()
+
 	End Sub
 
 	''' <summary>
@@ -571,7 +573,7 @@ Partial Public Class frmMain
 				Next
 
 				sortChanged = True
-				Changed = False            'Redraw after sort in UpdateUI.
+				Changed = True            'Redraw after sort in UpdateUI.
 
 			Else
 				'Deactivate
