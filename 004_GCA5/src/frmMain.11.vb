@@ -332,7 +332,7 @@ Partial Public Class frmMain
         NewFrm.Character = Character
         NewFrm.ItemType = ItemType
         NewFrm.ShowDialog(Me)
-        NewFrm.Close()
+        NewFrm.Dispose()
     End Sub
 
 
