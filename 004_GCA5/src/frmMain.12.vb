@@ -176,17 +176,10 @@ Partial Public Class frmMain
         ' Walks the strips from last to first in reading order.
         For IntCount As Integer = 2 To 0 Step -1
             strTemp = Locks(IntCount)
+            sngTemp = sngXPosCalc(IntCount)
             ' True means the strips are locked now and this pass unlocks them. The flag is flipped
             ' only after every strip has moved.
             If UIConfig.LockToolbars Then
-                Select Case strTemp
-                    Case Is = "file"
-                        sngTemp = sngXPosCalc(0)
-                    Case Is = "secondary"
-                        sngTemp = sngXPosCalc(1)
-                    Case Is = "display"
-                        sngTemp = sngXPosCalc(2)
-                End Select
                 ' The grip is made visible before its width is read, because a hidden grip reports
                 ' an empty rectangle.
                 Select Case strTemp
@@ -214,15 +207,12 @@ Partial Public Class frmMain
             Else
                 Select Case strTemp
                     Case Is = "file"
-                        sngTemp = sngXPosCalc(0)
                         ' Locking reads the width while the grip is still visible and hides it
                         ' only afterwards, in the Select below.
                         sngWidth = FileToolStrip.GripRectangle.Width
                     Case Is = "secondary"
-                        sngTemp = sngXPosCalc(1)
                         sngWidth = SecondaryToolStrip.GripRectangle.Width
                     Case Is = "display"
-                        sngTemp = sngXPosCalc(2)
                         sngWidth = DisplayToolStrip.GripRectangle.Width
                 End Select
                 ' Locking at X = 40 with a 10-pixel grip moves the strip to 50, into the space the
