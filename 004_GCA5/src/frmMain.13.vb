@@ -111,6 +111,7 @@ Partial Public Class frmMain
       Case FlowDirection.LeftToRight
         If DisplayConfig.FlowWrap Then
           toolbuttonFlowDirection.Image = New Bitmap(My.Resources.alpha_24_flow_left_to_right_breaks)
+          toolbuttonFlowDirection.Text = "Left to Right"
         Else
           toolbuttonFlowDirection.Image = New Bitmap(My.Resources.alpha_24_flow_left_to_right_nowrap)
           toolbuttonFlowDirection.Text = "Left to Right - No Wrap"
