@@ -125,10 +125,10 @@ Partial Public Class frmMain
         ' The section is cleared first so that entries past the new count from an earlier save do
         ' not remain.
         MyUserSettings.DeleteSection("MRUFiles")
-        ' The loop bound is inclusive. With MaxMRUSize 8 and 12 files, indexes 0 to 8 are written,
-        ' which is nine entries.
-        If UBoundMRU > UIConfig.MaxMRUSize Then
-            UBoundMRU = UIConfig.MaxMRUSize
+        ' The loop bound is inclusive. With MaxMRUSize 8 and 12 files, indexes 0 to 7 are written,
+        ' which is eight entries.
+        If UBoundMRU > UIConfig.MaxMRUSize - 1 Then
+            UBoundMRU = UIConfig.MaxMRUSize - 1
         End If
         For i = 0 To UBoundMRU
             ' The key is the index as text. The path is shortened here and expanded again on read.
