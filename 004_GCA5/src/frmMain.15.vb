@@ -482,7 +482,7 @@ Partial Public Class frmMain
                         Notify("The plugin is in this folder:", Priority.Debug)
                         Notify(newpluginref.PluginPath, Priority.Low)
                         Notify("And it is in conflict with the plugin in this folder:", Priority.Debug)
-                        Notify(ControlPlugins.Item(newpluginref.PluginClassInfo.ClassName).PluginPath, Priority.Low)
+                        Notify(Plugins.Item(newpluginref.PluginClassInfo.ClassName).PluginPath, Priority.Low)
                     Else
                         ' Control plugins go into both collections under the class name.
                         ' SetPluginControlSheetOptions looks the home folder up in ControlPlugins
