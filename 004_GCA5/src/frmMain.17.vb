@@ -36,6 +36,7 @@ Partial Public Class frmMain
         frm.Font = DisplayConfig.DisplayFont
         frm.ShowDialog(Me)
         If frm.Canceled = True Then
+            frm.Dispose()
             Exit Sub
         End If
         ' Options are read back before the dialog is disposed.
@@ -261,7 +262,7 @@ Partial Public Class frmMain
             End If
         Next I
         If LinkNum = 0 Then
-            LinkNum = Len(InfoBoxText)
+            LinkNum = Len(InfoBoxText) + 1
         End If
         LinkText = Mid(InfoBoxText, EndIndex, LinkNum - EndIndex).Trim
         If Highlight = True Then
@@ -286,15 +287,16 @@ Partial Public Class frmMain
         Dim myProcess As New Process()
         Try
             myProcess.StartInfo = startInfo
+            myProcess.EnableRaisingEvents = True
             AddHandler myProcess.Exited, AddressOf MyProcessExited
             myProcess.Start()
-            myProcess.Close()
         Catch ex As Exception
             Notify("UpdaterFinishUpdateProcess: " & Err.Number & ": " & ex.Message & vbCrLf & "Stack Trace: " & vbCrLf & ex.StackTrace, Priority.Low)
         End Try
     End Sub
     Private Sub MyProcessExited(ByVal source As Object, ByVal e As System.EventArgs)
         MessageBox.Show("The process has exited.")
+        DirectCast(source, Process).Close()
     End Sub
 
     ''' <summary>
