@@ -55,6 +55,7 @@ Partial Public Class frmMain
                     g = GetBitmapImage(b)
                     If g Is Nothing = False Then
                         'It's an image
+                        g.Dispose()
                         Sys.CurChar.Portrait = b
                         RefreshCharDisplay()
                         Exit For
