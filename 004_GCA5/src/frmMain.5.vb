@@ -670,14 +670,14 @@ Partial Public Class frmMain
 
             tabPageCharacter2.Text = CharName
 
-            tabPageCharacter2.Tag = Sys.CurChar   'set the tag to the current character
+            tabPageCharacter2.Tag = NewChar   'set the tag to this tab's character
 
             tabCharacters.TabPages.Add(tabPageCharacter2)
             NewTabIndex = tabCharacters.TabPages.IndexOf(tabPageCharacter2)
         Else
             tabPageCharacter2.Text = CharName
 
-            tabPageCharacter2.Tag = Sys.CurChar   'set the tag to the current character
+            tabPageCharacter2.Tag = NewChar   'set the tag to this tab's character
 
             tabCharacters.TabPages.Add(tabPageCharacter2)
             NewTabIndex = tabCharacters.TabPages.IndexOf(tabPageCharacter2)
