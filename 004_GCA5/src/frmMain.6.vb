@@ -82,7 +82,9 @@ Partial Public Class frmMain
         For i = 1 To Me.Sys.Characters.Count
             ' Passing True stops each close from reselecting a tab. The selection is set once
             ' after the loop instead.
+            Dim CountBefore As Integer = Me.Sys.Characters.Count
             Me.CharacterClose(True)
+            If Me.Sys.Characters.Count = CountBefore Then Exit For
 
         Next i
 
@@ -320,6 +322,7 @@ Partial Public Class frmMain
             MsgBox("UpdateUISheetView: " & Err.Number & ": " & ex.Message & vbCrLf & "Stack Trace: " & vbCrLf & ex.StackTrace)
             Me.Notify("UpdateUISheetView: " & Err.Number & ": " & ex.Message & vbCrLf & "Stack Trace: " & vbCrLf & ex.StackTrace, Priority.Low)
         End Try
+        RemoveHandler PluginObject.RequestRunSpecificOptions, AddressOf HandleOptionsRequest
 
     End Sub
 
@@ -458,6 +461,7 @@ Partial Public Class frmMain
         ' kept in MyExportFolder below.
         SFD.RestoreDirectory = True
         If SFD.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then
+            SFD.Dispose()
             Me.Notify(AbortMessage, Priority.High)
             RemoveHandler PluginObject.RequestRunSpecificOptions, AddressOf HandleOptionsRequest
             Me.TooBusyForLoadingCharacters = False
@@ -465,6 +469,7 @@ Partial Public Class frmMain
         End If
 
         ResultFileName = SFD.FileName
+        SFD.Dispose()
         Dim discard As String = ""
         ' Keeps the folder just chosen as the starting folder for the next export.
         ReturnFileNameAndPath(ResultFileName, discard, Me.MyExportFolder)
