@@ -296,6 +296,7 @@ Partial Public Class frmMain
         If CurChar.DeletedItems.Count > 0 Then
             toolbitUndelete.Enabled = True
         End If
+        Dim oldUndeleteImage As System.Drawing.Image = toolbitUndelete.Image
         If DisplayConfig.InTouchMode Then
             If CurChar.DeletedItems.Count > 0 Then
                 ' Each call builds a new Bitmap from the resource for the undelete button.
@@ -310,6 +311,7 @@ Partial Public Class frmMain
                 toolbitUndelete.Image = New System.Drawing.Bitmap(My.Resources.alpha_24_recycle_bin)
             End If
         End If
+        If oldUndeleteImage IsNot Nothing Then oldUndeleteImage.Dispose()
     End Sub
 
     Public Sub HidePointsBar() Implements GCA5Engine.INotify.HidePointsBar
