@@ -168,6 +168,7 @@ Partial Public Class frmMain
         End If
         If foundSheetPlugin < 1 Then
             'Not valid... so don't break everything.
+            SheetViewPane.ResumeUpdates()
             Exit Sub
         End If
 
