@@ -166,6 +166,6 @@ Partial Public Class frmMain
     ''' characters outside that code page reaches the shell altered. Declare binds on first call: a
     ''' missing library or entry point throws then, not when the form loads.
     ''' </summary>
-    Private Declare Ansi Function SHAddToRecentDocs Lib "shell32" (ByVal dwFlags As Long, ByVal dwData As String) As Long
+    Private Declare Ansi Function SHAddToRecentDocs Lib "shell32" (ByVal dwFlags As Integer, ByVal dwData As String) As Long
 
 End Class
