@@ -1393,8 +1393,9 @@ TestLineAgain:
     End Sub
 
     Private Sub VerifyBookOrder()
-        ' Returns before Errors.Clear, so the warnings list is left as it was for libraries of
-        ' zero or one book.
+        ' The warnings list is cleared first, so libraries of zero or one book show no warnings
+        ' left over from the previous book set.
+        Errors.Clear()
         If CurrentBooks.Count <= 1 Then Exit Sub 'nothing to check
 
         Dim FlagChecks As Integer = 0
@@ -1431,6 +1432,7 @@ TestLineAgain:
         '1st pass: load taboo, loadafter, requires and worldbook information into arrays, and note which trait names were found in this set, plus incomplete traits
         For i = 1 To CurrentBooks.Count
             compBook = CType(CurrentBooks.Item(i), BookInfo)
+            If compBook.IsMissing Then FlagChecks += 1
             If compBook.IsIncomplete Then
                 Incomplete(i) = -1
                 IncompleteCount += 1
@@ -1539,7 +1541,6 @@ TestLineAgain:
         Next i
 
         'report items that were not found and missing
-        Errors.Clear()
         If FlagChecks <> 0 Then
             For i = 1 To CurrentBooks.Count
                 tmpBook = CType(CurrentBooks.Item(i), BookInfo)
