@@ -132,6 +132,7 @@ Public Class frmNotes
 
     Private Sub toolstripBold_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles toolbitBold.Click
         ' Xor toggles just the bold bit, so the other styles stay as they were.
+        If ActiveRTF.SelectionFont Is Nothing Then Exit Sub
         ActiveRTF.SelectionFont = New Font(ActiveRTF.SelectionFont.Name, _
                                                 ActiveRTF.SelectionFont.Size, _
                                                 ActiveRTF.SelectionFont.Style Xor FontStyle.Bold)
@@ -139,6 +140,7 @@ Public Class frmNotes
     End Sub
 
     Private Sub toolstripItalic_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles toolbitItalic.Click
+        If ActiveRTF.SelectionFont Is Nothing Then Exit Sub
         ActiveRTF.SelectionFont = New Font(ActiveRTF.SelectionFont.Name, _
                                                 ActiveRTF.SelectionFont.Size, _
                                                 ActiveRTF.SelectionFont.Style Xor FontStyle.Italic)
@@ -146,6 +148,7 @@ Public Class frmNotes
     End Sub
 
     Private Sub toolstripUnderline_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles toolbitUnderline.Click
+        If ActiveRTF.SelectionFont Is Nothing Then Exit Sub
         ActiveRTF.SelectionFont = New Font(ActiveRTF.SelectionFont.Name, _
                                                 ActiveRTF.SelectionFont.Size, _
                                                 ActiveRTF.SelectionFont.Style Xor FontStyle.Underline)
@@ -153,6 +156,7 @@ Public Class frmNotes
     End Sub
 
     Private Sub toolstripStrikethru_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles toolbitStrikethru.Click
+        If ActiveRTF.SelectionFont Is Nothing Then Exit Sub
         ActiveRTF.SelectionFont = New Font(ActiveRTF.SelectionFont.Name, _
                                                 ActiveRTF.SelectionFont.Size, _
                                                 ActiveRTF.SelectionFont.Style Xor FontStyle.Strikeout)
@@ -192,6 +196,7 @@ Public Class frmNotes
     Handles toolbitFontSize.SelectedIndexChanged
         Dim Size As Single
         Dim OldFont As Font = ActiveRTF.SelectionFont
+        If OldFont Is Nothing Then Exit Sub
         ' Items are strings, so "12" becomes 12.0. Every listed size, 8 to 20, passes the range
         ' check.
         Size = CSng(toolbitFontSize.SelectedItem)
