@@ -197,13 +197,12 @@ Partial Public Class frmOptions
         End With
 
         With UIConfig
-            ' Plain CInt without Val throws on empty or non-numeric text, unlike the Val-based
-            ' fields below.
-            .MaxMRUSize = CInt(txtMaxMRUSize.Text)
+            ' Val gives 0 for empty or non-numeric text, like the Val-based fields below.
+            .MaxMRUSize = CInt(Val(txtMaxMRUSize.Text))
         End With
 
         With EngineConfig
-            .CheckForUpdatesPeriod = CInt(txtCheckForUpdatesPeriod.Text)
+            .CheckForUpdatesPeriod = CInt(Val(txtCheckForUpdatesPeriod.Text))
         End With
 
         With UIConfig
