@@ -198,41 +198,45 @@ Partial Public Class frmOptions
 		With cmbDefaultCharSheet
 			.BeginUpdate()
 			.Items.Clear()
-			' Exit Sub leaves the whole method, so with no printer profiles the export combos
-			' below are not cleared or filled either.
-			If PrinterSheetProfiles Is Nothing Then Exit Sub
-			For Each CurSheetSetting As ProfileName In PrinterSheetProfiles
-				.Items.Add(CurSheetSetting.FullName)
-			Next
+			' With no printer profiles the combo is left empty, and the export combos below are
+			' still cleared and filled.
+			If PrinterSheetProfiles IsNot Nothing Then
+				For Each CurSheetSetting As ProfileName In PrinterSheetProfiles
+					.Items.Add(CurSheetSetting.FullName)
+				Next
+			End If
 			.EndUpdate()
 		End With
 
 		With cmbCharSheet
 			.BeginUpdate()
 			.Items.Clear()
-			If PrinterSheetProfiles Is Nothing Then Exit Sub
-			For Each CurSheetSetting As ProfileName In PrinterSheetProfiles
-				.Items.Add(CurSheetSetting.FullName)
-			Next
+			If PrinterSheetProfiles IsNot Nothing Then
+				For Each CurSheetSetting As ProfileName In PrinterSheetProfiles
+					.Items.Add(CurSheetSetting.FullName)
+				Next
+			End If
 			.EndUpdate()
 		End With
 
 		With cmbDefaultExportSheet
 			.BeginUpdate()
 			.Items.Clear()
-			If ExportSheetProfiles Is Nothing Then Exit Sub
-			For Each CurSheetSetting As ProfileName In ExportSheetProfiles
-				.Items.Add(CurSheetSetting.FullName)
-			Next
+			If ExportSheetProfiles IsNot Nothing Then
+				For Each CurSheetSetting As ProfileName In ExportSheetProfiles
+					.Items.Add(CurSheetSetting.FullName)
+				Next
+			End If
 			.EndUpdate()
 		End With
 		With cmbExportSheet
 			.BeginUpdate()
 			.Items.Clear()
-			If ExportSheetProfiles Is Nothing Then Exit Sub
-			For Each CurSheetSetting As ProfileName In ExportSheetProfiles
-				.Items.Add(CurSheetSetting.FullName)
-			Next
+			If ExportSheetProfiles IsNot Nothing Then
+				For Each CurSheetSetting As ProfileName In ExportSheetProfiles
+					.Items.Add(CurSheetSetting.FullName)
+				Next
+			End If
 			.EndUpdate()
 		End With
 	End Sub
@@ -241,19 +245,21 @@ Partial Public Class frmOptions
 		With chkdDefaultAltSheets
 			.BeginUpdate()
 			.Items.Clear()
-			If PrinterSheetProfiles Is Nothing Then Exit Sub
-			For Each sch As ProfileName In PrinterSheetProfiles
-				.Items.Add(sch.FullName, EngineConfig.AlternatePrintSheets.Contains(sch.FullName))
-			Next
+			If PrinterSheetProfiles IsNot Nothing Then
+				For Each sch As ProfileName In PrinterSheetProfiles
+					.Items.Add(sch.FullName, EngineConfig.AlternatePrintSheets.Contains(sch.FullName))
+				Next
+			End If
 			.EndUpdate()
 		End With
 		With chkdDefaultAltExportSheets
 			.BeginUpdate()
 			.Items.Clear()
-			If ExportSheetProfiles Is Nothing Then Exit Sub
-			For Each sch As ProfileName In ExportSheetProfiles
-				.Items.Add(sch.FullName, EngineConfig.AlternateExportSheets.Contains(sch.FullName))
-			Next
+			If ExportSheetProfiles IsNot Nothing Then
+				For Each sch As ProfileName In ExportSheetProfiles
+					.Items.Add(sch.FullName, EngineConfig.AlternateExportSheets.Contains(sch.FullName))
+				Next
+			End If
 			.EndUpdate()
 		End With
 	End Sub
@@ -262,22 +268,24 @@ Partial Public Class frmOptions
 		With chkdAltSheets
 			.BeginUpdate()
 			.Items.Clear()
-			If PrinterSheetProfiles Is Nothing Then Exit Sub
-			For Each sch As ProfileName In PrinterSheetProfiles
-				' Collection.Contains looks up keys, not items, so AltSheets must have been filled
-				' with each sheet's FullName as its key.
-				.Items.Add(sch.FullName, MySelectedCharOptions.AltSheets.Contains(sch.FullName))
-			Next
+			If PrinterSheetProfiles IsNot Nothing Then
+				For Each sch As ProfileName In PrinterSheetProfiles
+					' Collection.Contains looks up keys, not items, so AltSheets must have been filled
+					' with each sheet's FullName as its key.
+					.Items.Add(sch.FullName, MySelectedCharOptions.AltSheets.Contains(sch.FullName))
+				Next
+			End If
 			.EndUpdate()
 		End With
 
 		With chkdAltExportSheets
 			.BeginUpdate()
 			.Items.Clear()
-			If ExportSheetProfiles Is Nothing Then Exit Sub
-			For Each sch As ProfileName In ExportSheetProfiles
-				.Items.Add(sch.FullName, MySelectedCharOptions.AltExportSheets.Contains(sch.FullName))
-			Next
+			If ExportSheetProfiles IsNot Nothing Then
+				For Each sch As ProfileName In ExportSheetProfiles
+					.Items.Add(sch.FullName, MySelectedCharOptions.AltExportSheets.Contains(sch.FullName))
+				Next
+			End If
 			.EndUpdate()
 		End With
 	End Sub
