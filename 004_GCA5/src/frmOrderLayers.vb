@@ -146,7 +146,7 @@ Public Class frmOrderLayers
 
         ' Remove any drop target line.
         If (m_DropTargetIndex >= 0) Then
-            lstBox.Invalidate(New Rectangle(0, m_DropTargetIndex * RowHeight, lstBox.ClientSize.Width, RowHeight))
+            lstBox.Invalidate(lstBox.GetItemRectangle(m_DropTargetIndex))
         End If
         m_DropTargetIndex = -1
 
@@ -199,9 +199,9 @@ Public Class frmOrderLayers
         If (DropIndex >= 0) Then
             ' Repaints both the old and the new row so the bar moves. Over empty space the last
             ' row stays the target.
-            If ((DropIndex <> m_DropTargetIndex) AndAlso (m_DropTargetIndex >= 0)) Then
-                lstBox.Invalidate(New Rectangle(0, m_DropTargetIndex * RowHeight, lstBox.ClientSize.Width, RowHeight))
-                lstBox.Invalidate(New Rectangle(0, DropIndex * RowHeight, lstBox.ClientSize.Width, RowHeight))
+            If (DropIndex <> m_DropTargetIndex) Then
+                If (m_DropTargetIndex >= 0) Then lstBox.Invalidate(lstBox.GetItemRectangle(m_DropTargetIndex))
+                lstBox.Invalidate(lstBox.GetItemRectangle(DropIndex))
             End If
             m_DropTargetIndex = DropIndex
         End If
@@ -209,7 +209,7 @@ Public Class frmOrderLayers
 
     Private Sub lstBox_DragLeave(ByVal sender As Object, ByVal e As EventArgs) Handles lstBox.DragLeave
         If (m_DropTargetIndex >= 0) Then
-            lstBox.Invalidate(New Rectangle(0, m_DropTargetIndex * RowHeight, lstBox.ClientSize.Width, RowHeight))
+            lstBox.Invalidate(lstBox.GetItemRectangle(m_DropTargetIndex))
         End If
         m_DropTargetIndex = -1
     End Sub
@@ -223,9 +223,9 @@ Public Class frmOrderLayers
         End If
         Dim DropIndex As Integer = lstBox.IndexFromPoint(lstBox.PointToClient(New Point(e.X, e.Y)))
         If (DropIndex >= 0) Then
-            If ((DropIndex <> m_DropTargetIndex) AndAlso (m_DropTargetIndex >= 0)) Then
-                lstBox.Invalidate(New Rectangle(0, m_DropTargetIndex * RowHeight, lstBox.ClientSize.Width, RowHeight))
-                lstBox.Invalidate(New Rectangle(0, DropIndex * RowHeight, lstBox.ClientSize.Width, RowHeight))
+            If (DropIndex <> m_DropTargetIndex) Then
+                If (m_DropTargetIndex >= 0) Then lstBox.Invalidate(lstBox.GetItemRectangle(m_DropTargetIndex))
+                lstBox.Invalidate(lstBox.GetItemRectangle(DropIndex))
             End If
             m_DropTargetIndex = DropIndex
         End If
@@ -483,12 +483,13 @@ Public Class frmOrderLayers
         ' Items not counting as a layer get no icon.
         If LayerItem.CountAsLayer = True Then
             If LayerItem.IsFlexible = True Then
-                curIcon = New Bitmap(My.Resources.alpha_24_layer_flexible)
+                curIcon = My.Resources.alpha_24_layer_flexible
                 g.DrawImage(curIcon, New Rectangle(point.X, point.Y, curIcon.Width, curIcon.Height), 0, 0, curIcon.Width, curIcon.Height, GraphicsUnit.Pixel, attrs)
             Else
-                curIcon = New Bitmap(My.Resources.alpha_24_layer_rigid)
+                curIcon = My.Resources.alpha_24_layer_rigid
                 g.DrawImage(curIcon, New Rectangle(point.X, point.Y, curIcon.Width, curIcon.Height), 0, 0, curIcon.Width, curIcon.Height, GraphicsUnit.Pixel, attrs)
             End If
+            curIcon.Dispose()
 
         End If
 
@@ -632,6 +633,7 @@ Public Class frmOrderLayers
 
         ' Width
         totalWidth = lstBox.ClientSize.Width
+        If CaptionFont IsNot Nothing Then CaptionFont.Dispose()
         CaptionFont = New Font(Me.Font.Name, Me.Font.Size, FontStyle.Underline)
         textsize = gr.MeasureString("This is some text", CaptionFont, totalWidth, StringFormat.GenericDefault)
         ' Int plus 1 rounds a fractional text height up, so descenders are not clipped.
