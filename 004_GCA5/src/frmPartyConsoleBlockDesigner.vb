@@ -207,6 +207,9 @@ Public Class frmPartyConsoleBlockDesigner
         pnlContent.SuspendLayout()
         ' The panel is scrolled to the origin before its columns are cleared and rebuilt.
         pnlContent.AutoScrollPosition = New Point(0, 0)
+        Do While pnlContent.Controls.Count > 0
+            pnlContent.Controls(0).Dispose()
+        Loop
         pnlContent.Controls.Clear()
         '  Add columns here
         Dim NewColumn As usrBuildPartyColumn
@@ -231,7 +234,7 @@ Public Class frmPartyConsoleBlockDesigner
             NewColumn.BringToFront()
         Next
         pnlContent.ResumeLayout()
-        pnlContent.AutoScrollPosition = ScrollPosition
+        pnlContent.AutoScrollPosition = New Point(-ScrollPosition.X, -ScrollPosition.Y)
 
         With MyForm
             ' A stored width that is not one of the six values leaves MyBorderWidths at its
