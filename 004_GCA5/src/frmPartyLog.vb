@@ -107,6 +107,10 @@ Public Class frmPartyLog
 
   Private Sub txtPoints_Validated(sender As Object, e As EventArgs) Handles txtPoints.Validated
     If Refreshing Then Exit Sub
+    If txtPoints.Modified Then
+      txtPoints.Modified = False
+      NotSaved()
+    End If
     If ValidPoints() Then RefreshPointsAndMoney()
   End Sub
 
@@ -183,6 +187,7 @@ Public Class frmPartyLog
     Dim ValidData As Boolean = True
     If Not ValidPoints() Then ValidData = False
     If Not ValidMoney() Then ValidData = False
+    btnAdd.Enabled = ValidData
     Return ValidData
   End Function
 
@@ -261,6 +266,10 @@ Public Class frmPartyLog
 
   Private Sub txtMoney_Validated(sender As Object, e As EventArgs) Handles txtMoney.Validated
     If Refreshing Then Exit Sub
+    If txtMoney.Modified Then
+      txtMoney.Modified = False
+      NotSaved()
+    End If
     If ValidMoney() Then RefreshPointsAndMoney()
   End Sub
 
