@@ -70,6 +70,7 @@ Public Class frmPortrait
                     ' again for display.
                     Dim MyImage As Bitmap = GCA5Engine.modHelperFunctions.GetBitmapImage(newFile)
                     If MyImage IsNot Nothing Then
+                        MyImage.Dispose()
                         ShowImage(newFile)
                         Exit Sub
                     End If
