@@ -210,6 +210,7 @@ Partial Public Class frmProtection
                     currentfile = validCol(x)
                     image = GetBitmapImage(currentfile)
                     If image IsNot Nothing Then
+                        image.Dispose()
                         ChangeBodyImage(currentfile)
                         Exit Sub
                     End If
