@@ -322,12 +322,17 @@ Partial Public Class frmProtection
         ' the current loadout's ArmorItems, not the body part's armor layers.
         If lstArmor.Enabled = True Then
             If MyCurrentLoadOut.ArmorItems.Contains(MyTrait.CollectionKey) Then
-                il = New Bitmap(My.Resources.alpha_24_checkbox_ticked)
+                Using res As Image = My.Resources.alpha_24_checkbox_ticked
+                    il = New Bitmap(res)
+                End Using
                 myGraphic.DrawImage(il, New System.Drawing.Rectangle(TextRect.X, TextRect.Y, il.Width, il.Height), 0, 0, il.Width, il.Height, GraphicsUnit.Pixel, im_att)
             Else
-                il = New Bitmap(My.Resources.alpha_24_checkbox_clear)
+                Using res As Image = My.Resources.alpha_24_checkbox_clear
+                    il = New Bitmap(res)
+                End Using
                 myGraphic.DrawImage(il, New System.Drawing.Rectangle(TextRect.X, TextRect.Y, il.Width, il.Height), 0, 0, il.Width, il.Height, GraphicsUnit.Pixel, im_att)
             End If
+            il.Dispose()
         End If
 
         If MyTrait.DRNotesCount > 0 Then
@@ -345,6 +350,10 @@ Partial Public Class frmProtection
             DestRectF = New RectangleF(TextRect, TextSizeF)
             myGraphic.DrawString(TextBlock, DRNotesFont, MyTextBrush, DestRectF, myStringFormat)
         End If
+
+        im_att.Dispose()
+        myStringFormat.Dispose()
+        myStringFormatEllipsis.Dispose()
 
         e.DrawFocusRectangle()
     End Sub
@@ -699,14 +708,24 @@ Partial Public Class frmProtection
             ' The shield marks sources that cover the active body part. The pin is then drawn in
             ' the same spot on every enabled row, over the shield.
             If isArmor = True Then
-                il = New Bitmap(My.Resources.alpha_24_shield)
+                Using res As Image = My.Resources.alpha_24_shield
+                    il = New Bitmap(res)
+                End Using
                 myGraphic.DrawImage(il, New System.Drawing.Rectangle(TextRect.X, TextRect.Y, il.Width, il.Height), 0, 0, il.Width, il.Height, GraphicsUnit.Pixel, im_att)
+                il.Dispose()
             End If
 
-            il = New Bitmap(My.Resources.alpha_24_pin_blue)
+            Using res As Image = My.Resources.alpha_24_pin_blue
+                il = New Bitmap(res)
+            End Using
 
             myGraphic.DrawImage(il, New System.Drawing.Rectangle(TextRect.X, TextRect.Y, il.Width, il.Height), 0, 0, il.Width, il.Height, GraphicsUnit.Pixel, im_att)
+            il.Dispose()
         End If
+
+        im_att.Dispose()
+        myStringFormat.Dispose()
+        myStringFormatEllipsis.Dispose()
 
         e.DrawFocusRectangle()
     End Sub
