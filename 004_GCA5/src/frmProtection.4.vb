@@ -209,7 +209,7 @@ Partial Public Class frmProtection
         Dim TopOffset As Integer = 0
         If RectHeight > 24 Then TopOffset = (RectHeight - 24) \ 2
 
-        myLoc = New Point(0, TopEdge)
+        myLoc = New Point(0, TopEdge + TopOffset)
 
         'The following are for image processing
         Dim attr As New Imaging.ImageAttributes
@@ -220,17 +220,19 @@ Partial Public Class frmProtection
         If MyItem.CountAsLayer Then
             'If the armor is flexible, draw a different icon
             If MyItem.IsFlexible Then
-                bm = New Bitmap(My.Resources.alpha_24_layer_flexible)
+                bm = My.Resources.alpha_24_layer_flexible
                 thisgraphic.DrawImage(
                     bm, New Rectangle(myLoc.X, myLoc.Y, bm.Width, bm.Height),
                     0, 0, bm.Width, bm.Height, GraphicsUnit.Pixel, attr)
             Else
-                bm = New Bitmap(My.Resources.alpha_24_layer_rigid)
+                bm = My.Resources.alpha_24_layer_rigid
                 thisgraphic.DrawImage(
                     bm, New Rectangle(myLoc.X, myLoc.Y, bm.Width, bm.Height),
                     0, 0, bm.Width, bm.Height, GraphicsUnit.Pixel, attr)
             End If
         End If
+        If bm IsNot Nothing Then bm.Dispose()
+        attr.Dispose()
 
         'Finally, I will finish doing drnotes, text-wrapped on another line
         If CurrentTraitItem.DRNotesCount > 0 Then
