@@ -323,11 +323,13 @@ Partial Public Class frmProtection
             Exit Sub
         End If
 
+        Dim OldLayersImage As Image = btnLayers.Image
         If MyCurrentLoadOut.UserOrderedLayers = True Then
             btnLayers.Image = New Bitmap(My.Resources.alpha_16_layers_ticked)
         Else
             btnLayers.Image = New Bitmap(My.Resources.alpha_16_layers)
         End If
+        If OldLayersImage IsNot Nothing Then OldLayersImage.Dispose()
 
         If MyShieldArcLabels.Count > 0 Then
             ' Exactly six arc labels are expected, matched in order to FacingDB(1) through
@@ -338,6 +340,7 @@ Partial Public Class frmProtection
         End If
 
         'Issue 563 Protection page GUI work
+        Dim OldInsetImage As Bitmap = MyInsetImage
         Select Case MyCurrentLoadOut.HexMask
             Case "++++++"                                                                               'Full
                 MyInsetImage = New Bitmap(My.Resources.megahex_all)
@@ -362,6 +365,7 @@ Partial Public Class frmProtection
             Case "----+-"
                 MyInsetImage = New Bitmap(My.Resources.megahex_rightflank)
         End Select
+        If OldInsetImage IsNot MyInsetImage Then OldInsetImage.Dispose()
 
         ' Repaint so the panel draws the new inset image.
         pnlDisplay.Invalidate()
