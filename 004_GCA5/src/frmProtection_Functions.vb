@@ -412,6 +412,16 @@ Partial Public Class frmProtection
         ' Refreshing covers the clearing of the old boxes so their removal raises no handled
         ' changes.
         Refreshing = True ' Stop the events
+        If Not MyBodyPartDisplays Is Nothing Then
+            For Each OldBox As usrProtectionPart In MyBodyPartDisplays
+                RemoveHandler OldBox.ValueChanged, AddressOf BoxValueChanged
+                RemoveHandler OldBox.LocationChanged, AddressOf BoxLocationChanged
+                RemoveHandler OldBox.SizeChanged, AddressOf BoxSizeChanged
+                RemoveHandler OldBox.Clicked, AddressOf BoxClicked
+                RemoveHandler OldBox.Enter, AddressOf BoxEnter
+                OldBox.Dispose()
+            Next
+        End If
         pnlDisplay.Controls.Clear()
         pnlDisplay.SuspendLayout()
         Refreshing = False
