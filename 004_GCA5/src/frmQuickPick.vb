@@ -161,10 +161,14 @@ Public Class frmQuickPick
         ' The list box can raise DrawItem with index -1 when it has no items, so there is no row
         ' to paint.
         If e.Index = -1 Then
+            rf.Dispose()
+            format.Dispose()
             Return
         End If
 
         If e.Index > lstBox.Items.Count - 1 Then
+            rf.Dispose()
+            format.Dispose()
             Return
         End If
 
@@ -237,12 +241,17 @@ Public Class frmQuickPick
         imgAttr.SetColorKey(System.Drawing.Color.Magenta, System.Drawing.Color.Magenta)
 
         If currItem.IsSelected Then
-            bmp = New Bitmap(My.Resources.alpha_16_checkbox_ticked)
+            bmp = My.Resources.alpha_16_checkbox_ticked
             g.DrawImage(bmp, New Rectangle(tDrawPoint.X, tDrawPoint.Y, bmp.Width, bmp.Height), 0, 0, bmp.Width, bmp.Height, GraphicsUnit.Pixel, imgAttr)
         Else
-            bmp = New Bitmap(My.Resources.alpha_16_checkbox_clear)
+            bmp = My.Resources.alpha_16_checkbox_clear
             g.DrawImage(bmp, New Rectangle(tDrawPoint.X, tDrawPoint.Y, bmp.Width, bmp.Height), 0, 0, bmp.Width, bmp.Height, GraphicsUnit.Pixel, imgAttr)
         End If
+
+        bmp.Dispose()
+        imgAttr.Dispose()
+        rf.Dispose()
+        format.Dispose()
 
         e.DrawFocusRectangle()
 
