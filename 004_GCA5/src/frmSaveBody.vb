@@ -144,7 +144,7 @@ Public Class frmSaveBody
             imageexists = True
         End If
 
-        BodyName = txtBodyName.Text
+        BodyName = txtBodyName.Text.Trim
 
         If FileExists(tmpFile) Then
             'File Exists
