@@ -725,6 +725,16 @@ Public Class frmTransform
             AllMyTransforms.Remove(ActiveColTransform.Name)
             MyTransformsList.Remove(ActiveColTransform.Name)
 
+            ' Traits that are now in no transform go back to the unassigned transform.
+            Dim unassignedTrans As Transform = AllMyTransforms.Item(AllUnassignedItemsText)
+            For iLoop As Integer = 1 To MyTraitsList.Count
+                Dim curItem As GCATrait = MyTraitsList.Item(iLoop)
+                If AllMyTransforms.ItemIsInATransform(curItem) = False Then
+                    unassignedTrans.AddItem(curItem)
+                End If
+            Next
+            unassignedTrans.Calculate()
+
             ' Deleting the active transform makes the unassigned transform active.
             If MyActiveTransform = ActiveColTransform.Name Then
                 MyActiveTransform = AllUnassignedItemsText
