@@ -297,6 +297,13 @@ Partial Public Module modFuncs
 
         g.DrawString(Title, f, BarBrush1, HeaderNameRect, sf)
 
+        f.Dispose()
+        BarBrush1.Dispose()
+        BarBrush2.Dispose()
+        BarPen1.Dispose()
+        sf.Dispose()
+        sortCaret.Dispose()
+
     End Sub
 
     ''' <summary>
@@ -461,6 +468,7 @@ Optional ByVal HasOptionsButton As Boolean = Nothing)
         ' The caption row starts one pixel below the title bar and is LineHeight tall.
         starting_line_header = ctlHeight + 1
 
+        BarBrush1.Dispose() : BarBrush2.Dispose() : BarPen1.Dispose()
         If ColorProfile.SubTitleForeColor = Color.Empty Then
             BarBrush1 = New SolidBrush(ColorProfile.HeaderForeColor)
         Else
@@ -498,7 +506,7 @@ Optional ByVal HasOptionsButton As Boolean = Nothing)
 
             ctlLeft = ColLefts(idx)
             CurWid = ColWidths(idx)
-            If idx <= UBound(SubHeads) Then SubTitle = SubHeads(idx)
+            If idx <= UBound(SubHeads) Then SubTitle = SubHeads(idx) Else SubTitle = ""
             PointOnScreen = New System.Drawing.Point(ctlLeft, starting_line_header)
             SizeOnScreen = New System.Drawing.SizeF(width:=CurWid, height:=LineHeight)
 
@@ -558,9 +566,12 @@ Optional ByVal HasOptionsButton As Boolean = Nothing)
                 ' Magenta in the marker bitmap is drawn as transparent.
                 myAttr.SetColorKey(Color.Magenta, Color.Magenta)
                 g.DrawImage(sortupplement, New Rectangle(PointOnScreen.X, PointOnScreen.Y, sortupplement.Width, sortupplement.Height), 0, 0, sortupplement.Width, sortupplement.Height, GraphicsUnit.Pixel, myAttr)
+                myAttr.Dispose()
+                sortupplement.Dispose()
             End If
 
         Next
+        f.Dispose() : BarBrush1.Dispose() : BarBrush2.Dispose() : BarPen1.Dispose() : sf.Dispose() : sortCaret.Dispose()
 
     End Sub
 
@@ -766,6 +777,7 @@ Optional ByVal HasOptionsButton As Boolean = Nothing)
         ' The caption row starts one pixel below the title bar.
         starting_line_header = ctlHeight + 1
 
+        BarBrush2.Dispose() : BarPen1.Dispose()
         If ColorProfile.SubTitleBackColor = Color.Empty Then
             BarBrush2 = New SolidBrush(ColorProfile.HeaderBackColor)
         Else
@@ -784,6 +796,7 @@ Optional ByVal HasOptionsButton As Boolean = Nothing)
         g.FillRectangle(BarBrush2, HeaderNameRect)
         ' Subtracting the pen width keeps the right border inside the caption row.
         g.DrawRectangle(BarPen1, x, starting_line_header, SizeOnScreen.Width - BarPen1.Width, SizeOnScreen.Height)
+        BarBrush2.Dispose()
 
         For idx = 1 To maxcol
 
@@ -798,7 +811,7 @@ Optional ByVal HasOptionsButton As Boolean = Nothing)
 
             ctlLeft = ColLefts(idx)
             CurWid = ColWidths(idx)
-            If idx <= UBound(SubHeads) Then SubTitle = SubHeads(idx)
+            If idx <= UBound(SubHeads) Then SubTitle = SubHeads(idx) Else SubTitle = ""
             PointOnScreen = New System.Drawing.Point(ctlLeft, starting_line_header)
             SizeOnScreen = New System.Drawing.SizeF(width:=CurWid, height:=LineHeight)
 
@@ -826,6 +839,7 @@ Optional ByVal HasOptionsButton As Boolean = Nothing)
             End If
 
             g.DrawString(SubTitle, myLabel.Font, BarBrush2, HeaderNameRect, sf)
+            BarBrush2.Dispose()
 
             If SortCol = idx Then 'this is the active sorting column
                 Select Case ColorProfile.SortOrderMarker
@@ -868,9 +882,12 @@ Optional ByVal HasOptionsButton As Boolean = Nothing)
                 ' Magenta pixels in the marker bitmap are keyed out and drawn as transparent.
                 myAttr.SetColorKey(Color.Magenta, Color.Magenta)
                 g.DrawImage(sortupplement, New Rectangle(PointOnScreen.X, PointOnScreen.Y, sortupplement.Width, sortupplement.Height), 0, 0, sortupplement.Width, sortupplement.Height, GraphicsUnit.Pixel, myAttr)
+                myAttr.Dispose()
+                sortupplement.Dispose()
             End If
 
         Next
+        f.Dispose() : BarBrush1.Dispose() : BarPen1.Dispose() : sf.Dispose() : sortCaret.Dispose()
 
     End Sub
 
