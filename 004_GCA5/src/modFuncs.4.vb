@@ -61,6 +61,7 @@ Partial Public Module modFuncs
         ' colours.
         If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
             'highlight selected trait
+            traitForeBrush.Dispose() : traitBackBrush.Dispose() : traitBorderPen.Dispose()
             traitForeBrush = New SolidBrush(ColorProfile.SelectedTraitForeColor)
             traitBackBrush = New SolidBrush(ColorProfile.SelectedTraitBackColor)
             traitBorderPen = New Pen(ColorProfile.SelectedTraitBorderColor)
@@ -72,6 +73,7 @@ Partial Public Module modFuncs
         Else
             If curMod.TagItem("highlight") <> "" Then
                 Dim highlightColor As Color
+                traitBackBrush.Dispose() : traitBorderPen.Dispose()
                 Select Case curMod.TagItem("highlight").ToLower
                     Case "yes"
                         highlightColor = Color.FromName("yellow")
@@ -96,6 +98,7 @@ Partial Public Module modFuncs
                 ' differ only for odd rows. For example, row 3 gives 1.5 against 1, so every
                 ' second row gets the alternate colours.
                 If e.Index / 2 <> e.Index \ 2 Then
+                    traitForeBrush.Dispose() : traitBackBrush.Dispose() : traitBorderPen.Dispose()
                     traitForeBrush = New SolidBrush(ColorProfile.AltTraitForeColor)
                     traitBackBrush = New SolidBrush(ColorProfile.AltTraitBackColor)
                     traitBorderPen = New Pen(ColorProfile.AltTraitBorderColor)
@@ -161,9 +164,12 @@ Partial Public Module modFuncs
             Dim iX As New Imaging.ImageAttributes
             ' Fuchsia pixels in the icon are treated as transparent.
             iX.SetColorKey(Color.Fuchsia, Color.Fuchsia)
-            ModsBit = New Bitmap(My.Resources.toolbit_16_tools)
+            Using srcImg As Image = My.Resources.toolbit_16_tools
+                ModsBit = New Bitmap(srcImg)
+            End Using
 
             g.DrawImage(ModsBit, New Rectangle(BoxLocation.X, BoxLocation.Y, ModsBit.Width, ModsBit.Height), 0, 0, ModsBit.Width, ModsBit.Height, GraphicsUnit.Pixel, iX)
+            ModsBit.Dispose() : iX.Dispose()
 
             If ColValues(0) <> "" Then
                 DisplayText = ColValues(0)
@@ -181,14 +187,17 @@ Partial Public Module modFuncs
                 Dim modMarkerBrushAlpha As Integer = 150
 
                 Dim faintMarker As Color = Color.FromArgb(modMarkerBrushAlpha, ColorProfile.TraitBackColor)
+                traitBackBrush.Dispose()
                 traitBackBrush = New SolidBrush(faintMarker)
 
                 If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
                     faintMarker = Color.FromArgb(modMarkerBrushAlpha, ColorProfile.SelectedTraitBackColor)
+                    traitBackBrush.Dispose()
                     traitBackBrush = New SolidBrush(faintMarker)
                 Else
                     If curMod.TagItem("highlight") <> "" Then
                         Dim highlightColor As Color
+                        traitBackBrush.Dispose()
                         Select Case curMod.TagItem("highlight").ToLower
                             Case "yes"
                                 highlightColor = Color.FromName("yellow")
@@ -200,6 +209,7 @@ Partial Public Module modFuncs
                                 traitBackBrush = New SolidBrush(highlightColor)
                         End Select
                     ElseIf e.Index / 2 <> e.Index \ 2 Then
+                        traitBackBrush.Dispose()
                         faintMarker = Color.FromArgb(modMarkerBrushAlpha, ColorProfile.AltTraitBackColor)
                         traitBackBrush = New SolidBrush(faintMarker)
                     End If
@@ -211,6 +221,7 @@ Partial Public Module modFuncs
 
         End If
 
+        traitForeBrush.Dispose() : traitBackBrush.Dispose() : traitBorderPen.Dispose() : sfHorz.Dispose() : sfWrap.Dispose()
         ' The focus rectangle is drawn last so it stays on top of the fills and text.
         e.DrawFocusRectangle()
     End Sub
@@ -345,6 +356,7 @@ Partial Public Module modFuncs
                 Dim CatFont As Font = DisplayFont
                 CatFont = New Font(CatFont.FontFamily, CatFont.Size, FontStyle.Bold)
                 ItemPTW = g.MeasureString(DisplayText, CatFont, DisplayWidth)
+                CatFont.Dispose()
             Else
                 ' The text is measured against a width limit and no format, so long text wraps and
                 ' each extra line raises the row height.
@@ -354,6 +366,7 @@ Partial Public Module modFuncs
             If ItemPTW.Height > ItemHeight Then ItemHeight = ItemPTW.Height
         Next
 
+        If DisplayFont IsNot sender.Font Then DisplayFont.Dispose()
         ' Rows taller than the 16-pixel minimum get one extra pixel.
         If ItemHeight > 16 Then ItemHeight = ItemHeight + 1
         ' A variable-height list box cannot take an item taller than 255 pixels, so very long
@@ -579,6 +592,7 @@ Partial Public Module modFuncs
                 Dim CatFont As Font = sender.Font
                 CatFont = New Font(CatFont.FontFamily, CatFont.Size, FontStyle.Bold)
                 ItemPTW = g.MeasureString(DisplayText, CatFont, DisplayWidth)
+                CatFont.Dispose()
             Else
                 ItemPTW = g.MeasureString(DisplayText, sender.Font, DisplayWidth)
             End If
