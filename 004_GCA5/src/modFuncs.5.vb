@@ -30,7 +30,7 @@ Partial Public Module modFuncs
 
         Dim COLORKEY As Color
         Dim SymbolNameIdx As Integer
-        Dim iaAttr As ImageAttributes
+        Dim iaAttr As ImageAttributes = Nothing
 
         Dim curTrait As GCATrait
         curTrait = CType(curField.Data, GCATrait)
@@ -68,9 +68,13 @@ Partial Public Module modFuncs
         nsf.FormatFlags = StringFormatFlags.NoWrap
 
         Dim Fnt As Font = sender.Font
+        Dim TraitFnt As Font = Nothing
+        Dim BonusFnt As Font = Nothing
+        Dim FadeBrush As SolidBrush = Nothing
         If Viewport.Display.Decoration.TraitFont IsNot Nothing Then
             ' The family and style come from the decoration, while the size stays the control's.
-            Fnt = New Font(Viewport.Display.Decoration.TraitFont.FontFamily, Fnt.Size, Viewport.Display.Decoration.TraitFont.Style)
+            TraitFnt = New Font(Viewport.Display.Decoration.TraitFont.FontFamily, Fnt.Size, Viewport.Display.Decoration.TraitFont.Style)
+            Fnt = TraitFnt
         End If
         Dim BoldFnt As New Font(Fnt.FontFamily, Fnt.Size, FontStyle.Bold)
         Dim g As Graphics = e.Graphics
@@ -83,12 +87,13 @@ Partial Public Module modFuncs
             brshTextBrush = Viewport.Display.Decoration.BonusedTraitTextBrush
             ' Bonused traits take their family and style from the bonus font but keep the current
             ' size.
-            Fnt = New Font(Viewport.Display.Decoration.BonusedTraitFont.FontFamily, Fnt.Size, Viewport.Display.Decoration.BonusedTraitFont.Style)
+            BonusFnt = New Font(Viewport.Display.Decoration.BonusedTraitFont.FontFamily, Fnt.Size, Viewport.Display.Decoration.BonusedTraitFont.Style)
+            Fnt = BonusFnt
             ' Fading replaces the configured brush with one whose alpha is the transparency level.
-            If HideMe = True Then brshTextBrush = New SolidBrush(Color.FromArgb(FadeItemLevel, Viewport.Display.Decoration.BonusedTraitTextColor))
+            If HideMe = True Then FadeBrush = New SolidBrush(Color.FromArgb(FadeItemLevel, Viewport.Display.Decoration.BonusedTraitTextColor)) : brshTextBrush = FadeBrush
         Else
             brshTextBrush = Viewport.Display.Decoration.TraitTextBrush
-            If HideMe = True Then brshTextBrush = New SolidBrush(Color.FromArgb(FadeItemLevel, Viewport.Display.Decoration.TraitTextColor))
+            If HideMe = True Then FadeBrush = New SolidBrush(Color.FromArgb(FadeItemLevel, Viewport.Display.Decoration.TraitTextColor)) : brshTextBrush = FadeBrush
         End If
 
         ' The row band starts at x 0 and spans the full item width.
@@ -101,7 +106,7 @@ Partial Public Module modFuncs
             ' rows (3/2 = 1.5, 3\2 = 1), which get the alternate colours.
             If (e.Index / 2 <> e.Index \ 2) Then 'this and the next line produce and odd/even test
                 brshTextBrush = Viewport.Display.Decoration.SelectedTraitTextBrushAlt
-                If HideMe = True Then brshTextBrush = New SolidBrush(Color.FromArgb(FadeItemLevel, Viewport.Display.Decoration.SelectedTraitTextColorAlt))
+                If HideMe = True Then FadeBrush.Dispose() : FadeBrush = New SolidBrush(Color.FromArgb(FadeItemLevel, Viewport.Display.Decoration.SelectedTraitTextColorAlt)) : brshTextBrush = FadeBrush
                 brshDrawBrush = Viewport.Display.Decoration.SelectedTraitDrawBrushAlt
                 DrawPen = Viewport.Display.Decoration.SelectedTraitDrawPenAlt
                 g.FillRectangle(brshDrawBrush, New RectangleF(pt, sz))
@@ -110,7 +115,7 @@ Partial Public Module modFuncs
                 g.DrawRectangle(DrawPen, CInt(pt.X), CInt(pt.Y), sz.Width - DrawPen.Width, sz.Height - DrawPen.Width)
             Else
                 brshTextBrush = Viewport.Display.Decoration.SelectedTraitTextBrush
-                If HideMe = True Then brshTextBrush = New SolidBrush(Color.FromArgb(FadeItemLevel, Viewport.Display.Decoration.SelectedTraitTextColor))
+                If HideMe = True Then FadeBrush.Dispose() : FadeBrush = New SolidBrush(Color.FromArgb(FadeItemLevel, Viewport.Display.Decoration.SelectedTraitTextColor)) : brshTextBrush = FadeBrush
                 brshDrawBrush = Viewport.Display.Decoration.SelectedTraitDrawBrush
                 DrawPen = Viewport.Display.Decoration.SelectedTraitDrawPen
                 g.FillRectangle(brshDrawBrush, New RectangleF(pt, sz))
@@ -304,8 +309,16 @@ Partial Public Module modFuncs
             e.DrawFocusRectangle()
         Else
             e.DrawFocusRectangle()
+            DisposeDrawObjects(sf, nsf, iaAttr, TraitFnt, BonusFnt, BoldFnt, FadeBrush)
             Exit Sub
         End If
+        DisposeDrawObjects(sf, nsf, iaAttr, TraitFnt, BonusFnt, BoldFnt, FadeBrush)
+    End Sub
+
+    Private Sub DisposeDrawObjects(ParamArray items() As IDisposable)
+        For Each item As IDisposable In items
+            If item IsNot Nothing Then item.Dispose()
+        Next
     End Sub
 
 End Module
