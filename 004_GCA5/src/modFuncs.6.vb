@@ -112,6 +112,7 @@ Partial Public Module modFuncs
         ' selected, dirty colours override highlight and shading.
         If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
             useForeColor = ColorProfile.SelectedTraitForeColor
+            textBrush.Dispose() : atextPen.Dispose()
             textBrush = New SolidBrush(ColorProfile.SelectedTraitBackColor)
             atextPen = New Pen(ColorProfile.SelectedTraitBorderColor)
         Else
@@ -128,16 +129,19 @@ Partial Public Module modFuncs
                     CapColor = GetColor(curTrait.TagItem("highlight"))
                     CapColor = Color.FromArgb(100, CapColor)
                 End If
+                textBrush.Dispose() : atextPen.Dispose()
                 textBrush = New SolidBrush(CapColor)
                 atextPen = New Pen(Brushes.Transparent)
             ElseIf (ShadeAltLines AndAlso e.Index / 2 <> e.Index \ 2) Then
                 useForeColor = ColorProfile.AltTraitForeColor
                 If parentItem Then useForeColor = ColorProfile.BonusTraitForeColor
+                textBrush.Dispose() : atextPen.Dispose()
                 textBrush = New SolidBrush(ColorProfile.AltTraitBackColor)
                 atextPen = New Pen(ColorProfile.AltTraitBorderColor)
             End If
             If EngineConfig.ShowMeDirty AndAlso curTrait.Dirty Then
                 useForeColor = ColorProfile.DirtyTraitForeColor
+                textBrush.Dispose() : atextPen.Dispose()
                 textBrush = New SolidBrush(ColorProfile.DirtyTraitBackColor)
                 atextPen = New Pen(ColorProfile.DirtyTraitBorderColor)
             End If
@@ -149,6 +153,7 @@ Partial Public Module modFuncs
         g.FillRectangle(textBrush, bounds)
         ' The pen width is subtracted so the right and bottom border lines stay inside the row.
         g.DrawRectangle(atextPen, bounds.X, bounds.Y, bounds.Width - atextPen.Width, bounds.Height - atextPen.Width)
+        textBrush.Dispose() : atextPen.Dispose()
 
         If hidden Then
             ' Hidden or grayed rows draw their text with the configured alpha. Color.FromArgb
@@ -377,8 +382,11 @@ Partial Public Module modFuncs
             End If
             If bonusItem Then
                 bounds = New RectangleF(txtPnt, msize)
-                useTheFont = New Font(useTheFont.FontFamily, useTheFont.Size, FontStyle.Bold)
+                Dim prevFont As Font = useTheFont
+                useTheFont = New Font(prevFont.FontFamily, prevFont.Size, FontStyle.Bold)
+                If prevFont IsNot sender.font Then prevFont.Dispose()
                 g.DrawString(itemLine, useTheFont, dirtyBrush, bounds, strfmt)
+                useTheFont.Dispose()
             Else
                 bounds = New RectangleF(txtPnt, msize)
                 g.DrawString(itemLine, useTheFont, dirtyBrush, bounds, strfmt)
