@@ -59,6 +59,7 @@ Public Module modPluginServices
 
                     Call ExamineAssembly(objDLL, strInterface, aAvailPlugins)
                 Catch excon As Exception
+                    Notify("PluginServices: FindCompileablePlugins Exception: " & excon.Message & vbNewLine & "Stack Trace: " & vbNewLine & excon.StackTrace)
                 Finally
                 End Try
             Next I
@@ -120,8 +121,8 @@ Public Module modPluginServices
             For Each f As String In SourceData.SourceFiles
                 Fname = strPath & f
                 If FileExists(Fname) Then
-                    ' ASCII decoding turns every non-ASCII character in the source into "?".
-                    SourceFiles(I) = System.IO.File.ReadAllText(Fname, System.Text.Encoding.ASCII)
+                    ' The encoding is detected from a byte order mark, with UTF-8 as the default.
+                    SourceFiles(I) = System.IO.File.ReadAllText(Fname)
                     I += 1
                 Else
                     Notify("SourceFile not found: " & Fname)
@@ -158,9 +159,9 @@ Public Module modPluginServices
         Notify("Compiling...", Priority.PriorityLow)
         Try
             Result = provider.CompileAssemblyFromSource(options, SourceFiles)
-            ' The Errors collection also holds warnings, so a build with only warnings also takes
+            ' The Errors collection also holds warnings, so only a build with real errors takes
             ' this path and returns Nothing.
-            If Result.Errors.Count > 0 Then
+            If Result.Errors.HasErrors Then
                 Notify(Result.Errors.Count & " Errors!")
                 For Each cErr As CompilerError In Result.Errors
                     Notify(String.Format("  Line {0}, Col {1}: Error {2} - {3}", cErr.Line, cErr.Column, cErr.ErrorNumber, cErr.ErrorText))
@@ -200,6 +201,7 @@ errexit:
         Dim FileReadSchema As XmlReader = XmlReader.Create(EngineConfig.BaseSystemDataFolder & "plugincompiler.xsd")
         Dim SchemaReadingHandler As New ValidationEventHandler(AddressOf XMLSchemaReadingHandler)
         GameSchema = XmlSchema.Read(FileReadSchema, SchemaReadingHandler)
+        FileReadSchema.Close()
         ReadSchema.Add(GameSchema)
 
         Dim settings As New XmlReaderSettings
@@ -384,18 +386,17 @@ errexit:
         Try
             ' Load the DLL
             If Plugin.AssemblyPath = "" Then
-                If VirtualPlugins.Contains(Plugin.ClassName) Then
-                    Dim MyPlugin As VirtualPlugin = VirtualPlugins(Plugin.ClassName)
-                    objDLL = MyPlugin.CompiledAssembly
+                If FindVirtualAssembly(Plugin.ClassName) IsNot Nothing Then
+                    objDLL = FindVirtualAssembly(Plugin.ClassName)
                 Else
                     Return Nothing
                 End If
-                ' Failures creating the instance are swallowed, and objPlugin stays Nothing.
+                ' Failures creating the instance are reported, and objPlugin stays Nothing.
                 Try
                     objType = objDLL.GetType(Plugin.ClassName)
                     objPlugin = Activator.CreateInstance(objType)
                 Catch exx As Exception
-
+                    Notify("PluginServices: CreateInstance Exception: " & exx.Message & vbNewLine & "Stack Trace: " & vbNewLine & exx.StackTrace)
                 Finally
 
                 End Try
@@ -423,7 +424,7 @@ errexit:
 
         ' An existing compiled DLL is reused only when it is on disk and also registered.
         ' Otherwise the plugin is recompiled from source.
-        If FileExists(plug.AssemblyPath) AndAlso VirtualPlugins.Contains(plug.ClassName) Then
+        If FileExists(plug.AssemblyPath) AndAlso FindVirtualAssembly(plug.ClassName) IsNot Nothing Then
             Return CreateInstance(plug)
         End If
 
@@ -464,6 +465,13 @@ errexit:
         End If
         VirtualPlugins.Add(NewPlugin, NewPlugin.FullName)
     End Sub
+
+    Private Function FindVirtualAssembly(ByVal ClassName As String) As Assembly
+        For Each vp As VirtualPlugin In VirtualPlugins
+            If vp.CompiledAssembly IsNot Nothing AndAlso vp.CompiledAssembly.GetType(ClassName) IsNot Nothing Then Return vp.CompiledAssembly
+        Next
+        Return Nothing
+    End Function
 
     Public Sub DisablePlugin(ByVal p As PluginReference)
         If p.PlugInObject Is Nothing Then Exit Sub
