@@ -82,9 +82,10 @@ Public Class usrAdvancedEditGrid
       If TypeOf pEditItem Is GCATrait Then
 
 
-        ' An ownerless trait leaves here after pEditItem and BaseTagList are already replaced, so
-        ' the grid, library and tag help are not refreshed for it.
+        ' An ownerless trait has no library, so its tags are shown without tag help.
         If TryCast(pEditItem, GCATrait).Owner Is Nothing Then
+          AllTagsHelp = Nothing
+          CreateWorkingTags()
           Exit Property
         End If
 
@@ -523,7 +524,7 @@ Public Class usrAdvancedEditGrid
     MySB.Append(ViewInfoRTFHeader())
     ' The heading is 1.1 times the body size, truncated. For example, size 10 gives \fs11, but
     ' size 9 gives 9.9 and so \fs9, the same as the body.
-    MySB.Append("{\b\f1\fs" & Int(MySize * 1.1).ToString & " " & tt.Name & "}")
+    MySB.Append("{\b\f1\fs" & Int(MySize * 1.1).ToString & " " & RtfEscape(tt.Name) & "}")
     MySB.Append("\fs" & Int(MySize).ToString & " ")
 
     MySB.Append("\par ")
@@ -544,13 +545,18 @@ Public Class usrAdvancedEditGrid
     If tt.Description = "" Then
       MySB.Append("<no info>")
     Else
-      MySB.Append(tt.Description)
+      MySB.Append(RtfEscape(tt.Description))
     End If
 
     MySB.Append("}")
     rtfViewInfo.Rtf = MySB.ToString
 
   End Sub
+
+  Private Function RtfEscape(ByVal text As String) As String
+    If text Is Nothing Then Return ""
+    Return text.Replace("\", "\\").Replace("{", "\{").Replace("}", "\}")
+  End Function
 
   Private Sub HandleCopy()
     Dim r As Row
@@ -572,7 +578,7 @@ Public Class usrAdvancedEditGrid
     newxml = XMLWriteFragment(copylist)
 
     'assign the clipbaord to the xml list
-    Clipboard.SetText(newxml)
+    If newxml <> "" Then Clipboard.SetText(newxml)
 
     'done!
   End Sub
@@ -589,9 +595,8 @@ Public Class usrAdvancedEditGrid
       clipbaordstring = Clipboard.GetText.Trim
 
       If clipbaordstring.ToLower.StartsWith("<tags>") Then
-        ' Each pasted tag that already exists is confirmed one by one. Cancel returns before
-        ' CreateWorkingTags, so tags accepted earlier stay in BaseTagList but are not shown until
-        ' the next rebuild.
+        ' Each pasted tag that already exists is confirmed one by one. Cancel stops there; tags
+        ' accepted earlier stay in BaseTagList and are shown.
         pastetags = XMLInsertFragment(clipbaordstring)
 
         'deal with exisitng attributes
@@ -618,6 +623,7 @@ Public Class usrAdvancedEditGrid
                 Case MsgBoxResult.No ' [Skip Item]
                   'skip
                 Case MsgBoxResult.Cancel
+                  CreateWorkingTags()
                   Return True ' [Cancelled]. Escape out
                 Case Else
                   'skip
@@ -705,6 +711,7 @@ Public Class usrAdvancedEditGrid
     Dim settings As System.Xml.XmlReaderSettings
     Dim SchemaReader As XmlReader = XmlReader.Create(EngineConfig.BaseSystemDataFolder & "gca5.xsd")
     Dim eventHandler As New System.Xml.Schema.ValidationEventHandler(AddressOf XMLSchemaReadingHandler)
+    SchemaReader.Close()
 
 
     settings = New XmlReaderSettings()
@@ -715,6 +722,7 @@ Public Class usrAdvancedEditGrid
 
     Dim s As New System.IO.StringReader(XMLFragmentString)
 
+    Try
     Using reader As XmlReader = XmlReader.Create(s, settings)
 
       ' Parse the fragment.
@@ -732,6 +740,9 @@ Public Class usrAdvancedEditGrid
         End Select
       Loop
     End Using
+    Catch ex As XmlException
+      Return New Dictionary(Of String, String)
+    End Try
 
     Return NewTags
   End Function
@@ -914,6 +925,7 @@ Public Class usrAdvancedEditGrid
         CreateWorkingTags()
       End If
     End If
+    tagform.Dispose()
 
   End Sub
 #End Region
