@@ -305,25 +305,27 @@ Public Class usrBonusBuilder
                 MyBonus.TargetPrefix = ""
                 MyBonus.TargetTag = "level"
                 RebuildBonus()
-            Case "owner"
+            Case "my owner"
                 MyBonus.TargetType = -1
                 MyBonus.TargetName = "owner"
                 MyBonus.TargetExt = ""
                 MyBonus.TargetPrefix = ""
                 MyBonus.TargetTag = "level"
                 RebuildBonus()
-            Case "parent"
+            Case "my parent"
                 MyBonus.TargetType = -3
                 MyBonus.TargetName = "parent"
                 MyBonus.TargetExt = ""
                 MyBonus.TargetPrefix = ""
                 MyBonus.TargetTag = "level"
+                RebuildBonus()
             Case "child"
                 MyBonus.TargetType = -4
                 MyBonus.TargetName = "child"
                 MyBonus.TargetExt = ""
                 MyBonus.TargetPrefix = ""
                 MyBonus.TargetTag = "level"
+                RebuildBonus()
             Case "something else"
         End Select
     End Sub
@@ -972,6 +974,7 @@ Public Class usrBonusBuilder
     Private Sub ShowFromMenu()
         Dim mi As ToolStripMenuItem, mi2 As ToolStripMenuItem, mi3 As ToolStripMenuItem
         Me.Cursor = Cursors.WaitCursor
+        If localmenu IsNot Nothing Then localmenu.Dispose()
         localmenu = New ContextMenuStrip
         localmenu.Items.Clear()
         For Each s As String In ListOfReferencedTraits
