@@ -131,10 +131,12 @@ Public Class usrBookRef
         'trying to set some values based on the controls.
         If MyBook Is Nothing Then Exit Sub
 
-        ' Val reads only the leading number, so "12a" gives 12 and "abc" gives 0. UpdateFields
-        ' then writes that number back into the box. A value too large for an Integer makes CInt
-        ' throw.
-        MyBook.Offset = CInt(Val(txtOffset.Text))
+        ' Only text that reads as a whole Integer is taken, so an empty box, a lone minus sign or
+        ' a value too large for an Integer leaves the book and the box as they are. UpdateFields
+        ' then writes that number back into the box.
+        Dim intOffset As Integer
+        If Not Integer.TryParse(txtOffset.Text, intOffset) Then Exit Sub
+        MyBook.Offset = intOffset
         UpdateFields()
 
     End Sub
@@ -147,7 +149,9 @@ Public Class usrBookRef
         'trying to set some values based on the controls.
         If MyBook Is Nothing Then Exit Sub
 
-        MyBook.LastPage = CInt(Val(txtLastPage.Text))
+        Dim intLastPage As Integer
+        If Not Integer.TryParse(txtLastPage.Text, intLastPage) Then Exit Sub
+        MyBook.LastPage = intLastPage
         UpdateFields()
 
     End Sub
@@ -160,7 +164,9 @@ Public Class usrBookRef
         'trying to set some values based on the controls.
         If MyBook Is Nothing Then Exit Sub
 
-        MyBook.NextOffset = CInt(Val(txtNextOffset.Text))
+        Dim intNextOffset As Integer
+        If Not Integer.TryParse(txtNextOffset.Text, intNextOffset) Then Exit Sub
+        MyBook.NextOffset = intNextOffset
         UpdateFields()
 
     End Sub
@@ -295,7 +301,9 @@ Public Class usrBookRef
             LinkStyle = Nothing
             If EngineConfig.PDFBoldLinks Then LinkStyle = FontStyle.Bold
             If EngineConfig.PDFUnderlineLinks Then LinkStyle += FontStyle.Underline
-            lblLink.Font = New Font(Font.Name, Font.Size, LinkStyle)
+            If lblLink.Font.Name <> Font.Name OrElse lblLink.Font.Size <> Font.Size OrElse lblLink.Font.Style <> LinkStyle Then
+                lblLink.Font = New Font(Font.Name, Font.Size, LinkStyle)
+            End If
 
             'Set the color of the PDF link.
             lblLink.ForeColor = EngineConfig.PDFLinkColor
