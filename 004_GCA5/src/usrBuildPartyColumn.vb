@@ -112,6 +112,8 @@ Public Class usrBuildPartyColumn
         btnDeleteMe.Left = pnlHeader.Padding.Left
         btnShiftRight.Left = pnlHeader.Width - pnlHeader.Padding.Right - btnShiftRight.Width
         btnShiftLeft.Left = btnShiftRight.Left - btnShiftLeft.Width
+        Dim OldLeft As Image = btnShiftLeft.Image
+        Dim OldRight As Image = btnShiftRight.Image
         ' Wider buttons, e.g. after a font change, get the 24 pixel images.
         If btnShiftLeft.Width > 24 Then
             btnShiftLeft.Image = New Bitmap(My.Resources.alpha_24_left)
@@ -123,11 +125,18 @@ Public Class usrBuildPartyColumn
         Else
             btnShiftRight.Image = New Bitmap(My.Resources.alpha_16_right)
         End If
+        If OldLeft IsNot Nothing Then OldLeft.Dispose()
+        If OldRight IsNot Nothing Then OldRight.Dispose()
         txtWidth.Text = MyColumn.MinimumWidth
         Dim F As Control = Me.ActiveControl
         ' Remember the focused control before the block controls are cleared, so focus can be put
         ' back on it after the rebuild.
+        Dim OldBlocks(Me.pnlContent.Controls.Count - 1) As Control
+        Me.pnlContent.Controls.CopyTo(OldBlocks, 0)
         Me.pnlContent.Controls.Clear()
+        For Each C As Control In OldBlocks
+            C.Dispose()
+        Next
         ' Every refresh builds a new block control for each item and relinks it through
         ' CurrentControl and its handlers.
         For Each B As GCA5Engine.GMConsoleItem In MyColumn.Blocks
