@@ -113,18 +113,25 @@ Public Class usrBuildViewportDisplayFieldObject
 
     Private Sub SetImage()
         Dim myImage As Bitmap
+        Dim myRes As Bitmap
         Select Case myObject.Type
             Case FOType.Delete
-                myImage = New Bitmap(My.Resources.list_btn_16_delete)
+                myRes = My.Resources.list_btn_16_delete
             Case FOType.Modify
-                myImage = New Bitmap(My.Resources.list_btn_16_edit)
+                myRes = My.Resources.list_btn_16_edit
             Case FOType.Unchanged
-                myImage = New Bitmap(My.Resources.list_btn_16_minus)
+                myRes = My.Resources.list_btn_16_minus
             ' Any other type, including an added field, shows the plus icon.
             Case Else
-                myImage = New Bitmap(My.Resources.list_btn_16_plus)
+                myRes = My.Resources.list_btn_16_plus
         End Select
+        myImage = New Bitmap(myRes)
+        myRes.Dispose()
+        Dim oldImage As Image = chkBox.Image
         chkBox.Image = myImage
+        If oldImage IsNot Nothing Then
+            oldImage.Dispose()
+        End If
     End Sub
 
     Private Sub SetColumn()
