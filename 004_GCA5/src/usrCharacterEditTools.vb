@@ -225,8 +225,9 @@ Public Class usrCharacterEditTools
     ''' enum value, and BOn maps to enum value n.
     ''' </summary>
     Private Sub ContextMenuStrip1_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ContextMenuStrip1.Opening
+        Static TickImage As System.Drawing.Image = My.Resources.alpha_24_tick
         If pShowModsText Then
-            toolbitShowModsText.Image = New System.Drawing.Bitmap(My.Resources.alpha_24_tick)
+            toolbitShowModsText.Image = TickImage
         Else
             toolbitShowModsText.Image = Nothing
         End If
@@ -242,21 +243,21 @@ Public Class usrCharacterEditTools
 
         Select Case ButtonDisplayOrder
             Case OrderButtons.EditDecIncMods
-                toolbitBO0.Image = New System.Drawing.Bitmap(My.Resources.alpha_24_tick)
+                toolbitBO0.Image = TickImage
             Case OrderButtons.EditIncDecMods
-                toolbitBO1.Image = New System.Drawing.Bitmap(My.Resources.alpha_24_tick)
+                toolbitBO1.Image = TickImage
             Case OrderButtons.EditModsDecInc
-                toolbitBO2.Image = New System.Drawing.Bitmap(My.Resources.alpha_24_tick)
+                toolbitBO2.Image = TickImage
             Case OrderButtons.EditModsIncDec
-                toolbitBO3.Image = New System.Drawing.Bitmap(My.Resources.alpha_24_tick)
+                toolbitBO3.Image = TickImage
             Case OrderButtons.DecEditIncMods
-                toolbitBO4.Image = New System.Drawing.Bitmap(My.Resources.alpha_24_tick)
+                toolbitBO4.Image = TickImage
             Case OrderButtons.IncEditDecMods
-                toolbitBO5.Image = New System.Drawing.Bitmap(My.Resources.alpha_24_tick)
+                toolbitBO5.Image = TickImage
             Case OrderButtons.DecIncEditMods
-                toolbitBO6.Image = New System.Drawing.Bitmap(My.Resources.alpha_24_tick)
+                toolbitBO6.Image = TickImage
             Case OrderButtons.IncDecEditMods
-                toolbitBO7.Image = New System.Drawing.Bitmap(My.Resources.alpha_24_tick)
+                toolbitBO7.Image = TickImage
         End Select
     End Sub
     ''' <summary>
