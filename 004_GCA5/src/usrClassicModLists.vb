@@ -762,6 +762,7 @@ Public Class usrClassicModLists
 
         Dim i As Integer
         Dim LookForFirst As Boolean = False
+        Dim PrevSelected As Collection = SelectedItems
         If SelectedItems.Count = 0 Then LookForFirst = True
         lstCharList.BeginUpdate()
         lstCharList.Items.Clear()
@@ -778,7 +779,7 @@ Public Class usrClassicModLists
                     Fields(i).data.flag = Fields(i).data.flag Xor 8
                 End If
             Else
-                If SelectedItems.Contains(Fields(i).Data.CollectionKey) Then lstCharList.SelectedItems.Add(Fields(i))
+                If PrevSelected.Contains(Fields(i).Data.CollectionKey) Then lstCharList.SelectedItems.Add(Fields(i))
             End If
         Next
         lstCharList.EndUpdate()
