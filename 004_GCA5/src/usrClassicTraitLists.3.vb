@@ -418,11 +418,11 @@ Partial Public Class usrClassicTraitLists
         Dim TargetTrait As GCATrait
 
         If m_DropTargetIndex >= 0 Then
-            ' Fields holds only the rows currently on screen, so the drop target's list index is
-            ' shifted by TopIndex. For example, target index 12 with TopIndex 10 reads Fields(2).
+            ' Fields holds every row, and a field's Top counts from the first row, so the Top of the
+            ' first visible row is taken off: Top 200 with that row at 160 repaints at y 40.
             ' The row's stored Height lets only the old highlight strip be repainted.
-            Dim OldField As RefField = DirectCast(Fields(m_DropTargetIndex - lstCharList.TopIndex), RefField)
-            lstCharList.Invalidate(New Rectangle(0, OldField.Top, lstCharList.ClientSize.Width, OldField.Height))
+            Dim OldField As RefField = DirectCast(Fields(m_DropTargetIndex), RefField)
+            lstCharList.Invalidate(New Rectangle(0, OldField.Top - Fields(lstCharList.TopIndex).Top, lstCharList.ClientSize.Width, OldField.Height))
         End If
         ' -1 marks that no drop target is highlighted any more.
         m_DropTargetIndex = -1
