@@ -134,7 +134,8 @@ Partial Public Class usrClassicTraitLists
         Dim NewTargetActual As RefField = Nothing
         ' This is the top of the first visible field, used to turn a field's Top into client
         ' coordinates. For example, a field at Top 160 with curTop 96 is invalidated at y 64.
-        Dim curTop As Integer = Fields(lstCharList.TopIndex).top
+        Dim curTop As Integer = 0
+        If Fields.Count > 0 Then curTop = Fields(lstCharList.TopIndex).top
 
         ' A value of -1 means no row is currently marked as the drop target.
         If Not m_DropTargetIndex = -1 Then
@@ -183,8 +184,9 @@ Partial Public Class usrClassicTraitLists
 
         If m_DropTargetIndex >= 0 Then
             'remove highlight to the previous drop rectangle
-            Dim DropTargetActual As RefField = Fields(m_DropTargetIndex - lstCharList.TopIndex)
-            lstCharList.Invalidate(New Rectangle(0, DropTargetActual.Top, lstCharList.ClientSize.Width, DropTargetActual.Height))
+            Dim DropTargetActual As RefField = Fields(m_DropTargetIndex)
+            Dim curTop As Integer = Fields(lstCharList.TopIndex).top
+            lstCharList.Invalidate(New Rectangle(0, DropTargetActual.Top - curTop, lstCharList.ClientSize.Width, DropTargetActual.Height))
         Else
             lstCharList.Invalidate()
         End If
@@ -217,7 +219,8 @@ Partial Public Class usrClassicTraitLists
 
         Dim DropTargetActual As RefField = Nothing
         Dim NewTargetActual As RefField = Nothing
-        Dim curTop As Integer = Fields(lstCharList.TopIndex).top
+        Dim curTop As Integer = 0
+        If Fields.Count > 0 Then curTop = Fields(lstCharList.TopIndex).top
 
         If Not m_DropTargetIndex = -1 Then
             DropTargetActual = Fields(m_DropTargetIndex)
@@ -249,7 +252,7 @@ Partial Public Class usrClassicTraitLists
             'clicked outside of the displayed lines
             If m_DropTargetIndex >= 0 Then
                 'remove highlight to the previous drop rectangle
-                If Not DropTargetActual Is Nothing Then lstCharList.Invalidate(New Rectangle(0, DropTargetActual.Top, lstCharList.ClientSize.Width, DropTargetActual.Height))
+                If Not DropTargetActual Is Nothing Then lstCharList.Invalidate(New Rectangle(0, DropTargetActual.Top - curTop, lstCharList.ClientSize.Width, DropTargetActual.Height))
             End If
             DragDropHighlightCharList()
             m_DropTargetIndex = -1
