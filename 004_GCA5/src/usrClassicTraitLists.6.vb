@@ -260,6 +260,7 @@ Partial Public Class usrClassicTraitLists
         If PhantomEditApproved Then
             'create textbox over the location and load up tagitems versions (in the case of level/quantity, since changing points require a trait "Calculate"
             PhantomCurVal = Val(PhantomTrait.TagItem(PhantomTagItem))
+            If PhantomEdit IsNot Nothing Then PhantomEdit.Dispose()
             PhantomEdit = New System.Windows.Forms.TextBox
             AddHandler PhantomEdit.KeyDown, AddressOf Phantom_KeyDown
             AddHandler PhantomEdit.KeyPress, AddressOf Phantom_KeyPress
@@ -613,6 +614,8 @@ Partial Public Class usrClassicTraitLists
             attr.SetColorKey(Color.White, Color.White)
             myRect = New Rectangle(myPosition.X, myPosition.Y, myImage.Width, myImage.Height)
             myB.DrawImage(myImage, myRect, 0, 0, myImage.Width, myImage.Height, GraphicsUnit.Pixel, attr)
+            attr.Dispose()
+            myImage.Dispose()
         End If
 
         e.DrawFocusRectangle()
@@ -774,6 +777,7 @@ Partial Public Class usrClassicTraitLists
         ' The border is drawn straight onto the control and is not kept, so the next repaint
         ' erases it. Width and height minus one keep the rectangle inside the visible area.
         g.DrawRectangle(myPen, Location.X, Location.Y, Size.Width - 1, Size.Height - 1)
+        myPen.Dispose()
         g.Dispose()
     End Sub
 
