@@ -64,6 +64,10 @@ Public Class usrDisplayWeaponModesMelee
             ctl = Me.Controls(i)
             If TypeOf ctl Is usrWeaponModeLineMelee Then
                 Me.Controls.RemoveAt(i)
+                If ctl IsNot usrWeaponLine Then
+                    RemoveHandler CType(ctl, usrWeaponModeLineMelee).ValuesChanged, AddressOf LineValuesChanged
+                    ctl.Dispose()
+                End If
             End If
         Next
         pLines = New Collection
@@ -154,5 +158,7 @@ Public Class usrDisplayWeaponModesMelee
         Dim bbrush As Brush = New SolidBrush(SubheadShadeColor)
         Dim Pen As Pen = New Pen(SubheadShadeColor, 1)
         e.Graphics.FillRectangle(bbrush, New RectangleF(r, s))
+        bbrush.Dispose()
+        Pen.Dispose()
     End Sub
 End Class
