@@ -56,6 +56,8 @@ Public Class usrDisplayWeaponModesRanged
             c = Me.Controls(m)
             If TypeOf (c) Is usrWeaponModeLineRanged Then
                 Me.Controls.RemoveAt(m)
+                RemoveHandler DirectCast(c, usrWeaponModeLineRanged).ValuesChanged, AddressOf LineValuesChanged
+                If c IsNot usrWeaponLine Then c.Dispose()
             End If
         Next
         ' Rows are rebuilt from scratch on every layout pass, so pLines only ever holds the
@@ -189,6 +191,8 @@ Public Class usrDisplayWeaponModesRanged
             Dim fb As Brush = New SolidBrush(SubheadShadeColor)
             Dim fp As Pen = New Pen(SubheadShadeColor, 1)
             .FillRectangle(fb, New RectangleF(pt, sz))
+            fb.Dispose()
+            fp.Dispose()
         End With
     End Sub
 
