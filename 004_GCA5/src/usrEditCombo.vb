@@ -311,6 +311,7 @@ Public Class usrEditCombo
         CenterPoint = New Point(0, itemY)
         sizeI = New Size(itemW, itemH)
         If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
+            If Fore IsNot Brushes.Blue Then Fore.Dispose()
             Fore = New SolidBrush(CharColorProfile.SelectedTraitForeColor)
             brush = New SolidBrush(CharColorProfile.SelectedTraitBackColor)
             pen = New Pen(CharColorProfile.SelectedTraitBorderColor)
@@ -410,7 +411,14 @@ Public Class usrEditCombo
             ' Pure white pixels in the icon are drawn transparent.
             attr.SetColorKey(Color.White, Color.White)
             gr.DrawImage(UseIcon, New Rectangle(CenterPoint.X, CenterPoint.Y, UseIcon.Width, UseIcon.Height), 0, 0, UseIcon.Width, UseIcon.Height, GraphicsUnit.Pixel, attr)
+            attr.Dispose()
         End If
+        If Fore IsNot Brushes.Blue Then Fore.Dispose()
+        brush.Dispose()
+        pen.Dispose()
+        screenstr.Dispose()
+        tmpstr.Dispose()
+        If UseIcon IsNot Nothing Then UseIcon.Dispose()
         e.DrawFocusRectangle()
 
     End Sub
@@ -536,10 +544,17 @@ Public Class usrEditCombo
                         UseIcon = New Bitmap(My.Resources.list_16_wrench)
                 End Select
                 gr.DrawImage(UseIcon, New Rectangle(CenterPoint.X, CenterPoint.Y, UseIcon.Width, UseIcon.Height), 0, 0, UseIcon.Width, UseIcon.Height, GraphicsUnit.Pixel, attr)
+                attr.Dispose()
             End If
         Else
             Dim tmptr As GCATrait = DirectCast(tmpname, GCATrait)
         End If
+        Fore.Dispose()
+        brush.Dispose()
+        pen.Dispose()
+        screenstr.Dispose()
+        tmpstr.Dispose()
+        If UseIcon IsNot Nothing Then UseIcon.Dispose()
         e.DrawFocusRectangle()
 
 
@@ -956,6 +971,9 @@ Public Class usrEditCombo
         NumChoices = Val(MyComboOwner.TagItem("comboattacks"))
 
         pName = MyComboOwner.FullName
+        pTH = False
+        pTBAM = False
+        pWM = False
         If (CLng(Val(DefValue)) And 1) Then
             pTH = True
         End If
