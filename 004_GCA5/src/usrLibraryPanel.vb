@@ -358,11 +358,17 @@ Public Class usrLibraryPanel
 
         If ((e.State And DrawItemState.Selected) = DrawItemState.Selected) Then
             'selected item - simulate focus
+            BrushText.Dispose()
+            BrushBackground.Dispose()
+            PenBorder.Dispose()
             BrushText = New SolidBrush(MyColorProfile.SelectedTraitForeColor)
             BrushBackground = New SolidBrush(MyColorProfile.SelectedTraitBackColor)
             PenBorder = New Pen(MyColorProfile.SelectedTraitBorderColor)
         ElseIf (e.Index / 2.0) <> (e.Index \ 2) Then
             'Not selected - alternate rows
+            BrushText.Dispose()
+            BrushBackground.Dispose()
+            PenBorder.Dispose()
             BrushText = New SolidBrush(MyColorProfile.AltTraitForeColor)
             BrushBackground = New SolidBrush(MyColorProfile.AltTraitBackColor)
             PenBorder = New Pen(MyColorProfile.AltTraitBorderColor)
@@ -385,6 +391,7 @@ Public Class usrLibraryPanel
             modConstants.EngineConfig.WorkingCharacter = frmMain.Sys.CurChar
             SysNeedsFilter = [lib].LibItemNeedsCheck(TL, MissedFilter)
             If Not SysNeedsFilter Then
+                BrushText.Dispose()
                 BrushText = New SolidBrush(Color.FromArgb(UIConfig.HiddenItemTransparencyLevel, MyColorProfile.TraitForeColor))
             End If
         End If
@@ -507,17 +514,23 @@ Public Class usrLibraryPanel
             myAttrBuild.SetColorKey(Color.White, Color.White)
             Select Case TL.BuildIcon
                 Case 3
-                    MyImage = New Bitmap(My.Resources.list_16_stop)
+                    MyImage = My.Resources.list_16_stop
                 Case 2
-                    MyImage = New Bitmap(My.Resources.list_16_wand)
+                    MyImage = My.Resources.list_16_wand
                 Case Else
-                    MyImage = New Bitmap(My.Resources.list_16_wrench)
+                    MyImage = My.Resources.list_16_wrench
             End Select
 
             g.DrawImage(MyImage, New Rectangle(myPoint.X, myPoint.Y, MyImage.Width, MyImage.Height), 0, 0, MyImage.Width, MyImage.Height, GraphicsUnit.Pixel, myAttrBuild)
+            MyImage.Dispose()
         End If
 
         e.DrawFocusRectangle()
+        BrushText.Dispose()
+        BrushBackground.Dispose()
+        PenBorder.Dispose()
+        T1.Dispose()
+        T2.Dispose()
         Exit Sub
 
     End Sub
