@@ -25,6 +25,13 @@ Public Class usrPluginUI
         DisplayBlock.Width = ClientSize.Width
     End Sub
 
+    Private Shared Function SwapImage(ByVal oldImage As Image, ByVal resource As Image) As Image
+        Dim result As New Bitmap(resource)
+        resource.Dispose()
+        If oldImage IsNot Nothing Then oldImage.Dispose()
+        Return result
+    End Function
+
     Private Sub RefreshForm()
         Me.DisplayBlock.Title = Me.MyPlugin.PluginName
         Me.DisplayBlock.Prompt = Me.MyPlugin.PluginDescription
@@ -32,12 +39,12 @@ Public Class usrPluginUI
 
         Me.lblVersion.Text = Me.MyPlugin.PluginVersion
         If Me.MyPlugin.IsDisabled Then
-            Me.lblIsBasicPlugin.Image = New Bitmap(My.Resources.alpha_24_plugin_disabled)
-            Me.lblIsBuiltIn.Image = New Bitmap(My.Resources.alpha_24_pin_disabled)
-            Me.lblIsControl.Image = New Bitmap(My.Resources.alpha_24_flow_left_to_right_breaks_disabled)
-            Me.lblIsExportSheet.Image = New Bitmap(My.Resources.alpha_24_export_disabled)
-            Me.lblIsPrintSheet.Image = New Bitmap(My.Resources.alpha_24_print_disabled)
-            Me.btnEnableDisable.Image = New Bitmap(My.Resources.alpha_16_plus)
+            Me.lblIsBasicPlugin.Image = SwapImage(Me.lblIsBasicPlugin.Image, My.Resources.alpha_24_plugin_disabled)
+            Me.lblIsBuiltIn.Image = SwapImage(Me.lblIsBuiltIn.Image, My.Resources.alpha_24_pin_disabled)
+            Me.lblIsControl.Image = SwapImage(Me.lblIsControl.Image, My.Resources.alpha_24_flow_left_to_right_breaks_disabled)
+            Me.lblIsExportSheet.Image = SwapImage(Me.lblIsExportSheet.Image, My.Resources.alpha_24_export_disabled)
+            Me.lblIsPrintSheet.Image = SwapImage(Me.lblIsPrintSheet.Image, My.Resources.alpha_24_print_disabled)
+            Me.btnEnableDisable.Image = SwapImage(Me.btnEnableDisable.Image, My.Resources.alpha_16_plus)
             Me.btnEnableDisable.Text = "Enable this plugin"
 
             ' Change the styles of the control to look "disabled"
@@ -47,12 +54,12 @@ Public Class usrPluginUI
             Me.DisplayBlock.PromptBackColor = Color.WhiteSmoke
             Me.DisplayBlock.PromptForeColor = Color.Black
         Else
-            Me.lblIsBasicPlugin.Image = New Bitmap(My.Resources.alpha_24_plugin)
-            Me.lblIsBuiltIn.Image = New Bitmap(My.Resources.alpha_24_pin_red)
-            Me.lblIsControl.Image = New Bitmap(My.Resources.alpha_24_flow_left_to_right_breaks)
-            Me.lblIsExportSheet.Image = New Bitmap(My.Resources.alpha_24_export)
-            Me.lblIsPrintSheet.Image = New Bitmap(My.Resources.alpha_24_print)
-            Me.btnEnableDisable.Image = New Bitmap(My.Resources.alpha_16_cross)
+            Me.lblIsBasicPlugin.Image = SwapImage(Me.lblIsBasicPlugin.Image, My.Resources.alpha_24_plugin)
+            Me.lblIsBuiltIn.Image = SwapImage(Me.lblIsBuiltIn.Image, My.Resources.alpha_24_pin_red)
+            Me.lblIsControl.Image = SwapImage(Me.lblIsControl.Image, My.Resources.alpha_24_flow_left_to_right_breaks)
+            Me.lblIsExportSheet.Image = SwapImage(Me.lblIsExportSheet.Image, My.Resources.alpha_24_export)
+            Me.lblIsPrintSheet.Image = SwapImage(Me.lblIsPrintSheet.Image, My.Resources.alpha_24_print)
+            Me.btnEnableDisable.Image = SwapImage(Me.btnEnableDisable.Image, My.Resources.alpha_16_cross)
             Me.btnEnableDisable.Text = "Disable this plugin"
             ' Enabled sheet plugins are drawn green and all others blue; disabled ones use grey
             ' instead.
