@@ -395,7 +395,7 @@ Public Class usrProtectionPart
         Dim TitleHeight As Integer = 16
         Dim StringHeight As Integer = 16
         Dim EndPiece As New RectangleF(0.0F, 0.0F, 0.0F, 0.0F)
-        Dim EndPieceBrush As New SolidBrush(Color.Red)
+        Dim EndPieceBrush As SolidBrush = CType(Brushes.Red, SolidBrush)
         Dim ThereAreOmittedItemsInList As Boolean = False
         Dim WorkingBrush As New SolidBrush(Color.Gray)
         Dim WorkingFront As New SolidBrush(Color.White)
@@ -457,14 +457,23 @@ Public Class usrProtectionPart
         ' Header colour priority is selected, then highlighted, then red for several layers,
         ' otherwise the default header colours.
         If pIsSelected Then
+            m_Brush.Dispose()
+            m_Pen.Dispose()
+            m_BorderBrush.Dispose()
             m_Brush = New SolidBrush(MyColors.SelectedTraitBackColor)
             m_Pen = New Pen(pnlContent.BackColor)
             m_BorderBrush = New SolidBrush(MyColors.SelectedTraitForeColor)
         ElseIf pIsHilited Then
+            m_Brush.Dispose()
+            m_Pen.Dispose()
+            m_BorderBrush.Dispose()
             m_Brush = New SolidBrush(Color.Gold)
             m_Pen = New Pen(pnlContent.BackColor)
             m_BorderBrush = New SolidBrush(Color.White)
         ElseIf MyBodyPart.Layers > 1 Then
+            m_Brush.Dispose()
+            m_Pen.Dispose()
+            m_BorderBrush.Dispose()
             m_Brush = New SolidBrush(Color.Red)
             m_Pen = New Pen(pnlContent.BackColor)
             m_BorderBrush = New SolidBrush(Color.White)
@@ -496,6 +505,7 @@ Public Class usrProtectionPart
             TraitPoint = New Point(m_out_X + 1, top)
             Dim MyImage As Bitmap = GetResourceImage("alpha_16_layers")
             g.DrawImage(MyImage, New Rectangle(TraitPoint.X, TraitPoint.Y, 16, 16), 0, 0, MyImage.Width, MyImage.Height, GraphicsUnit.Pixel, ArmorAttr)
+            ArmorAttr.Dispose()
             Dim SizeLayers As SizeF = g.MeasureString(LayersString, TraitFont, m_out_X, DF)
             Dim FinalBoxSize As Integer = CInt(SizeLayers.Width)
             ' The count is right-aligned against the icon, and its box is filled with the header
@@ -577,6 +587,9 @@ Public Class usrProtectionPart
         Dim ModifiedName As String = MyDR
         StringHeight = DRBoxHeight
 
+        m_Brush.Dispose()
+        m_Pen.Dispose()
+        m_BorderBrush.Dispose()
         m_Brush = New SolidBrush(MyColors.TraitBackColor)
         m_Pen = New Pen(MyColors.TraitBorderColor)
         m_BorderBrush = New SolidBrush(MyColors.TraitForeColor)
@@ -620,6 +633,7 @@ Public Class usrProtectionPart
             g.FillRectangle(EndPieceBrush, TraitRect)
             Dim MyImage As Bitmap = GetResourceImage("alpha_16_physical")
             g.DrawImage(MyImage, New Rectangle(TraitPoint.X, TraitPoint.Y, 16, 16), 0, 0, MyImage.Width, MyImage.Height, GraphicsUnit.Pixel, ArmorAttr)
+            ArmorAttr.Dispose()
         End If
         top = top + StringHeight
 
@@ -630,10 +644,14 @@ Public Class usrProtectionPart
             ' The DB row is anchored to the bottom of the panel rather than placed under DR, so
             ' any leftover height lies between the two rows.
             top = CInt(m_out_Y - StringHeight - 1)
+            m_Pen.Dispose()
             m_Pen = New Pen(MyColors.BorderColor)
             g.DrawLine(m_Pen, m_back_X, top, StringWidth, top)
             top = top + 1
 
+            m_Brush.Dispose()
+            m_Pen.Dispose()
+            m_BorderBrush.Dispose()
             m_Brush = New SolidBrush(MyColors.AltTraitBackColor)
             m_Pen = New Pen(MyColors.AltTraitBorderColor)
             m_BorderBrush = New SolidBrush(MyColors.AltTraitForeColor)
@@ -674,9 +692,17 @@ Public Class usrProtectionPart
                 g.FillRectangle(EndPieceBrush, TraitRect)
                 Dim MyImage As Bitmap = GetResourceImage("alpha_16_deflect")
                 g.DrawImage(MyImage, New Rectangle(TraitPoint.X, TraitPoint.Y, 16, 16), 0, 0, MyImage.Width, MyImage.Height, GraphicsUnit.Pixel, ArmorAttr)
+                ArmorAttr.Dispose()
             End If
             top = top + StringHeight
         End If
+        m_Brush.Dispose()
+        m_Pen.Dispose()
+        m_BorderBrush.Dispose()
+        WorkingBrush.Dispose()
+        WorkingFront.Dispose()
+        DF.Dispose()
+        DFS.Dispose()
     End Sub
     ''' <summary>
     ''' Builds the title with the suffix the layer and unstacked flags call for, "(nL)", "(nL-s)" or
