@@ -41,8 +41,8 @@ Public Class usrScoreDisplayBuilder
         If Loading Then Return
         If radioBuildScore.Checked Then
             BuildScore = True
-            ' Switching into build mode always starts with the score included.
-            IncludeScore = True
+            ' Switching into build mode takes the score setting from the checkbox.
+            IncludeScore = Not chkDoNotIncludeScore.Checked
         Else
             BuildScore = False
         End If
@@ -84,8 +84,8 @@ Public Class usrScoreDisplayBuilder
     Public Sub BuildDisplay()
         If pItem Is Nothing Then Return
         ' Loading stops the CheckedChanged handlers from firing RefreshDisplay while the controls
-        ' are set from the item. Without it, radioBuildScore's handler would force IncludeScore to
-        ' True before the formula is read.
+        ' are set from the item. Without it, radioBuildScore's handler would take IncludeScore from
+        ' the checkbox before the formula is read.
         Loading = True
         If pItem.TagItem("displayscoreformula") = "" Then
             BuildScore = False
