@@ -124,5 +124,6 @@ Public Class usrSheetOptionCaption
             g.Clear(MyOption.DisplayFormat.CaptionLocalBackColor)
         End If
         g.DrawString(PromptText, lblPrompt.Font, labelbrush, New RectangleF(New PointF(0, 0), New SizeF(CSng(lblPrompt.Width), gsize.Height)), tf)
+        labelbrush.Dispose()
     End Sub
 End Class
