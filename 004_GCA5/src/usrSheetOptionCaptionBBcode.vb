@@ -63,7 +63,7 @@ Public Class usrSheetOptionCaptionBBcode
     ''' </summary>
     Private Sub SetHeight()
         RefreshDisplay()
-        Me.ClientSize = New Size((ClientSize.Width), lblPrompt.Height)
+        Me.ClientSize = New Size((ClientSize.Width), lblPrompt.Height + Me.Padding.Vertical)
     End Sub
 
     ''' <summary>
