@@ -119,5 +119,6 @@ Public Class usrSheetOptionColor
         ' the height SetHeight measured.
         g.Clear(lblPrompt.BackColor)
         g.DrawString(MyOption.UserPrompt, lblPrompt.Font, labelbrush, New RectangleF(New PointF(0, 0), New SizeF(CSng(lblPrompt.Width), gsize.Height)), tf)
+        labelbrush.Dispose()
     End Sub
 End Class
