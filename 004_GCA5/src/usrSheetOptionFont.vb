@@ -47,6 +47,7 @@ Public Class usrSheetOptionFont
             Notify("The font selection dialog is a standard Microsoft dialog. Unfortunately, Microsoft has seen fit to display, and allow you to choose, fonts that do not actually satisfy the dialog's own requirements. Therefore, some fonts, such as the one you just chose, are not actually capable of being returned to the requesting program. As a result, it's not possible to know what font you just chose. The font selection for this option was set to 10pt Arial instead.", Priority.Normal)
             MyOption.Value = New Font("Arial", 10)
         End Try
+        FontChooser.Dispose()
         ' This runs on every path, including Cancel, so listeners are notified even when the value
         ' did not change.
         RefreshDisplay()
@@ -134,6 +135,7 @@ Public Class usrSheetOptionFont
             .Clear(lblPrompt.BackColor)
             Dim oSize As SizeF = .MeasureString(MyOption.UserPrompt, lblPrompt.Font, lblPrompt.Width, tf)
             .DrawString(MyOption.UserPrompt, lblPrompt.Font, oTextBrush, New RectangleF(New PointF(0, 0), New SizeF(CType(lblPrompt.Width, Single), oSize.Height)), tf)
+            oTextBrush.Dispose()
         End With
 
     End Sub
