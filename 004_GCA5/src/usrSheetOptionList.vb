@@ -153,6 +153,7 @@ Public Class usrSheetOptionList
 
         Dim rct As New RectangleF(New PointF(0, 0), New SizeF(CType(lblPrompt.Width, Single), size.Height))
         g.DrawString(MyOption.UserPrompt, lblPrompt.Font, br1, rct, tf)
+        br1.Dispose()
     End Sub
     ''' <summary>
     ''' Read when SheetOption is assigned, so set this first. Changing it later leaves the list
