@@ -145,6 +145,7 @@ Public Class usrSheetOptionListArray
         Dim rct As New Drawing.RectangleF(New Drawing.PointF(0, 0), _
                                           New Drawing.SizeF(lblPrompt.Width, Tsize.Height))
         G.DrawString(MyOption.UserPrompt, lblPrompt.Font, B, rct, tf)
+        B.Dispose()
     End Sub
 
     Private Sub btnGeneralAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGeneralAll.Click
