@@ -87,7 +87,7 @@ Public Class usrSheetOptionListFlag
         CheckedList.BeginUpdate()
         CheckedList.Items.Clear()
         For i As Integer = 0 To UBound(MyOption.List)
-            If i > 64 Then Exit For
+            If i > 63 Then Exit For
             ' Item i maps to bit 2^i, e.g. item 3 is 8.
             FlagValues(i) = (2 ^ i)
             If (MyCurValue And FlagValues(i)) Then
@@ -157,6 +157,7 @@ Public Class usrSheetOptionListFlag
             .DrawString(Me.MyOption.UserPrompt, _
                                 lblPrompt.Font, mybs, New RectangleF(New PointF(0, 0), New SizeF(lblPrompt.Width, r.Height)), tf)
         End With
+        mybs.Dispose()
     End Sub
 
     Public Sub New()
@@ -186,7 +187,7 @@ Public Class usrSheetOptionListFlag
         CheckedList.BeginUpdate()
         CheckedList.Items.Clear()
         For i As Integer = 0 To UBound(MyOption.List)
-            If i > 64 Then Exit For
+            If i > 63 Then Exit For
             FlagValues(i) = (2 ^ i)
             Flags(i) = True
             MyCurValue += FlagValues(i)
@@ -209,7 +210,7 @@ Public Class usrSheetOptionListFlag
         CheckedList.BeginUpdate()
         CheckedList.Items.Clear()
         For i As Integer = 0 To UBound(MyOption.List)
-            If i > 64 Then Exit For
+            If i > 63 Then Exit For
             FlagValues(i) = (2 ^ i)
             Flags(i) = False
             CheckedList.Items.Add(MyOption.List(i), Flags(i))
