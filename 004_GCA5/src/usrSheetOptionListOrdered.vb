@@ -229,6 +229,7 @@ Public Class usrSheetOptionListOrdered
         ' Draws UserPrompt in the DisplayFormat colour rather than the label's own Text and
         ' ForeColor.
         g.DrawString(MyOption.UserPrompt, lblPrompt.Font, bstr, LblRect, tf)
+        bstr.Dispose()
 
 
     End Sub
