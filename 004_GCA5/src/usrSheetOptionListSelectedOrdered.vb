@@ -165,8 +165,8 @@ Public Class usrSheetOptionListSelectedOrdered
         Dim esf As New StringFormat
         Dim CountWidth As Integer
 
-        If e.Index = -1 Then Exit Sub
-        If e.Index > lstSystem.Items.Count - 1 Then Exit Sub
+        If e.Index = -1 Then sf.Dispose() : esf.Dispose() : Exit Sub
+        If e.Index > lstSystem.Items.Count - 1 Then sf.Dispose() : esf.Dispose() : Exit Sub
 
         sf.Alignment = StringAlignment.Near
         sf.LineAlignment = StringAlignment.Center
@@ -185,9 +185,11 @@ Public Class usrSheetOptionListSelectedOrdered
         Dim MySize As New SizeF(Width, Height)
 
         If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
+            Fg.Dispose() : Bg.Dispose()
             Fg = SystemBrushes.HighlightText
             Bg = SystemBrushes.Highlight
         ElseIf e.Index Mod 2 = 0 Then
+            Fg.Dispose() : Bg.Dispose()
             Fg = New SolidBrush(lstSystem.ForeColor)
             Bg = New SolidBrush(Color.WhiteSmoke)
         End If
@@ -196,6 +198,8 @@ Public Class usrSheetOptionListSelectedOrdered
 
         g.FillRectangle(Bg, New RectangleF(MyStartPoint, MySize))
         g.DrawRectangle(Bord, MyStartPoint.X, MyStartPoint.Y, MySize.Width - Bord.Width, MySize.Height - Bord.Width)
+        Bord.Dispose()
+        If (e.State And DrawItemState.Selected) <> DrawItemState.Selected Then Bg.Dispose()
 
         Dim s As SizeF = g.MeasureString("...", lstSystem.Font)
         EllipseWidth = Int(s.Width) + 1
@@ -233,6 +237,8 @@ Public Class usrSheetOptionListSelectedOrdered
                 g.DrawString("X", lstSystem.Font, Fg, New RectangleF(MyStartPoint, MySize), sf)
             End If
         End If
+        If (e.State And DrawItemState.Selected) <> DrawItemState.Selected Then Fg.Dispose()
+        sf.Dispose() : esf.Dispose()
         e.DrawFocusRectangle()
     End Sub
 
@@ -482,8 +488,8 @@ Public Class usrSheetOptionListSelectedOrdered
         Dim sf As New StringFormat
         Dim esf As New StringFormat
 
-        If e.Index = -1 Then Exit Sub
-        If e.Index > lstUser.Items.Count - 1 Then Exit Sub
+        If e.Index = -1 Then sf.Dispose() : esf.Dispose() : Exit Sub
+        If e.Index > lstUser.Items.Count - 1 Then sf.Dispose() : esf.Dispose() : Exit Sub
 
         sf.Alignment = StringAlignment.Near
         sf.LineAlignment = StringAlignment.Center
@@ -502,9 +508,11 @@ Public Class usrSheetOptionListSelectedOrdered
         Dim MySize As New SizeF(Width, Height)
 
         If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
+            Fg.Dispose() : Bg.Dispose()
             Fg = SystemBrushes.HighlightText
             Bg = SystemBrushes.Highlight
         ElseIf e.Index Mod 2 = 0 Then
+            Fg.Dispose() : Bg.Dispose()
             Fg = New SolidBrush(lstUser.ForeColor)
             Bg = New SolidBrush(Color.WhiteSmoke)
         End If
@@ -513,6 +521,8 @@ Public Class usrSheetOptionListSelectedOrdered
 
         g.FillRectangle(Bg, New RectangleF(MyStartPoint, MySize))
         g.DrawRectangle(Bord, MyStartPoint.X, MyStartPoint.Y, MySize.Width - Bord.Width, MySize.Height - Bord.Width)
+        Bord.Dispose()
+        If (e.State And DrawItemState.Selected) <> DrawItemState.Selected Then Bg.Dispose()
 
         Dim s As SizeF = g.MeasureString("...", lstUser.Font)
         EllipseWidth = Int(s.Width) + 1
@@ -551,6 +561,8 @@ Public Class usrSheetOptionListSelectedOrdered
             g.FillRectangle(Bg, New RectangleF(MyStartPoint, MySize))
         End If
 
+        If (e.State And DrawItemState.Selected) <> DrawItemState.Selected Then Fg.Dispose()
+        sf.Dispose() : esf.Dispose()
         e.DrawFocusRectangle()
     End Sub
 
@@ -786,7 +798,7 @@ Public Class usrSheetOptionListSelectedOrdered
                     CurrentSled = New Sled()
                     CurrentSled.Text = MyUserList(i)
                     lstUser.Items.Add(CurrentSled)
-                    lstUser.SetSelected(i, MyUserListSelected(i))
+                    lstUser.SetSelected(lstUser.Items.Count - 1, MyUserListSelected(i))
                     ' Top is the pixel offset from the top of the whole list, not of the visible
                     ' area: with ItemHeight 13 the third item gets Top 26.
                     CurrentSled.Top = myTop
