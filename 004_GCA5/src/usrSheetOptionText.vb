@@ -111,5 +111,6 @@ Public Class usrSheetOptionText
         Dim rect As New Drawing.RectangleF(New Drawing.PointF(0, 0), New Drawing.SizeF(lblPrompt.Width, textbounds.Height))
 
         g.DrawString(MyOption.UserPrompt, lblPrompt.Font, BackColorBrush, rect, tf)
+        BackColorBrush.Dispose()
     End Sub
 End Class
