@@ -89,6 +89,9 @@ Public Class usrSheetOptionsPanel
       ' Layout is held until every editor has been added, so the flow panel arranges the whole
       ' list once at ResumeLayout rather than after each Add.
       pnlOptions.SuspendLayout()
+      For i As Integer = pnlOptions.Controls.Count - 1 To 0 Step -1
+        pnlOptions.Controls(i).Dispose()
+      Next
       pnlOptions.Controls.Clear()
 
       CurrentTop = 0
