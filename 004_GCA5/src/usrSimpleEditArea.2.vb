@@ -142,10 +142,16 @@ Partial Public Class usrSimpleEditArea
         myPen = New Pen(MyColorProfile.TraitBorderColor)
 
         If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
+            myForeBrush.Dispose()
+            myBackBrush.Dispose()
+            myPen.Dispose()
             myForeBrush = New SolidBrush(MyColorProfile.SelectedTraitForeColor)
             myBackBrush = New SolidBrush(MyColorProfile.SelectedTraitBackColor)
             myPen = New Pen(MyColorProfile.SelectedTraitBorderColor)
         ElseIf e.Index / 2 <> e.Index \ 2 Then
+            myForeBrush.Dispose()
+            myBackBrush.Dispose()
+            myPen.Dispose()
             myForeBrush = New SolidBrush(MyColorProfile.AltTraitForeColor)
             myBackBrush = New SolidBrush(MyColorProfile.AltTraitBackColor)
             myPen = New Pen(MyColorProfile.AltTraitBorderColor)
@@ -217,6 +223,11 @@ Partial Public Class usrSimpleEditArea
         Next
 
         e.DrawFocusRectangle()
+        myForeBrush.Dispose()
+        myBackBrush.Dispose()
+        myPen.Dispose()
+        sf.Dispose()
+        sfLeft.Dispose()
     End Sub
 
 
