@@ -2497,7 +2497,7 @@ Public Class frmMain
                 posit = InStr(operation, "[TO]")
                 If posit > 0 Then
                     source = Mid(operation, 1, posit - 1).Trim
-                    dest = Mid(operation, posit + 5).Trim
+                    dest = Mid(operation, posit + 4).Trim
                     Try
                         My.Computer.FileSystem.CopyFile(source, dest, True)
                     Catch ex As Exception
