@@ -54,21 +54,23 @@ Public Class PackageUpdaterSettings
 
         ' Parse the file.
         Try
-            ' Parse errors are shown in a message box and in the log, and the function still
-            ' returns True. Only a missing file returns False. Anything read before the error
-            ' stays loaded.
+            ' Parse errors are shown in a message box and in the log, and return False. Anything
+            ' read before the error stays loaded.
             Using Reader2 As XmlReader = XmlReader.Create(FileToOpen, settings)
                 XMLRead(Reader2)
             End Using
         Catch e As XmlSchemaException
             MsgBox("FileLoad: XMLSchemaException: " & Err.Number & ": " & e.Message & vbCrLf & " Line: " & e.LineNumber & vbCrLf & "Stack Trace: " & vbCrLf & e.StackTrace)
             Notify("FileLoad: XMLSchemaException: " & Err.Number & ": " & e.Message & vbCrLf & " Line: " & e.LineNumber & vbCrLf & "Stack Trace: " & vbCrLf & e.StackTrace, Priority.None, True)
+            Return False
         Catch e As XmlException
             MsgBox("FileLoad: XML.Exception: " & Err.Number & ": " & e.Message & vbCrLf & " Line: " & e.LineNumber & vbCrLf & "Stack Trace: " & vbCrLf & e.StackTrace)
             Notify("FileLoad: XML.Exception: " & Err.Number & ": " & e.Message & vbCrLf & " Line: " & e.LineNumber & vbCrLf & "Stack Trace: " & vbCrLf & e.StackTrace, Priority.None, True)
+            Return False
         Catch e As Exception
             MsgBox("FileLoad: " & Err.Number & ": " & e.Message & vbCrLf & "Stack Trace: " & vbCrLf & e.StackTrace)
             Notify("FileLoad: " & Err.Number & ": " & e.Message & vbCrLf & "Stack Trace: " & vbCrLf & e.StackTrace, Priority.None, True)
+            Return False
         End Try
         Return True
 
