@@ -290,11 +290,6 @@ Public Class MiserBBCodeLabel
         ' Add one extra pixel because otherwise the height sometimes is off by one.
         MyCalcedHeight = CInt(bb.MeasuredHeight) + 1
         ' Example: a measured 27.6 rounds to 28, and the extra pixel makes 29.
-        If Me.BorderStyle <> System.Windows.Forms.BorderStyle.None Then
-            ' For sizing purposes we have to consider the original height of the control,
-            ' accounting for the border, to allow for enough space to display it.
-            MyCalcedHeight = MyCalcedHeight + Me.Size.Height - Me.ClientSize.Height
-        End If
         ' Save the baseline from the last font used.
         MyBaseline = bb.Baseline(Me.Font) + 1
         ScreenGraphics.Dispose()
