@@ -57,6 +57,17 @@ Public Class CleanerTests
     End Sub
 
     <Fact>
+    Public Sub FolderGoneSinceTheRefreshIsShownAsGone()
+        Dim data = TempDir()
+        Using f = OpenOn(data & "-gone", data)
+            Directory.Delete(data, True)
+            Answer("Yes")
+            CType(Find(f, "btnCleanProgramData"), Button).PerformClick()
+            Assert.Equal("This folder does NOT exist.", Find(f, "lblProgramDataExists").Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub KeepsProgramDataUnlessAnsweredYes()
         Dim data = TempDir()
         Using f = OpenOn(TempDir(), data)
