@@ -260,6 +260,18 @@ Public Class PackageUpdaterTests
     End Sub
 
     <Fact>
+    Public Sub FileMovedToAnEarlierPackageIsNotRemoved()
+        Dim Args() As String = {Serve("", "Package Updater", "Core", "Extras")}
+        File.WriteAllText(Path.Combine(Folder("program"), "core.txt"), "core v1" & vbLf)
+        Directory.CreateDirectory(Path.Combine(Folder("data"), "installedpackages", "Extras"))
+        File.WriteAllText(Path.Combine(Folder("data"), "installedpackages", "Extras", "manifest.xml"),
+            "<package><name>Extras</name><optional>True</optional><actionitem><genericfile>[Install Folder]\core.txt</genericfile></actionitem></package>")
+        RunUpdater(Args, {Sub(Main) Main.btnOkay.PerformClick(), AddressOf ClickExit})
+        Assert.Equal("extra v1" & vbLf, File.ReadAllText(Path.Combine(Folder("program"), "extras", "extra.txt")))
+        Assert.Equal("core v1" & vbLf, File.ReadAllText(Path.Combine(Folder("program"), "core.txt")))
+    End Sub
+
+    <Fact>
     Public Sub CredentialIsAskedSentAndTheChoiceKept()
         Dim Prefs As String = ""
         RunUpdater({Serve("member:secret", "Package Updater", "Members")}, {
