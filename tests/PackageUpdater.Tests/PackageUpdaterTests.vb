@@ -317,6 +317,15 @@ Public Class PackageUpdaterTests
     End Sub
 
     <Fact>
+    Public Sub InstructionsWithoutCallerStillCompare()
+        Dim Args() As String = {Serve("", "Package Updater", "Core")}
+        Dim Instructions As XElement = XElement.Load(Folder("instructions.xml"))
+        Instructions.Element("caller").Remove()
+        Instructions.Save(Folder("instructions.xml"))
+        RunUpdater(Args, {Sub(Main) Assert.Equal("1 file to update.", Block(Main.pnlPackages, "Core").lblInstalled.Text), AddressOf ClickExit})
+    End Sub
+
+    <Fact>
     Public Sub UnreachableServerShowsNotFound()
         Dim Args() As String = {Serve("")}
         Server.Kill() : Server.WaitForExit() : Server = Nothing
