@@ -87,6 +87,19 @@ Public Class StartTests
         W.Run(Sub() F.toolbitCompactMode.PerformClick())
     End Sub
 
+    <Fact>
+    Public Sub ProtectionBoxShowsItsNoArmorRowAndTakesTheMouseWithNoCharacter()
+        ' A new character wears nothing: the armor list holds the row that says so, a row high.
+        Dim Shown = W.Run(Function()
+                              W.Form.CharacterNew(False)
+                              Dim L = W.Form.flowUnified.Controls.OfType(Of GCA5.BoxProtectionShell_Plugin).First.usrProtectionBox.lstArmor
+                              Return L.Items.Count & " row, " & (L.ClientSize.Height > 0)
+                          End Function)
+        Assert.Equal("1 row, True", Shown)
+        ' With no character, as before one is opened, the mouse moves over the box.
+        W.Run(Sub() GetType(Control).GetMethod("OnMouseMove", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(New GCA5.BoxProtection, {New MouseEventArgs(MouseButtons.None, 0, 5, 5, 0)}))
+    End Sub
+
     Private Function All(ByVal C As Control) As IEnumerable(Of Control)
         Return C.Controls.Cast(Of Control)().SelectMany(Function(k) {k}.Concat(All(k)))
     End Function
