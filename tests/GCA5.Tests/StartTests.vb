@@ -100,6 +100,18 @@ Public Class StartTests
         W.Run(Sub() GetType(Control).GetMethod("OnMouseMove", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(New GCA5.BoxProtection, {New MouseEventArgs(MouseButtons.None, 0, 5, 5, 0)}))
     End Sub
 
+    <Fact>
+    Public Sub HiddenSystemColorsExplainerIsSavedAndReadBack()
+        Dim Prefs = CType(W.Value("MyUserSettings"), SettingsManager), Read As New GCA5.ConfigUI
+        W.Run(Sub()
+                  GCA5.UIConfig.HideSystemColorsExplainer = True
+                  GCA5.UIConfig.SaveSettings("DisplayConfig", Prefs)
+                  GCA5.UIConfig.HideSystemColorsExplainer = False
+                  Read.ReadSettings("DisplayConfig", Prefs)
+              End Sub)
+        Assert.True(Read.HideSystemColorsExplainer)
+    End Sub
+
     Private Function All(ByVal C As Control) As IEnumerable(Of Control)
         Return C.Controls.Cast(Of Control)().SelectMany(Function(k) {k}.Concat(All(k)))
     End Function
