@@ -202,7 +202,7 @@ Public Class PartyConsoleAttributesBlock2Col
             ThisText = ""
             ' A non-empty bonuslist means the trait counts; its syslevels are shown with a sign,
             ' e.g. -2 and 3 give "-2/+3".
-            If ThisTrait.TagItem("bonuslist") <> "" Then
+            If ThisTrait IsNot Nothing AndAlso ThisTrait.TagItem("bonuslist") <> "" Then
                 ThisNumber = CInt(ThisTrait.TagItem("syslevels"))
                 If ThisNumber >= 0 Then
                     ThisText = ThisText & "+" & ThisNumber
@@ -215,7 +215,7 @@ Public Class PartyConsoleAttributesBlock2Col
 
             ThisTraitName = "Appealing"
             ThisTrait = MyChar.ItemByNameAndExt(ThisTraitName, 1, 0)
-            If ThisTrait.TagItem("bonuslist") <> "" Then
+            If ThisTrait IsNot Nothing AndAlso ThisTrait.TagItem("bonuslist") <> "" Then
                 ThisNumber = CInt(ThisTrait.TagItem("syslevels"))
                 If ThisNumber >= 0 Then
                     ThisText = ThisText & "/" & "+" & ThisNumber
