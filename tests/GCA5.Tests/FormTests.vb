@@ -178,6 +178,18 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub RandomChoiceByCostPicksUntilTheCostIsMet()
+        ' At least one pick and at least 10 points, from items of 5 points each.
+        Dim Items As New Collection
+        For Each Name In {"A", "B", "C", "D"}
+            Items.Add(New ChooseListItem With {.Name = Name, .DisplayName = Name, .Cost = 5})
+        Next
+        Dim O As New DialogOptions_Choose With {.DoRandom = True, .SelectByNumberOrByCost = 2, .MinNumber = 1, .MinCost = 10, .ListItems = Items}
+        W.Run(Sub() W.Form.Dialog_MultiChoice(Sys.CurChar, O))
+        Assert.True(Items.Cast(Of ChooseListItem).Where(Function(i) i.Selected).Sum(Function(i) i.Cost) >= 10)
+    End Sub
+
+    <Fact>
     Public Sub LibraryNotFoundAsksForAnotherLibrary()
         Dim Needed As New LibraryNeededOptions With {.Message = "Not found", .OptionsFlag = 6}
         Drive(Of frmCharLibNotFound)(Sub() W.Form.Library_MismatchedLibrary(Needed), Sub(F)
