@@ -295,4 +295,22 @@ Public Class FormTests
         W.Run(Sub() F.ZoomFormNormal())
         Assert.Equal(Before, Sizes())
     End Sub
+    <Fact>
+    Public Sub DuplicateCardKeepsHistoryWhenClearHistoryIsUnticked()
+        Dim F = W.Form, Cards = Function() F.partyDisplay.flowConsole.Controls.OfType(Of PartyConsoleCharacterBlock)
+        W.Run(Sub() F.toolbitConsoleMode.PerformClick())
+        Dim Card = W.Run(Function() Cards().First.ConsoleBlockData)
+        W.Run(Sub() Card.ApplyAdjustment(New GMConsoleAdjustment With {.HPminus = -2}))
+        Drive(Of frmDuplicatePartyCard)(Sub() Cards().First.DuplicateThisCardToolStripMenuItem.PerformClick(),
+                                        Sub(D)
+                                            D.chkClearHistory.Checked = False
+                                            D.btnOK.PerformClick()
+                                        End Sub)
+        Dim Copy = W.Run(Function() Cards().Single(Function(c) c.ConsoleBlockData.IsDuplicate).ConsoleBlockData)
+        W.Run(Sub()
+                  CType(W.Value("MyConsoleManager"), GMConsoleManager).RemoveCard(Copy)
+                  Card.ResetAdjustments()
+              End Sub)
+        Assert.Equal({-2}, Copy.Adjustments.Cast(Of GMConsoleAdjustment).Select(Function(a) a.HPminus))
+    End Sub
 End Class
