@@ -158,6 +158,21 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub OptionsSaveWithTheUpdatePeriodCleared()
+        Dim Config = CType(W.Value("EngineConfig"), ConfigEngine), Period = Config.CheckForUpdatesPeriod
+        Try
+            ' An empty period is 0, "never check".
+            Drive(Of frmOptions)(AddressOf W.Form.ShowOptions, Sub(F)
+                                                                   F.txtCheckForUpdatesPeriod.Text = ""
+                                                                   F.btnOK.PerformClick()
+                                                               End Sub)
+            Assert.Equal(0, Config.CheckForUpdatesPeriod)
+        Finally
+            Config.CheckForUpdatesPeriod = Period
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub RandomizedTemplateMakesCharacters()
         Dim Pick = Sub(F As frmRandomChar)
                        F.lstTemplates.SelectedIndex = F.lstTemplates.FindStringExact("Random Scout")
