@@ -152,9 +152,10 @@ Public Class MenuTests
         Assert.Contains("Printed", IO.File.ReadAllText(W.Folder & "docs/Printed export.txt"))
         W.DialogAction = Sub(f) f.DialogResult = DialogResult.Cancel
         AddAndSelect("Alertness", TraitTypes.Advantage)
-        ' Exit asks about the changed character; the dialog's Cancel keeps the window and the character.
-        Dim Count = W.Run(Function() Sys.Characters.Count)
+        ' Exit asks once about the changed character; the dialog's Cancel keeps the window and the character.
+        Dim Count = W.Run(Function() Sys.Characters.Count), Asked = W.Run(Function() W.Dialogs.Count)
         Assert.Contains("|Save changes?|", Click("menuFileExit"))
+        Assert.Single(W.Run(Function() W.Dialogs.Skip(Asked).ToList))
         Assert.True(W.Run(Function() W.Form.Visible))
         Assert.Equal(Count, W.Run(Function() Sys.Characters.Count))
     End Sub
