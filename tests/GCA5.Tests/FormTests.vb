@@ -173,6 +173,19 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub NotesBoldOnTextOfTwoFonts()
+        ' Text in two fonts has no one SelectionFont: Bold leaves it as it is.
+        Drive(Of frmNotes)(AddressOf W.Form.ShowDescription, Sub(F)
+                                                                 F.rtfDescription.Text = "plain bold"
+                                                                 F.rtfDescription.Select(6, 4)
+                                                                 F.rtfDescription.SelectionFont = New Font(F.rtfDescription.Font, FontStyle.Bold)
+                                                                 F.rtfDescription.Select(0, 10)
+                                                                 F.toolbitBold.PerformClick()
+                                                                 F.btnCancel.PerformClick()
+                                                             End Sub)
+    End Sub
+
+    <Fact>
     Public Sub RandomizedTemplateMakesCharacters()
         Dim Pick = Sub(F As frmRandomChar)
                        F.lstTemplates.SelectedIndex = F.lstTemplates.FindStringExact("Random Scout")
