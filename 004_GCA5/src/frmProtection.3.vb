@@ -311,7 +311,7 @@ Partial Public Class frmProtection
             IconColY = (ItemHeight - 24) \ 2
         End If
 
-        TextRect = New Point(0, ItemTop)
+        TextRect = New Point(0, ItemTop + IconColY)
         im_att = New ImageAttributes
 
         ' Magenta pixels in the checkbox bitmaps are made transparent so the row colour shows
