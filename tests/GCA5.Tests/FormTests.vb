@@ -261,6 +261,32 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub PartyLogPostsOnlyValidPointsAndWarnsOfAChangeAfterPosting()
+        ' Typed into a box and left, as a user does.
+        Dim Leave = Sub(B As TextBox, Text As String)
+                        B.Text = Text
+                        B.Modified = True
+                        GetType(Control).GetMethod("OnValidated", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(B, {EventArgs.Empty})
+                    End Sub
+        Dim CanPost = True, Shown = W.Run(Function() W.Dialogs.Count)
+        ' The "Not Saved" question on closing is answered Yes: close anyway.
+        W.DialogAction = Sub(F) F.DialogResult = DialogResult.Yes
+        Drive(Of frmPartyLog)(AddressOf W.Form.ShowPartyLog,
+                              Sub(F)
+                                  Leave(F.txtPoints, "x")
+                                  Leave(F.txtMoney, "0")
+                                  CanPost = F.btnAdd.Enabled
+                                  Leave(F.txtPoints, "0")
+                                  F.btnAdd.PerformClick()
+                                  Leave(F.txtPoints, "2")
+                                  F.btnOK.PerformClick()
+                              End Sub)
+        W.DialogAction = Sub(F) F.DialogResult = DialogResult.Cancel
+        Assert.False(CanPost)
+        Assert.Contains("Not Saved", W.Run(Function() W.Dialogs.Skip(Shown).ToList))
+    End Sub
+
+    <Fact>
     Public Sub CreditsShowTheProgramsCredits()
         Dim Text = ""
         Drive(Of frmCredits)(Sub() W.Form.menuHelpCredits.PerformClick(), Sub(F)
