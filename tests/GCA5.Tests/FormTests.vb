@@ -287,6 +287,27 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub DeletedTransformGivesItsTraitsBackToTheUnassignedOne()
+        W.Run(Sub() W.Form.CharacterNew())
+        Dim T = AddTrait("Alertness", TraitTypes.Advantages), Before = "", After = ""
+        W.Run(Sub() Sys.CurChar.Transforms.CreateTransform("Beast").AddItem(T))
+        ' "Delete Transform" is answered Yes.
+        W.DialogAction = Sub(F) F.DialogResult = DialogResult.Yes
+        Drive(Of frmTransform)(AddressOf W.Form.ShowTransforms,
+                               Sub(F)
+                                   ' The unassigned column's header: "Points: " and the total of the traits in no transform.
+                                   Dim Unassigned = Function() F.flexGrid(2, F.flexGrid.Cols(AllUnassignedItemsText).SafeIndex)
+                                   Before = Unassigned()
+                                   F.flexGrid.Col = F.flexGrid.Cols("Beast").SafeIndex
+                                   F.btnDelete.PerformClick()
+                                   After = Unassigned()
+                                   F.btnCancel.PerformClick()
+                               End Sub)
+        W.DialogAction = Sub(F) F.DialogResult = DialogResult.Cancel
+        Assert.Equal("Points: " & (Val(Before.Substring(8)) + T.Points), After)
+    End Sub
+
+    <Fact>
     Public Sub CreditsShowTheProgramsCredits()
         Dim Text = ""
         Drive(Of frmCredits)(Sub() W.Form.menuHelpCredits.PerformClick(), Sub(F)
