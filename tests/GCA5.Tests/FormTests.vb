@@ -67,6 +67,26 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub TwoAppliedModifiersStaySelectedWhenIncremented()
+        Dim T = AddTrait("Alertness", TraitTypes.Advantages), S As New SortedTraitCollection
+        S.Add(T)
+        Dim Selected = 0
+        Drive(Of frmMods)(Sub() W.Form.EditMods(S),
+                          Sub(F)
+                              Dim L = F.tabItems.TabPages(0).Controls.OfType(Of usrClassicModLists).First
+                              For Each N In {"Extended", "Reliable"}
+                                  L.lstSysList.SelectedItem = L.lstSysList.Items.Cast(Of GCAModifier).First(Function(m) m.Name = N)
+                                  L.btnAdd.PerformClick()
+                              Next
+                              L.lstCharList.SetSelected(0, True) : L.lstCharList.SetSelected(1, True)
+                              L.usrEditButtons.btnIncrement.PerformClick()
+                              Selected = L.lstCharList.SelectedItems.Count
+                              F.btnOK.PerformClick()
+                          End Sub)
+        Assert.Equal(2, Selected)
+    End Sub
+
+    <Fact>
     Public Sub CharacterDialogsEditWhatIsSavedAndReloadedWithTheCharacter()
         Drive(Of frmCharTags)(Sub() W.Form.ShowCharacterTags(), Sub(F)
                                                                     F.gridTags.Rows.Add("mytag", "tag value")
