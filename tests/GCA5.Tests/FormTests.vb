@@ -87,6 +87,32 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub BookOffsetTypedInOptionsPDFsTakesWholeNumbersOnly()
+        Dim Shown = "", Before = W.DialogAction
+        W.Run(Sub() GCA5Engine.modConstants.BookCodes.Add("T", New BookRef With {.Name = "Test Book", .Code = "T"}))
+        ' Options → PDFs: the offset box of the book is typed into, as a user edits it.
+        W.DialogAction = Sub(F)
+                             If TypeOf F Is frmOptions Then CType(F, frmOptions).btnPDFs.PerformClick()
+                             If TypeOf F Is frmPDFs Then
+                                 Dim B = CType(F, frmPDFs).flowBooks.Controls.OfType(Of usrBookRef).First
+                                 For Each Typed In {"", "-", "-2", "99999999999"}
+                                     B.txtOffset.Text = Typed
+                                     Shown &= B.txtOffset.Text & "=" & B.Book.Offset & " "
+                                 Next
+                             End If
+                             Before(F)
+                         End Sub
+        Try
+            W.Run(Sub() W.Form.ShowOptions())
+        Finally
+            W.DialogAction = Before
+            W.Run(Sub() GCA5Engine.modConstants.BookCodes.Remove("T"))
+        End Try
+        Assert.Empty(W.Errors)
+        Assert.Equal("=0 -=0 -2=-2 99999999999=-2 ", Shown)
+    End Sub
+
+    <Fact>
     Public Sub CharacterDialogsEditWhatIsSavedAndReloadedWithTheCharacter()
         Drive(Of frmCharTags)(Sub() W.Form.ShowCharacterTags(), Sub(F)
                                                                     F.gridTags.Rows.Add("mytag", "tag value")
