@@ -63,6 +63,30 @@ Public Class EditDialogTests
     End Sub
 
     <Fact>
+    Public Sub AdvancedEditorCopiesNoRowAndPastesAPartialCopyWithoutError()
+        Dim Pasted = True, Before = W.DialogAction
+        ' Advanced...: with no row selected, Copy Tags; then Paste Tags of a copy cut short.
+        W.DialogAction = Sub(F)
+                             If TypeOf F Is frmEditItemsAdvanced Then
+                                 Dim G = CType(F, frmEditItemsAdvanced).tabItems.TabPages(0).Controls.OfType(Of usrAdvancedEditGrid).First
+                                 G.flexgrid.Rows.Selected.ForEach(Sub(r) r.Selected = False)
+                                 G.mnuCopyTags.PerformClick()
+                                 Clipboard.SetText("<tags><extended><extendedtag><tagname>x")
+                                 G.mnuPasteTags.PerformClick()
+                                 Pasted = G.ChangedTags.ContainsKey("x")
+                             End If
+                             Before(F)
+                         End Sub
+        Try
+            Edit("Alertness", TraitTypes.Advantages, Sub(A) CType(A.FindForm, frmEditItemsSimple).btnAdvanced.PerformClick(), False)
+        Finally
+            W.DialogAction = Before
+        End Try
+        Assert.Empty(W.Errors)
+        Assert.False(Pasted)
+    End Sub
+
+    <Fact>
     Public Sub CancelLeavesTheTraitAsItWas()
         Dim State = Function(T As GCATrait) T.Level & "/" & T.Points & "/" & T.TagItem("count") & "/" & T.TagItem("cost") & "/" & T.TagItem("weight")
         Dim Before = ""
