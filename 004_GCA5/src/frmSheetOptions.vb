@@ -615,6 +615,9 @@ Public Class frmSheetOptions
         End If
     End Sub
     Private Sub HideSheet()
+        For i As Integer = Me.pnlOptions.Controls.Count - 1 To 0 Step -1
+            Me.pnlOptions.Controls(i).Dispose()
+        Next
         Me.pnlOptions.Controls.Clear()
     End Sub
     ''' <summary>
