@@ -113,4 +113,21 @@ Public Class TraitsMenuTests
             Assert.True(W.Run(Function() L.lstCharList.Controls.OfType(Of TextBox).Any), Job & " started no edit")
         Next
     End Sub
+
+    <Fact>
+    Public Sub ClassicListTakesALibraryTraitDraggedOntoItWhileEmpty()
+        Click("toolbitClassicMode")
+        W.Call("ChangeClassicTabByTraitType", CInt(TraitTypes.Perks))
+        Dim L = W.Form.usrTraits
+        ' The drag as Windows Forms delivers it to the list, from the library pane's own data.
+        W.Run(Sub()
+                  Dim B = Sys.CurChar.Library, P = L.lstCharList.PointToScreen(New Point(10, 10))
+                  Dim Data As New DataObject("GCA5.SystemTrait", New SystemTrait() {B.Items(B.ItemPositionByNameAndExt("Good Posture", TraitTypes.Perks, 0))})
+                  Dim E As New DragEventArgs(Data, 0, P.X, P.Y, DragDropEffects.Move, DragDropEffects.None)
+                  For Each M In {"OnDragEnter", "OnDragOver", "OnDragDrop"}
+                      GetType(Control).GetMethod(M, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(L.lstCharList, {E})
+                  Next
+              End Sub)
+        Assert.True(W.Run(Function() Sys.CurChar.ItemPositionByNameAndExt("Good Posture", TraitTypes.Perks) > 0))
+    End Sub
 End Class
