@@ -385,6 +385,18 @@ Public Class FormTests
               End Sub)
     End Sub
     <Fact>
+    Public Sub SheetOptionsShowAStoredOrderThatHasABlankEntry()
+        W.Run(Sub()
+                  Dim M As New SheetOptionsManager("Test"), O As New SheetOption("Order", OptionType.ListSelectedOrdered, {"A", "B"}, "", "Order")
+                  ' As a stored "A||B" is read back.
+                  O.SetListValueFromString("A||B")
+                  M.AddOption(O)
+                  Dim P As New usrSheetOptionsPanel With {.SheetOptions = M}
+                  Assert.Equal(2, P.pnlOptions.Controls.OfType(Of usrSheetOptionListSelectedOrdered).Single.lstUser.Items.Count)
+                  P.Dispose()
+              End Sub)
+    End Sub
+    <Fact>
     Public Sub PartyCardsShowTheirDefaultBlocks()
         Dim F = W.Form
         Dim Blocks As Func(Of Control, IEnumerable(Of Control)) = Function(c) c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Blocks(x)))
