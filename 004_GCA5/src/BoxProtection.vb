@@ -657,7 +657,7 @@ Public Class BoxProtection
             nGlassHeight = (nHeight - 24) \ 2
         End If
 
-        DrawBrushLoc = New Point(0, nTop)
+        DrawBrushLoc = New Point(0, nTop + nGlassHeight)
         LayerIconAttributes = New System.Drawing.Imaging.ImageAttributes()
         LayerIconAttributes.SetColorKey(Color.Magenta, Color.Magenta)
 
@@ -673,8 +673,10 @@ Public Class BoxProtection
                 LayerIconImage = New Bitmap(My.Resources.alpha_24_layer_rigid)
             End If
             g.DrawImage(LayerIconImage, New Rectangle(DrawBrushLoc.X, DrawBrushLoc.Y, LayerIconImage.Width, LayerIconImage.Height), 0, 0, LayerIconImage.Width, LayerIconImage.Height, GraphicsUnit.Pixel, LayerIconAttributes)
+            LayerIconImage.Dispose()
 
         End If
+        LayerIconAttributes.Dispose()
 
         ' Notes start below the value line and use LineLimit, so only whole lines that fit in the
         ' measured height are drawn.
@@ -2280,7 +2282,7 @@ Public Class BoxProtection
             nGlassHeight = (nHeight - 16) \ 2
         End If
 
-        DrawBrushLoc = New Point(4, nTop)
+        DrawBrushLoc = New Point(4, nTop + nGlassHeight)
         LayerIconAttributes = New System.Drawing.Imaging.ImageAttributes()
         LayerIconAttributes.SetColorKey(Color.Magenta, Color.Magenta)
 
@@ -2298,6 +2300,8 @@ Public Class BoxProtection
         End If
 
         g.DrawImage(LayerIconImage, New Rectangle(DrawBrushLoc.X, DrawBrushLoc.Y, LayerIconImage.Width, LayerIconImage.Height), 0, 0, LayerIconImage.Width, LayerIconImage.Height, GraphicsUnit.Pixel, LayerIconAttributes)
+        LayerIconImage.Dispose()
+        LayerIconAttributes.Dispose()
         sTextLine = ""
         sText = ""
         If ArmorItemAsGCATrait.TagItem("chardr") <> "" Then
