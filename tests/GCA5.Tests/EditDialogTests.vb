@@ -115,4 +115,21 @@ Public Class EditDialogTests
                                           Return Val(K.TagItem("count")) & "/" & K.TagItem("cost") & "/" & K.TagItem("weight")
                                       End Function))
     End Sub
+
+    <Fact>
+    Public Sub UsesBoxReleasedOnIsNotClickedWhenPressedBesideTheBoxes()
+        ' A click on the first box checks it; a press beside the boxes released on that box is no click.
+        Dim Mouse = Sub(L As Label, Name As String, P As Point) GetType(Control).GetMethod(Name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(L, {New MouseEventArgs(MouseButtons.Left, 1, P.X, P.Y, 0)})
+        Dim Bow = Edit("Short Bow", TraitTypes.Equipment, Sub(A)
+                                                              A.EditItem.Modes.TagItemSet(1, "uses", "3")
+                                                              A.RefreshDisplay()
+                                                              Dim L = A.usrUses.flowPanel.Controls.OfType(Of MiserCheckBlock).Single.lblCheckBoxes
+                                                              L.Refresh()
+                                                              Dim Box As Point = CType(CType(GetType(MiserCheckBlock).GetField("MyBoxes", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(L.Parent), Array).GetValue(1).Location, Point) + New Size(8, 8)
+                                                              Mouse(L, "OnMouseDown", Box) : Mouse(L, "OnMouseUp", Box)
+                                                              L.Refresh()
+                                                              Mouse(L, "OnMouseDown", New Point(L.Width - 2, Box.Y)) : Mouse(L, "OnMouseMove", Box) : Mouse(L, "OnMouseUp", Box)
+                                                          End Sub, True)
+        Assert.Equal("1", W.Run(Function() Bow.Modes.TagItem(1, "uses_used")))
+    End Sub
 End Class
