@@ -264,6 +264,20 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub ChoiceDoubleClickedIsChosen()
+        ' A double-click is a Click, then a DoubleClick.
+        Drive(Of frmChooseMulti)(Sub() AddTrait("Random Scout", TraitTypes.Templates),
+                                 Sub(F)
+                                     F.lstChoicesNew.lstBox.SelectedIndex = 1
+                                     For Each Name In {"OnClick", "OnDoubleClick"}
+                                         GetType(Control).GetMethod(Name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(F.lstChoicesNew.lstBox, {EventArgs.Empty})
+                                     Next
+                                     F.btnOK.PerformClick()
+                                 End Sub)
+        Assert.True(W.Run(Function() Sys.CurChar.ItemPositionByNameAndExt("Survival", TraitTypes.Skills) > 0))
+    End Sub
+
+    <Fact>
     Public Sub LibraryNotFoundAsksForAnotherLibrary()
         Dim Needed As New LibraryNeededOptions With {.Message = "Not found", .OptionsFlag = 6}
         Drive(Of frmCharLibNotFound)(Sub() W.Form.Library_MismatchedLibrary(Needed), Sub(F)
