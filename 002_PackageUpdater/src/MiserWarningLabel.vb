@@ -133,9 +133,9 @@ Public Class MiserWarningLabel
                 picImage.Size = picImage.Image.Size
             End If
         End If
-        ' Width left for the text after the image, the right padding and the one-pixel gap beside
+        ' Width left for the text after the image, the side paddings and the one-pixel gap beside
         ' the image.
-        TextWidth = Me.ClientSize.Width - picImage.Width - Me.Padding.Right - 1
+        TextWidth = Me.ClientSize.Width - picImage.Width - Me.Padding.Left - Me.Padding.Right - 1
         ' Position the lblLabel
         If MyImageAlign = HorizontalAlignment.Left Then
             lblLabel.Location = New Point(picImage.Right + 1, Me.Padding.Top)
