@@ -681,6 +681,7 @@ Partial Public Class usrSimpleEditArea
             ' shown, the whole panel is hidden.
             If bHasCheckbox = True Then
                 pnlCheckboxes.ClientSize = New Size(pnlCheckboxes.Width, Cnt)
+                pnlCheckboxes.Visible = True
             Else
                 pnlCheckboxes.Visible = False
             End If
@@ -705,6 +706,7 @@ Partial Public Class usrSimpleEditArea
             MCnt = .DamageModeTagItemCount("charreach")
             If MCnt > 0 Then
                 usrMeleeWeaponModes.Top = Cnt
+                usrMeleeWeaponModes.Visible = True
                 Cnt = Cnt + usrMeleeWeaponModes.Height + vSpacer
             Else
                 usrMeleeWeaponModes.Visible = False
