@@ -89,7 +89,11 @@ Partial Public Class usrSimpleEditArea
             ' is zero-based, hence i - 1. With 5 boxes and 3 bonuses, this removes indexes 4 and
             ' 3.
             For i = pnlBBcontent.Controls.Count() To MyBonusSet.Count() + 1 Step -1
+                MyBuilder = CType(pnlBBcontent.Controls.Item(i - 1), usrBonusBuilder)
                 pnlBBcontent.Controls.RemoveAt(i - 1)
+                RemoveHandler MyBuilder.BonusChanged, AddressOf BonusBuilderChanged
+                RemoveHandler MyBuilder.DeleteMe, AddressOf BonusBuilderDelete
+                MyBuilder.Dispose()
             Next
         End If
 
@@ -330,8 +334,9 @@ Partial Public Class usrSimpleEditArea
               & ":" & pTemp.FullNameTL
             ThisPut.UserData = pTemp
             ' Targets already in the tag start out selected. This compares against the same
-            ' prefix:name text shown in the list.
-            If InCat(ThisPut.DisplayText, OldCatList) Then
+            ' prefix:name text that is stored in the tag.
+            textTemp = modHelperFunctions.ReturnListPrefix(pTemp.ItemType) & ":" & pTemp.FullName()
+            If InCat(textTemp, OldCatList) OrElse InCat("{" & textTemp & "}", OldCatList) Then
                 ThisPut.IsSelected = True
             End If
             PotentialTargets.Add(ThisPut)
@@ -480,6 +485,7 @@ Partial Public Class usrSimpleEditArea
         ' A null selection means there is nothing to edit. The cursor is restored before leaving.
         If SelectedMods Is Nothing Then
             Me.Cursor = Cursors.Default
+            f.Dispose()
             Exit Sub
         End If
 
@@ -495,6 +501,7 @@ Partial Public Class usrSimpleEditArea
             ' Update the display with any changes.
             Call RefreshDisplay()
         End If
+        f.Dispose()
 
     End Sub
 
