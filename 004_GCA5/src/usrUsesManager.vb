@@ -281,6 +281,12 @@ Public Class usrUsesManager
         ' Widths are fixed after layout resumes so the new blocks are included.
         FixSizes()
 
+        For Each HoldMyBlock In HoldThisUnmatched
+            RemoveHandler HoldMyBlock.CountsChanged, AddressOf UserChangedUses
+            RemoveHandler HoldMyBlock.SettingsChanged, AddressOf SettingsChanged
+            HoldMyBlock.Dispose()
+        Next
+
         If HoldThisUnmatched.Count > 5 Then
             HoldThisUnmatched.Clear()
         End If
