@@ -137,6 +137,10 @@ Public Class usrWeaponModeLineMelee
         RectText = New RectangleF(CurPoint, CurSize)
         .DrawString("Damage Based On", Me.Font, TB, RectText, Me.tf)
       End If
+
+      TB.Dispose()
+      ShadeBrush.Dispose()
+      BorderPen.Dispose()
     End With
   End Sub
 
