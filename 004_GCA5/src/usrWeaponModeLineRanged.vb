@@ -127,6 +127,9 @@ Public Class usrWeaponModeLineRanged
                 .DrawString("Damage Based On", Font, tbr, rect, tf)
             End If
         End With
+        tbr.Dispose()
+        br.Dispose()
+        bp.Dispose()
 
     End Sub
 
