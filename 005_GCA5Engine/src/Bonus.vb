@@ -163,6 +163,9 @@ Public Class Bonus
                         ModTools.ReplaceAll(StringValue, "$/", "$") 'replace $/ with $ so only approved divides go through
                     Else : StringValue = ""
                     End If
+                    ValueChanged = False
+                    If SaveValue <> Value Then ValueChanged = True
+                    If SaveString <> StringValue Then ValueChanged = True
                     Exit Sub
                 End If
             End If
@@ -212,7 +215,7 @@ Public Class Bonus
                 BonusText = ""
                 If FromPrefix <> "" Then BonusText = FromPrefix
                 BonusText = BonusText & FromName
-                If FromExt <> "" Then BonusText = BonusText & FromName & " (" & FromExt & ")"
+                If FromExt <> "" Then BonusText = BonusText & " (" & FromExt & ")"
                 If FromTag <> "" Then BonusText = BonusText & "::" & FromTag
                 Tmultiple = GetItemVal(BonusText, RootOwnerItem(MyOwner))
             End If
@@ -265,7 +268,9 @@ Public Class Bonus
         NewText = ""
 
         Select Case BonusType
-            ' Only set types get a prefix. A type 1 BonusPart already carries its own + or - sign.
+            ' Multiplier and set types get a prefix. A type 1 BonusPart already carries its own + or - sign.
+            Case 2
+                NewText = NewText & "*"
             Case 3
                 NewText = NewText & "="
             Case 4
@@ -395,6 +400,7 @@ Public Class Bonus
             RemoveBraces(ByModeString)
         End If
 
+        IAmGains = False
         If BonusPartsList.ContainsKey("from") Then
             ' Any from clause makes this a gains bonus.
             IAmGains = True
