@@ -57,11 +57,11 @@ Public Class BoxSettingsTraits
   ''' </summary>
   <Description("The foreground/text color of selected traits."),
   Category("Traits")>
-  Public Property SelectedTraitForeColor As Color = SystemColors.Highlight
+  Public Property SelectedTraitForeColor As Color = SystemColors.HighlightText
 
   <Description("The background/fill color of selected traits."),
   Category("Traits")>
-  Public Property SelectedTraitBackColor As Color = SystemColors.HighlightText
+  Public Property SelectedTraitBackColor As Color = SystemColors.Highlight
 
   <Description("The color of the border around the edges of selected traits."),
   Category("Traits")>
