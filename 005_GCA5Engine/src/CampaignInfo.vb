@@ -266,6 +266,8 @@ Public Class CampaignInfo
       TargetCopy.Log.Add(newentry)
     Next entry
 
+    TargetCopy.Calculate()
+
 
   End Sub
 
