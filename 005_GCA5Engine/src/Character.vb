@@ -132,7 +132,7 @@ Partial Public Class GCACharacter
                 pic = Nothing
                 Try
                     If MyPortraitImage IsNot Nothing Then
-                        pic = Image.FromHbitmap(MyPortraitImage.GetHbitmap)
+                        pic = MyPortraitImage.Clone()
                     Else
                         pic = Nothing
                     End If
@@ -143,6 +143,7 @@ Partial Public Class GCACharacter
                     writer.WriteStartElement("portraitimage")
                     writer.WriteCData(BitmapToBase64String(pic))
                     writer.WriteEndElement() ' portraitimage
+                    pic.Dispose()
                 End If
             End If
             writer.WriteEndElement() ' vitals
@@ -293,7 +294,7 @@ Partial Public Class GCACharacter
     Public Function QuickRulesOptionsCode(Optional ByVal Sep As String = ",") As String
         Dim str As String = ""
         If Settings.RuleOf <> 20 OrElse Settings.GlobalRuleOf Then
-            str = str & "R" & Settings.RuleOf
+            str = str & Sep & "R" & Settings.RuleOf
             If Settings.GlobalRuleOf Then
                 str = str & "G"
             End If
@@ -316,6 +317,7 @@ Partial Public Class GCACharacter
         If Settings.NoDefaultLevelDiscount Then
             str = str & Sep & "-deffrom"
         End If
+        If str <> "" Then str = str.Substring(Sep.Length)
         If str = "" Then
             str = "n/a"
         End If
