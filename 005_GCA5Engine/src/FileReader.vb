@@ -70,8 +70,8 @@
         Dim tmpArray() As String
         Dim i, lmax As Long
 
-        If FromIndex > MaxLines Then FromIndex = MaxLines
-        If ToIndex > MaxLines Then ToIndex = MaxLines
+        If FromIndex > MaxLines + 1 Then FromIndex = MaxLines + 1
+        If ToIndex > MaxLines + 1 Then ToIndex = MaxLines + 1
         If FromIndex > ToIndex Then FromIndex = ToIndex
 
         ' An empty range makes lmax -1, so ReDim creates a zero-length array and the loop does not
@@ -106,11 +106,14 @@
         Dim txt As String = ""
         If System.IO.File.Exists(FileToLoad) Then
             Try
-                ' If the read fails, txt stays "", which leaves one empty line with EndOfFile
-                ' False.
+                ' If the read fails, the reader is left empty and at end of file, as for a missing
+                ' file.
                 txt = System.IO.File.ReadAllText(FileToLoad, System.Text.Encoding.UTF8)
             Catch ex As Exception
                 MsgBox(String.Concat("clsFileReader.FileOpen: ", Err.Number, ": ", ex.Message, vbNewLine, "Stack Trace: ", vbNewLine, ex.StackTrace))
+                FileClose()
+                LineIndex = 1
+                Exit Sub
             End Try
 
             If LimitLen > 0 Then
