@@ -119,7 +119,7 @@ Partial Public Class GCACharacter
                 If ItemKeys.Count > 0 Then
                     ' Only the first trait matching the name and extension is updated, even
                     ' when several match.
-                    ItemToUpdate = Items.Item(CInt(ItemKeys.Item(1)))
+                    ItemToUpdate = Items.Item(ItemKeys.Item(1))
                     For n = 1 To UBound(RawTargetList)
                         ' #ref entries are resolved here rather than in the first pass because
                         ' the lookup depends on the "mods" tag of the trait being updated. The
@@ -132,6 +132,7 @@ Partial Public Class GCACharacter
                                 If EngineConfig.VerboseTemplateProcessing Then
                                     Notify("Handling addmods() for '" & newItem.FullName & "' which asked for a modifier that couldn't be found: '" & RawTargetList(n) & "'.", Priority.Red)
                                 End If
+                                Continue For
                             Else
                                 RawTargetList(n) = TestModifier.TagList
                             End If
