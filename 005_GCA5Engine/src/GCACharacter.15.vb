@@ -210,6 +210,7 @@ Partial Public Class GCACharacter
                     ReDim tmpLoads2(0)
                     tmpLoads2 = modTools.ParseArray(tmpLoadList, ",", ParserMatch.BracesParensQuotes)
                     For tmpb = 1 To UBound(tmpLoads2)
+                        tmpArc = ""
                         tmpLoad = tmpLoads2(tmpb).Trim
                         modTools.RemoveBraces(tmpLoad)
                         modTools.RemoveQuotes(tmpLoad)
@@ -227,9 +228,8 @@ Partial Public Class GCACharacter
                             rightSide = Mid(tmpLoad, tmppos + 5)
                             pposMax = modTools.PMatch2(rightSide)
                             If pposMax > 0 Then
-                                ' tmpArc is reset only once per entry, so an arc given for one
-                                ' loadout also applies to later loadouts in the same list unless
-                                ' they give their own. For each loadout name, the first arc
+                                ' tmpArc is reset for each loadout, so an arc applies only to
+                                ' the loadout that gives it. For each loadout name, the first arc
                                 ' recorded is kept.
                                 tmpArc = (Left(rightSide, pposMax - 1)).Trim
                                 rightSide = Mid(rightSide, pposMax + 1)
@@ -273,7 +273,7 @@ Partial Public Class GCACharacter
                             End If
                         End If
                         If Not tmpLoads.Contains(tmpLoad) Then
-                            tmpLoads.Add(tmpLoad)
+                            tmpLoads.Add(tmpLoad, tmpLoad)
                         End If
                     Next tmpb
                 End If
@@ -324,8 +324,10 @@ Partial Public Class GCACharacter
                         dummyTrait = Items(j)
                         If dummyTrait.TagItem("locked") = "yes" Then
                             ' don't leave this as found.. regardless.. 
+                            dummyTrait = Nothing
                         Else
                             HandleCount = True
+                            NewItemKey = dummyTrait.IDKey
                             Exit Do
                         End If
                     End If
@@ -357,6 +359,9 @@ Partial Public Class GCACharacter
                             ' present and its value is increased rather than set.
                             AddID = LastKey
                             NewItemKey = AddItemFromSystem(NewKey, "", HandleLocked, HandleOwnershipAndKeep, False)
+                            If NewItemKey <= AddID And NewItemKey > 0 Then
+                                HandleCount = True
+                            End If
                         Else
                             NewItemKey = AddItemFromSystem(NewKey, "", HandleLocked, HandleOwnershipAndKeep, True)
                         End If
