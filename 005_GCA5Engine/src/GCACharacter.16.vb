@@ -218,6 +218,7 @@ Partial Public Class GCACharacter
                     ReDim loads(0)
                     loads = ParseArray(tmpLoads, ",", ParserMatch.BracesParensQuotes)
                     For k = 1 To UBound(loads)
+                        tmpArc = ""
                         tmpLoad = loads(k).Trim()
                         RemoveBraces(tmpLoad)
                         RemoveQuotes(tmpLoad)
@@ -228,8 +229,8 @@ Partial Public Class GCACharacter
                         End If
                         Echo("tmpLoad = '" & tmpLoad & "'", Priority.None)
 
-                        ' 5 is the length of "#arc(". tmpArc is cleared only once per entry, so an
-                        ' arc found here also applies to later loadouts in the same list.
+                        ' 5 is the length of "#arc(". tmpArc is cleared for each loadout, so an
+                        ' arc found here applies only to this loadout.
                         pos = InStr(1, LCase(tmpLoad), "#arc(")
                         If pos > 0 Then
                             Echo("found #arc()", Priority.None)
@@ -280,7 +281,7 @@ Partial Public Class GCACharacter
                         End If
 
                         If Not loadoutNames.Contains(tmpLoad) Then
-                            loadoutNames.Add(tmpLoad)
+                            loadoutNames.Add(tmpLoad, tmpLoad)
                         End If
                     Next
                 End If
