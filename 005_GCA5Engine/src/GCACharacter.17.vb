@@ -208,6 +208,7 @@ Partial Public Class GCACharacter
 					RealLoadsArray = ParseArray(loadStr, ",", ParserMatch.BracesParensQuotes)
 
 					For y = 1 To UBound(RealLoadsArray)
+						tmpArc = ""
 						tmpLoad = RealLoadsArray(y).Trim
 						RemoveBraces(tmpLoad)
 						RemoveQuotes(tmpLoad)
@@ -269,7 +270,7 @@ Partial Public Class GCACharacter
 							End If
 						End If
 						If UnassignedItems.Contains(tmpLoad) = False Then
-							UnassignedItems.Add(tmpLoad)
+							UnassignedItems.Add(tmpLoad, tmpLoad)
 						End If
 					Next
 				End If
