@@ -762,7 +762,7 @@ Partial Public Class GCACharacter
 
                 Else
                     WorkProfile = Items.Item(ParentCollectionKey).TagItem("pkids")
-                    RemoveItemFromList("" & idkey, WorkProfile)
+                    RemoveItemFromList("" & workitem.IDKey, WorkProfile)
                     Items.Item(ParentCollectionKey).TagItem("pkids") = WorkProfile
 
                     ' Owners whose pkids changed are collected in CT. They are recalculated only
