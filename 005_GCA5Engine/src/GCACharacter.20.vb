@@ -423,7 +423,7 @@ Partial Public Class GCACharacter
             Case 5
                 'If greater than
 
-                If (Items(CollectionKey).Score() + 1) <= TempScore Then
+                If Items(CollectionKey).Score() <= TempScore Then
 
                     Select Case WantedTag
                         Case "points", "basepoints", "baseapppoints"
