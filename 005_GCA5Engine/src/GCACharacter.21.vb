@@ -320,6 +320,7 @@ Partial Public Class GCACharacter
         Dim Count As String = ""
         Dim i As Integer = 0
         Dim NewTran As Transform
+        Dim AllAdded As Boolean = True
 
         'get stated count
         Count = Reader.GetAttribute("count")
@@ -335,27 +336,28 @@ Partial Public Class GCACharacter
                             NewTran = New Transform
                             NewTran.Owner = Me
                             NewTran.XMLRead(Reader)
-                            ' A rejected transform ends the block at once with False, leaving the
-                            ' reader inside the block.
-                            If Not Transforms.Add(NewTran) Then Return False
+                            ' A rejected transform is skipped and the block is still read through
+                            ' its end tag, after which False is returned.
+                            If Not Transforms.Add(NewTran) Then AllAdded = False
                         End If
                     Case XmlNodeType.EndElement
                         If Reader.Name = "transforms" Then Exit While
                 End Select
             End While
         End If
-        Return True
+        Return AllAdded
     End Function
 
     Private Function XMLReadLoadOutsBlock(ByVal Reader As XmlReader) As Boolean
 
         ' As with transforms, an empty block still replaces the manager, and a rejected loadout
-        ' returns False partway through the block.
+        ' is skipped and makes the block return False once read through.
         LoadOuts = New LoadOutManager(Me)
 
         Dim Count As String = ""
         Dim i As Integer = 0
         Dim NewLoadOut As LoadOut
+        Dim AllAdded As Boolean = True
 
         'get stated count
         Count = Reader.GetAttribute("count")
@@ -371,14 +373,14 @@ Partial Public Class GCACharacter
                             NewLoadOut = New LoadOut
                             NewLoadOut.Owner = Me
                             NewLoadOut.XMLRead(Reader)
-                            If Not LoadOuts.Add(NewLoadOut) Then Return False
+                            If Not LoadOuts.Add(NewLoadOut) Then AllAdded = False
                         End If
                     Case XmlNodeType.EndElement
                         If Reader.Name = "loadouts" Then Exit While
                 End Select
             End While
         End If
-        Return True
+        Return AllAdded
     End Function
 
     ''' <summary>
