@@ -600,6 +600,7 @@ Partial Public Class GCACharacter
     Public Sub XMLInsertTagsFragment(ByVal XMLFragmentString As String, ByVal Trait As GCATrait)
         Dim myschema As New System.Xml.Schema.XmlSchema
         Dim SchemaReader As XmlReader = XmlReader.Create(EngineConfig.BaseSystemDataFolder & "gca5.xsd")
+        SchemaReader.Close()
         Dim SchemaValidations As System.Xml.Schema.ValidationEventHandler = New System.Xml.Schema.ValidationEventHandler(AddressOf XMLSchemaReadingHandler)
         Dim XMLValidatorSettings As XmlReaderSettings = New XmlReaderSettings
         XMLValidatorSettings.ConformanceLevel = ConformanceLevel.Fragment
@@ -653,6 +654,7 @@ Partial Public Class GCACharacter
         Dim CurrentTrait As GCATrait
         Dim myschema As New System.Xml.Schema.XmlSchema
         Dim SchemaReader As XmlReader = XmlReader.Create(EngineConfig.BaseSystemDataFolder & "gca5.xsd")
+        SchemaReader.Close()
         Dim SchemaValidations As System.Xml.Schema.ValidationEventHandler = New System.Xml.Schema.ValidationEventHandler(AddressOf XMLSchemaReadingHandler)
         Dim XMLValidatorSettings As XmlReaderSettings = New XmlReaderSettings
         XMLValidatorSettings.ConformanceLevel = ConformanceLevel.Fragment
@@ -796,6 +798,7 @@ Partial Public Class GCACharacter
 
         Dim myschema As New System.Xml.Schema.XmlSchema
         Dim SchemaReader As XmlReader = XmlReader.Create(EngineConfig.BaseSystemDataFolder & "gca5.xsd")
+        SchemaReader.Close()
         Dim SchemaValidations As System.Xml.Schema.ValidationEventHandler = New System.Xml.Schema.ValidationEventHandler(AddressOf XMLSchemaReadingHandler)
         Dim XMLValidatorSettings As XmlReaderSettings = New XmlReaderSettings
         XMLValidatorSettings.ConformanceLevel = ConformanceLevel.Fragment
