@@ -116,11 +116,18 @@ Partial Public Class GCACharacter
         Dim eventHandler As ValidationEventHandler = New ValidationEventHandler(AddressOf XMLSchemaReadingHandler)
 
         Dim schemaReader As XmlReader = XmlReader.Create(EngineConfig.BaseSystemDataFolder & "gca5.xsd")
+        Try
+            curSchema = XmlSchema.Read(schemaReader, AddressOf XMLSchemaReadingHandler)
+        Finally
+            schemaReader.Close()
+        End Try
 
         Dim fragSettings As XmlReaderSettings = New XmlReaderSettings()
         fragSettings.ConformanceLevel = ConformanceLevel.Fragment
         fragSettings.ValidationFlags = XmlSchemaValidationFlags.None
         fragSettings.ValidationType = ValidationType.Schema
+        fragSettings.Schemas.Add(curSchema)
+        AddHandler fragSettings.ValidationEventHandler, AddressOf XMLSchemaReadingHandler
 
         Dim myStringReader As New StringReader(XMLFragmentString)
 
@@ -204,6 +211,8 @@ Partial Public Class GCACharacter
                                     End If
                                     If Count > 0 Then
                                         Notify("Duplicate Attributes are not allowed; not pasting trait: " & CurTrait.FullNameTLPrefixed, Priority.Red)
+                                        CachedBonuses.Clear()
+                                        CachedConditionals.Clear()
                                         Continue Do
                                     End If
                                 End If
