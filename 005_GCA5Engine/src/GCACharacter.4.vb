@@ -528,6 +528,7 @@ Partial Public Class GCACharacter
 
         ' Read schema
         myConfigReaderSchema = XmlSchema.Read(readxsd, readerValidationHandler)
+        readxsd.Close()
 
         ' Add schema to SchemaSet
         TestSchemaSet.Add(myConfigReaderSchema)
