@@ -74,7 +74,7 @@ Partial Public Class GCACharacter
                         Case XmlNodeType.Element
                             If mtxtrFileReader.Name = "gca5" Then
                                 'read to character root node.
-                                mstrFileRead = mtxtrFileReader.GetAttribute("xmlns")
+                                mstrFileRead = If(mtxtrFileReader.GetAttribute("xmlns"), "")
                                 ' The match ignores case, so "GCA5CharSchema2" also sets version
                                 ' 1. Any other namespace leaves the version at 0.
                                 Select Case mstrFileRead.ToLower
