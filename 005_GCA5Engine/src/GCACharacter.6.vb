@@ -617,7 +617,7 @@ Partial Public Class GCACharacter
             If newConditional.IsGains Then
                 If newItem.IDKey = newConditional.Owner.IDKey Then DoIHaveThis = True
             Else
-                If newItem.BonusAppliesByRef(newConditional) Then DoIHaveThis = True
+                If newItem.ConditionalAppliesByRef(newConditional) Then DoIHaveThis = True
             End If
             If DoIHaveThis Then
                 'newItem has asked if it is affected by bonus, and the answer is yes
