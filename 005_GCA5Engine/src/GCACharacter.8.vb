@@ -569,7 +569,7 @@ Partial Public Class GCACharacter
                         Exit For
                     ElseIf LocalSearchExt <> CurExt Then
                         Exit For
-                    ElseIf LocalSearchType <> CurType Then
+                    ElseIf TypeWanted <> 0 AndAlso LocalSearchType <> CurType Then
                         Exit For
                     Else
                         ReturnPos = MidPos
