@@ -127,6 +127,7 @@ Partial Public Class GCACharacter
                     ' Every non-blank line must hold a Chr(8): field 1 is the item key, field 2
                     ' the reason.
                     aName = TempStringArray3(1)
+                    If CheckType = 0 Then aName = Mid(aName, InStr(aName, ":") + 1)
                     aReason = TempStringArray3(2)
                     If aReason.Contains("Taboo exists: ") Then
                         TestItem = Items(aName)
@@ -582,6 +583,7 @@ Partial Public Class GCACharacter
         ' QuotesParens keeps commas inside quotes or parentheses from splitting an entry.
         LookItems = ParseArray(ItemList, ",", ParserMatch.QuotesParens)
         For i = 1 To UBound(LookItems)
+            ModifierExt = ""
             ' Check to see if the item includes "::", which specifies an extension to this item as a modifier tag.
             If InStr(LookItems(i), "::") > 0 Then
                 NewString = ParseArrayLong(LookItems(i), "::", ParserMatch.QuotesParens)
@@ -726,11 +728,13 @@ Partial Public Class GCACharacter
                                         SkillAdjustingPoints = ModifierExt = "points" OrElse ModifierExt = "baseapppoints"
                                         NewKey = AddItemFromSystem(aLine, "", True, False, False)
 
-                                        Notify("Auto-added to character: " & Items("k" & NewKey).FullName, Priority.None)
-                                        If SkillAdjustingPoints Then
-                                            SetExistingItemToValue("k" & NewKey, NewItemName, aName, TestIndex, ModifierExt)
-                                        Else
-                                            SetExistingItemToValue("k" & NewKey, NewItemName, aName, TestIndex, "")
+                                        If NewKey > 0 Then
+                                            Notify("Auto-added to character: " & Items("k" & NewKey).FullName, Priority.None)
+                                            If SkillAdjustingPoints Then
+                                                SetExistingItemToValue("k" & NewKey, NewItemName, aName, TestIndex, ModifierExt)
+                                            Else
+                                                SetExistingItemToValue("k" & NewKey, NewItemName, aName, TestIndex, "")
+                                            End If
                                         End If
                                     End If
 
