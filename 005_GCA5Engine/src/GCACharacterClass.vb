@@ -270,7 +270,7 @@ Partial Public Class GCACharacter
             End If
 
             ' Listing the same loadout twice adds the item to it only once.
-            If Not ColumnList.Contains(s) Then ColumnList.Add(s, Nothing, Nothing, Nothing)
+            If Not ColumnList.Contains(s) Then ColumnList.Add(s, s)
 
         Next
 
