@@ -620,7 +620,7 @@ Partial Public Class GCALibrary
         If ExistingItem IsNot Nothing Then
             Items.Remove(Index)
             ' The type list is chosen by the ItemType of the item being removed.
-            ItemsByType.Item(ExistingItem.ItemType).Remove(Index)
+            ItemsByType.Item(ExistingItem.ItemType).Remove(ExistingItem.CollectionKey)
         End If
     End Sub
     ''' <summary>
