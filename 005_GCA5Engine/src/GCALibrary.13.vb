@@ -519,7 +519,11 @@ Partial Public Class GCALibrary
         tagdefsReader = XmlReader.Create((modConstants.EngineConfig.BaseSystemDataFolder & "tagdefs.xsd"))
 
         tagdefsvalidationeventhandler = New ValidationEventHandler(AddressOf XMLSchemaReadingHandler)
-        tagdefsSchema = XmlSchema.Read(tagdefsReader, tagdefsvalidationeventhandler)
+        Try
+            tagdefsSchema = XmlSchema.Read(tagdefsReader, tagdefsvalidationeventhandler)
+        Finally
+            tagdefsReader.Close()
+        End Try
         tagdefsschemaset.Add(tagdefsSchema)
 
         settings = New XmlReaderSettings()
