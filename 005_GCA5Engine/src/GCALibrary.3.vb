@@ -413,6 +413,7 @@ Partial Public Class GCALibrary
 
     ' Waits for trait parsing so Items is complete before the load reports success.
     TraitThread.Join()
+    ModifierThread.Join()
 
     Return True
   End Function
