@@ -419,13 +419,12 @@ Partial Public Class GCALibrary
                         Case "indexhash"
                             MyIndexCRC = ArgText(i)
                         Case "indexsize"
-                            ' CInt, unlike Val above, raises an error on empty or non-numeric
-                            ' text.
-                            MyIndexSize = CInt(ArgText(i))
+                            ' As above, Val turns empty or non-numeric text into 0.
+                            MyIndexSize = CInt(Val(ArgText(i)))
                         Case "fasthash"
                             MyFastCRC = ArgText(i)
                         Case "fastsize"
-                            MyFastSize = CInt(ArgText(i))
+                            MyFastSize = CInt(Val(ArgText(i)))
                     End Select
                 Next
             End While
