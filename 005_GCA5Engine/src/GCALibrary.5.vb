@@ -365,10 +365,15 @@ Partial Public Class GCALibrary
                 ' reaches DoCommand below. Each #IF pushes a new tracker; the top of LibIfBlocks
                 ' is always CurrentBlock.
                 If ItemLineInFile.ToUpper.StartsWith("#IF") Then
+                    Dim OuterIsTrue As Boolean = (CurrentBlock Is Nothing) OrElse CurrentBlock.BlockIsTrue
                     CurrentBlock = New IfBlockTracker
                     LibIfBlocks.Add(CurrentBlock)
                     CurrentBlock.BlockText = ItemLineInFile
                     CurrentBlock.BlockIsTrue = EvaluateIFLine(ItemLineInFile)
+                    If Not OuterIsTrue Then
+                        CurrentBlock.BlockIsTrue = False
+                        CurrentBlock.AlreadyHadTrueBlock = True
+                    End If
                     If CurrentBlock.BlockIsTrue = True Then
                         'do nothing
                     Else
