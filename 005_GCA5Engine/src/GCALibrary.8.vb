@@ -235,14 +235,16 @@ Partial Public Class GCALibrary
         If OK Then
             SepNameAndPrefix(ToName, NewNamePrefix, NewPrefix2)
             SepNameAndExt(NewPrefix2, NewName2, NewExt2)
-            ' ReturnListForPrefix gives 0 for a prefix it does not know. With verbose output on,
-            ' that ends the command but returns True, so loading carries on.
+            ' ReturnListForPrefix gives 0 for a prefix it does not know. That ends the command
+            ' but returns True, so loading carries on.
             TargetListNumber = ReturnListForPrefix(NewNamePrefix)
-            If TargetListNumber = 0 AndAlso EngineConfig.CurrentlyVerbose Then
-                OutputText = "#Clone: Unknown or Unspecified Target Prefix Tag: \n{0}"
-                OutputText = "#Clone: " & FormatString(OutputText, LoadLine)
-                Notify(OutputText, Priority.Red)
-                Notify(Indent(1) & "Line # " & EngineConfig.ReadingLineNumber, Priority.Blue)
+            If TargetListNumber = 0 Then
+                If EngineConfig.CurrentlyVerbose Then
+                    OutputText = "#Clone: Unknown or Unspecified Target Prefix Tag: \n{0}"
+                    OutputText = "#Clone: " & FormatString(OutputText, LoadLine)
+                    Notify(OutputText, Priority.Red)
+                    Notify(Indent(1) & "Line # " & EngineConfig.ReadingLineNumber, Priority.Blue)
+                End If
                 Return True
             End If
             ' The target is looked up by its name and extension without the prefix, in the list
