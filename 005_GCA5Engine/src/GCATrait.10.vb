@@ -298,6 +298,7 @@ Partial Public Class GCATrait
         End If
 
         For Each CurMode In Modes
+            CurModeNum += 1
             TagTemp = CurMode.TagItem("malf")
             If UserMalfswitch Then TagTemp = "0"
             ' The permission is reset on each mode, so a "99" on one mode does not carry over
@@ -435,6 +436,7 @@ Partial Public Class GCATrait
             ' look like "XdY", and each side is solved as an expression.
             If Val(Left$(Maxdam, 1)) = 0 Then GoTo CalcNextnoD
             i = InStr(1, Maxdam, "d")
+            If i = 0 Then GoTo CalcNextnoD
             MaxDice = CInt(Solver(Left$(Maxdam, i - 1), Me))
             MaxAdds = CInt(Solver(Mid$(Maxdam, i + 1), Me))
         End If
@@ -454,7 +456,7 @@ CalcNextnoD:
                 If Mid$(Dam, i + 1, 1) = "x" Then
                     For idChr = i + 2 To Len(Dam)
                         If Not IsNumeric(Mid$(Dam, idChr, 1)) Then
-                            DamType = modTools.OutNumberShorter(Solver(DamType & "*" & Mid$(Dam, i + 2, idChr - i - 1), Me))
+                            DamType = modTools.OutNumberShorter(Solver(DamType & "*" & Mid$(Dam, i + 2, idChr - i - 2), Me))
                             Exit For
                         End If
                     Next idChr
@@ -509,7 +511,7 @@ CalcNextnoD:
                     Dam = "" & CStr(Int(Average)) & "d"
                     ' The fraction past whole dice becomes adds, or one extra die at 0.65 or
                     ' more. Example: 4.57 has fraction 0.57, which gives "+2".
-                    Select Case Average - Int(Average)
+                    Select Case Math.Round(Average - Int(Average), 2, MidpointRounding.AwayFromZero)
                         Case Is <= 0.14   'Smaller than 6 seems trivial and a meaningless distinction
                             Exit Select
                         Case 0.15 To 0.42
