@@ -482,8 +482,10 @@ Partial Public Class GCATrait
                             ' The cap is read as dice before the "d" and adds after it, so "3d+2"
                             ' gives 3 dice and 2 adds.
                             PlusCap = InStr(1, DiceCap, "d")
-                            TempDam1 = Solver(Left(DiceCap, PlusCap - 1), Me)
-                            TempPlus = Solver(Mid(DiceCap, PlusCap + 1), Me)
+                            If PlusCap > 0 Then
+                                TempDam1 = Solver(Left(DiceCap, PlusCap - 1), Me)
+                                TempPlus = Solver(Mid(DiceCap, PlusCap + 1), Me)
+                            End If
                         End If
                     End If
                     CurrentCalcDamage = ""
@@ -506,7 +508,7 @@ Partial Public Class GCATrait
                                 For I = PlusCap + 2 To Len(BaseDamage)
                                     If IsNumeric(Mid(BaseDamage, I, 1)) Then
                                     Else
-                                        CurrentCalcDamage = OutNumberShorter(Solver(CurrentCalcDamage & "*" & Mid(BaseDamage, PlusCap + 2, I - PlusCap - 1), Me))
+                                        CurrentCalcDamage = OutNumberShorter(Solver(CurrentCalcDamage & "*" & Mid(BaseDamage, PlusCap + 2, I - PlusCap - 2), Me))
                                         Exit For
                                     End If
                                 Next I
@@ -567,7 +569,7 @@ Partial Public Class GCATrait
                             Case 1.0 To 12.0
                                 BaseDamage = "" & Int(NewTempDam) & "d"
                                 ' single adder
-                                Decimals = NewTempDam - Int(NewTempDam)
+                                Decimals = Math.Round(NewTempDam - Int(NewTempDam), 2, MidpointRounding.AwayFromZero)
                                 Select Case Decimals
                                     Case Is <= 0.14
                                     Case 0.15 To 0.42
