@@ -418,7 +418,11 @@ Partial Public Class GCATrait
                 NoCalc = DoNoCalc(FinalBonusString)
                 If NoCalc <> 0 Then
                     tstr = tstr & FinalBonusString
-                    finalstr = tstr
+                    If i = 1 Then
+                        finalstr = tstr
+                    Else
+                        finalstr = finalstr & "|" & tstr
+                    End If
                 Else
                     tstr = tstr & FinalBonusString
                     Dim ST As Double = Solver(tstr, Me)
