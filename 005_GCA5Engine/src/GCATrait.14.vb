@@ -74,7 +74,7 @@ Partial Public Class GCATrait
                                     Else
                                         If IncludeBonusText(CurTrait) Then
                                             BonusText = AffectedByBonuses.Item(i).ListAs
-                                            BonusText = BonusListAsSpecialCaseSubs(BonusText, MyOwner.Bonuses.Item(i))
+                                            BonusText = BonusListAsSpecialCaseSubs(BonusText, AffectedByBonuses.Item(i))
                                             BonusListCollection.Add(BonusText, "")
                                         End If
                                     End If
@@ -98,7 +98,7 @@ Partial Public Class GCATrait
                                     Else
                                         If IncludeBonusText(CurTrait) Then
                                             BonusText = AffectedByBonuses.Item(i).ListAs
-                                            BonusText = BonusListAsSpecialCaseSubs(BonusText, MyOwner.Bonuses.Item(i))
+                                            BonusText = BonusListAsSpecialCaseSubs(BonusText, AffectedByBonuses.Item(i))
                                             BonusListCollection.Add(BonusText, "")
                                         End If
                                     End If
@@ -126,7 +126,7 @@ Partial Public Class GCATrait
                                     Else
                                         If IncludeBonusText(CurTrait) Then
                                             BonusText = AffectedByBonuses.Item(i).ListAs
-                                            BonusText = BonusListAsSpecialCaseSubs(BonusText, MyOwner.Bonuses.Item(i))
+                                            BonusText = BonusListAsSpecialCaseSubs(BonusText, AffectedByBonuses.Item(i))
                                             BonusListCollection.Add(BonusText, "")
                                         End If
                                     End If
@@ -206,7 +206,7 @@ Partial Public Class GCATrait
                                     Else
                                         If IncludeBonusText(CurTrait) Then
                                             BonusText = AffectedByBonuses.Item(i).ListAs
-                                            BonusText = BonusListAsSpecialCaseSubs(BonusText, MyOwner.Bonuses.Item(i))
+                                            BonusText = BonusListAsSpecialCaseSubs(BonusText, AffectedByBonuses.Item(i))
                                             BonusListCollection.Add(BonusText, "")
                                         End If
                                     End If
@@ -230,7 +230,7 @@ Partial Public Class GCATrait
                                     Else
                                         If IncludeBonusText(CurTrait) Then
                                             BonusText = AffectedByBonuses.Item(i).ListAs
-                                            BonusText = BonusListAsSpecialCaseSubs(BonusText, MyOwner.Bonuses.Item(i))
+                                            BonusText = BonusListAsSpecialCaseSubs(BonusText, AffectedByBonuses.Item(i))
                                             BonusListCollection.Add(BonusText, "")
                                         End If
                                     End If
@@ -254,7 +254,7 @@ Partial Public Class GCATrait
                                     Else
                                         If IncludeBonusText(CurTrait) Then
                                             BonusText = AffectedByBonuses.Item(i).ListAs
-                                            BonusText = BonusListAsSpecialCaseSubs(BonusText, MyOwner.Bonuses.Item(i))
+                                            BonusText = BonusListAsSpecialCaseSubs(BonusText, AffectedByBonuses.Item(i))
                                             BonusListCollection.Add(BonusText, "")
                                         End If
                                     End If
@@ -343,7 +343,7 @@ Partial Public Class GCATrait
                                     Else
                                         If IncludeBonusText(CurTrait) Then
                                             BonusText = AffectedByBonuses.Item(i).ListAs
-                                            BonusText = BonusListAsSpecialCaseSubs(BonusText, MyOwner.Bonuses.Item(i))
+                                            BonusText = BonusListAsSpecialCaseSubs(BonusText, AffectedByBonuses.Item(i))
                                             Call BonusListCollection.Add(BonusText, "")
                                         End If
                                     End If
@@ -365,7 +365,7 @@ Partial Public Class GCATrait
                                     Else
                                         If IncludeBonusText(CurTrait) Then
                                             BonusText = AffectedByBonuses.Item(i).ListAs
-                                            BonusText = BonusListAsSpecialCaseSubs(BonusText, MyOwner.Bonuses.Item(i))
+                                            BonusText = BonusListAsSpecialCaseSubs(BonusText, AffectedByBonuses.Item(i))
                                             Call BonusListCollection.Add(BonusText, "")
                                         End If
                                     End If
@@ -389,7 +389,7 @@ Partial Public Class GCATrait
                                     Else
                                         If IncludeBonusText(CurTrait) Then
                                             BonusText = AffectedByBonuses.Item(i).ListAs
-                                            BonusText = BonusListAsSpecialCaseSubs(BonusText, MyOwner.Bonuses.Item(i))
+                                            BonusText = BonusListAsSpecialCaseSubs(BonusText, AffectedByBonuses.Item(i))
                                             Call BonusListCollection.Add(BonusText, "")
                                         End If
                                     End If
@@ -457,7 +457,7 @@ Partial Public Class GCATrait
                                     Else
                                         If IncludeBonusText(CurTrait) Then
                                             BonusText = AffectedByBonuses.Item(i).ListAs
-                                            BonusText = BonusListAsSpecialCaseSubs(BonusText, MyOwner.Bonuses.Item(i))
+                                            BonusText = BonusListAsSpecialCaseSubs(BonusText, AffectedByBonuses.Item(i))
                                             BonusListCollection.Add(BonusText, "")
                                         End If
                                     End If
@@ -479,7 +479,7 @@ Partial Public Class GCATrait
                                     Else
                                         If IncludeBonusText(CurTrait) Then
                                             BonusText = AffectedByBonuses.Item(i).ListAs
-                                            BonusText = BonusListAsSpecialCaseSubs(BonusText, MyOwner.Bonuses.Item(i))
+                                            BonusText = BonusListAsSpecialCaseSubs(BonusText, AffectedByBonuses.Item(i))
                                             BonusListCollection.Add(BonusText, "")
                                         End If
                                     End If
@@ -503,7 +503,7 @@ Partial Public Class GCATrait
                                     Else
                                         If IncludeBonusText(CurTrait) Then
                                             BonusText = AffectedByBonuses.Item(i).ListAs
-                                            BonusText = BonusListAsSpecialCaseSubs(BonusText, MyOwner.Bonuses.Item(i))
+                                            BonusText = BonusListAsSpecialCaseSubs(BonusText, AffectedByBonuses.Item(i))
                                             BonusListCollection.Add(BonusText, "")
                                         End If
                                     End If
