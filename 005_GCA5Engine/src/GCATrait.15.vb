@@ -1042,6 +1042,7 @@ Partial Public Class GCATrait
                 ' We will *anticipate* going to RawPointsNeeded.  The traits will look to PLAYED
                 ' to get a better sense of where to finally set the point level
 
+                OrigScore = BaseLevel
                 BaseLevel = RawNeeded
 
                 Calculate()
@@ -1049,7 +1050,7 @@ Partial Public Class GCATrait
                 NewLevel = Level
 
                 If NewLevel = OrigLevel Then
-                    BaseLevel = RawNeeded
+                    BaseLevel = OrigScore
                 Else
                     MyOwner.PushTrickle(Me)
                 End If
