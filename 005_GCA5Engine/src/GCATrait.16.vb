@@ -45,6 +45,7 @@ Partial Public Class GCATrait
                         End Select
 
                     Case XmlNodeType.Text
+                        Me.TagItem(ThisTagName) = Reader.Value
 
                     Case XmlNodeType.EndElement
                         If Reader.Name = "tags" Then
@@ -238,7 +239,7 @@ Partial Public Class GCATrait
 
                         If IssueNewKeys Then
                             'don't add a mod that's locked, but ok to add again in repair mode an existing mod unless it's locked
-                            If Me.TagItem("locked") <> "" Then
+                            If Me.TagItem("locked") <> "" OrElse newmod.TagItem("locked") <> "" Then
                                 addmod = False
                             Else
                                 'NOTE:  For repair purposes we usually do not add a mod if one with that name already exists.
