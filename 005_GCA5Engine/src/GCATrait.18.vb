@@ -233,7 +233,7 @@ Public Class GDFBlockInfo
         Dim lgdfBlock As GDFBlockInfo
         Dim lstrTempBlockName As String
 
-        If Not modTools.InBrackets(BlockName) Then lstrTempName = "[" & lstrTempName & "]"
+        If Not modTools.InAngleBrackets(BlockName) Then lstrTempName = "<" & lstrTempName & ">"
 
         For Each lgdfBlock In CategoryBlocks
 
@@ -398,6 +398,7 @@ Public Class GDFContainer
 
         ' Reset error state.
         MyErrorState = False
+        MyBlocks = New Collection
 
         ' Walk through the lines.
         For lngCounter = 0 To MyLines.Count - 1
@@ -525,6 +526,7 @@ Public Class GDFContainer
             Try
                 lfraWriter.FileOpen(TargetFile, FileWriter.WriteMode.Overwrite)
             Catch ex As Exception
+                MyErrorState = True
                 modUIAssistance.Notify("There was a problem accessing the destination file (" & TargetFile & ")." & vbNewLine & vbNewLine & "Error: " & CStr(Err.Number) & ": " & ex.Message & vbNewLine & "Stack Trace: " & vbNewLine & ex.StackTrace, Priority.Red)
                 MsgBox("There was a problem accessing the destination file (" & TargetFile & ")." & vbNewLine & vbNewLine & "Error: " & CStr(Err.Number) & ": " & ex.Message & vbNewLine & "Stack Trace: " & vbNewLine & ex.StackTrace)
                 lfraWriter.FileClose()
@@ -539,6 +541,7 @@ Public Class GDFContainer
         Try
             lfraReader.FileOpen(TargetFile)
         Catch ex As Exception
+            MyErrorState = True
             modUIAssistance.Notify("There was a problem accessing the destination file (" & TargetFile & ")." & vbNewLine & vbNewLine & "Error: " & CStr(Err.Number) & ": " & ex.Message & vbNewLine & "Stack Trace: " & vbNewLine & ex.StackTrace, Priority.Red)
             MsgBox("There was a problem accessing the destination file (" & TargetFile & ")." & vbNewLine & vbNewLine & "Error: " & CStr(Err.Number) & ": " & ex.Message & vbNewLine & "Stack Trace: " & vbNewLine & ex.StackTrace)
             Exit Sub
@@ -575,12 +578,15 @@ Public Class GDFContainer
         Dim lfraWriter As New FileWriter
         Dim lngCounter As Integer ' General.
 
+        MyErrorState = False
+
         ' Open the file.
         Try
             ' Overwrites SourceFile with the lines as held now. After a ReadFile with
             ' collapsing, the file is saved in collapsed form.
             lfraWriter.FileOpen(MySourceFile, FileWriter.WriteMode.Overwrite)
         Catch ex As Exception
+            MyErrorState = True
             modUIAssistance.Notify("There was a problem accessing the destination file (" & MySourceFile & ")." & vbNewLine & vbNewLine & "Error: " & CStr(Err.Number) & ": " & ex.Message & vbNewLine & "Stack Trace: " & vbNewLine & ex.StackTrace, Priority.Red)
             MsgBox("There was a problem accessing the destination file (" & MySourceFile & ")." & vbNewLine & vbNewLine & "Error: " & CStr(Err.Number) & ": " & ex.Message & vbNewLine & "Stack Trace: " & vbNewLine & ex.StackTrace)
             lfraWriter.FileClose()
