@@ -150,6 +150,7 @@ Partial Public Class GCATrait
                         End If
                     End If
                 Else
+                    BestBonus = Nothing
                     If CurClass.WorstValue <> 0 Then
                         ' The very large start value lets any real bonus win the Worst comparison.
                         ' Ties keep the first bonus met.
@@ -411,6 +412,7 @@ Partial Public Class GCATrait
                         End If
                     End If
                 Else
+                    BestBonus = Nothing
                     If CurClass.WorstValue <> 0 Then
                         ' The large start value lets any real bonus win the Worst comparison.
                         BestValue = 99999999999.0
