@@ -447,7 +447,7 @@ Partial Public Class GCATrait
 		'' Slot 0 starts with the base cost (cost without modifiers)
 
 		Dim nos(5), mults(5), pPcts(5), mPcts(5), pmPcts(5) As Double
-		Dim DoesRound(5) As Boolean
+		Dim DoesRound(5), NoRound(5) As Boolean
 		For i = 0 To 5
 			nos(i) = 0
 			mults(i) = 1
@@ -538,13 +538,15 @@ Partial Public Class GCATrait
 			End Select
 
 			tmpStr = mmbr.TagItem("round").Trim
+			NoRound(i) = False
 			Select Case tmpStr.ToLower
 				Case "up", "yes", "1"
 					DoesRound(i) = True
 				Case "down", "-1"
 					DoesRound(i) = False
 				Case "no", "0", "none"
-					DoesRound(i) = True
+					DoesRound(i) = False
+					NoRound(i) = True
 				Case Else
 					DoesRound(i) = True
 			End Select
@@ -603,6 +605,8 @@ Partial Public Class GCATrait
 							Else
 								TotRunningNos = Int(RunningTot)
 							End If
+						ElseIf NoRound(i) Then
+							TotRunningNos = RunningTot
 						Else
 							' With DoesRound cleared the slot floors instead: 12.8 becomes 12.
 							TotRunningNos = Int(RunningTot)
