@@ -355,7 +355,7 @@ Partial Public Class GCATrait
                                 End If
                             Case "C,1", "C,1-1"
                                 ' "C,1" with size 2 gives "C,1-3".
-                                ReachString = ReachString & "-" & CStr(nTemp + 1)
+                                ReachString = Left(ReachString, 3) & "-" & CStr(nTemp + 1)
                             Case "C,1-2"
                                 ' With "C,1-2" and a size value of 2, the first four characters
                                 ' "C,1-" are kept and the upper bound becomes 2+2, giving "C,1-4".
@@ -719,6 +719,27 @@ Partial Public Class GCATrait
                     If plist > 0 Then
                         bTargetFound = BonusApplies_ByTargetNormal(plist, PrefixNames(x), tTargetExt(x))
 
+                    ElseIf plist < 0 Then
+                        Select Case plist
+                            Case -1 'owner
+                                If TypeOf .Owner Is GCAModifier Then
+                                    bTargetFound = (.Owner.Owner.IDKey > 0 AndAlso .Owner.Owner.IDKey = IDKey)
+                                End If
+                            Case -2 'me
+                                bTargetFound = (.Owner.IDKey > 0 AndAlso .Owner.IDKey = IDKey)
+                            Case -3 'parent
+                                If TypeOf .Owner Is GCATrait Then
+                                    Dim pkey As String = DirectCast(.Owner, GCATrait).ParentKey
+                                    If pkey = "" AndAlso DirectCast(.Owner, GCATrait).TagItem("keep") <> "" Then pkey = "k" & DirectCast(.Owner, GCATrait).TagItem("keep")
+                                    bTargetFound = (pkey <> "" AndAlso pkey = CollectionKey)
+                                End If
+                            Case -4 'child
+                                If TypeOf .Owner Is GCATrait Then
+                                    Dim ckey As String = ParentKey
+                                    If ckey = "" AndAlso TagItem("keep") <> "" Then ckey = "k" & TagItem("keep")
+                                    bTargetFound = (ckey <> "" AndAlso DirectCast(.Owner, GCATrait).CollectionKey = ckey)
+                                End If
+                        End Select
                     ElseIf plist = 0 Then
                         bTargetFound = UnmarkedBonusApplies_Cases(Prefixes(x), PrefixNames(x))
                     End If
