@@ -560,6 +560,7 @@ Partial Public Class GCATrait
                 AbsMaxPoints = Solver(stmp, Me)
             ElseIf stmp.EndsWith("points") Then
                 stmp = Trim(RemoveFromEnd(stmp, "points", True))
+                FoundDef = True
                 useteclev = True
                 AbsMaxPoints = Solver(stmp, Me)
             Else
