@@ -480,8 +480,8 @@ Imports System.Windows.Forms
 
 				N = CInt(TagItem("level"))
 
-				' Only a level of exactly 0 takes the bracketed caption here.
-				If N = 0 Then
+				' Zero and negative levels both take the bracketed caption here.
+				If N <= 0 Then
 					LN = LT
 				Else
 					If N > LCount Then
@@ -687,7 +687,7 @@ Imports System.Windows.Forms
 					End If
 					TagItem = S
 
-				Case "appliedsymbols'"
+				Case "appliedsymbols"
 					S = AppliedSymbols()
 					TagItem = S
 
