@@ -31,8 +31,8 @@ Public Class GMConsoleContainer
         Set(ByVal value As GCACharacter)
             MyChar = value
             ' A title that was already set or loaded is kept. Only an empty title is filled from
-            ' the character, and then value must not be Nothing.
-            If Me.Title = "" Then
+            ' the character, when one is given.
+            If Me.Title = "" AndAlso MyChar IsNot Nothing Then
                 Me.Title = MyChar.FullName
             End If
             SetCurrentValues()
@@ -539,6 +539,7 @@ Public Class GMConsoleContainer
         xmlr = xmlR.Create(MnStrR, xrs)
         Me.XMLRead(xmlr)
         xmlr.Close()
+        SetCurrentValues()
     End Sub
 
 End Class
