@@ -112,7 +112,7 @@ Public Class GroupedTraitListBuilder
   Public Sub BuildGroupedTraits(Optional ReplacementList As SortedTraitCollection = Nothing, Optional OverrideGroupingOptions As TraitListGroupingOptions = Nothing)
     ' Each build swaps in new collections; references handed out earlier keep the old results.
     MyValuesToGroupBy = New Collection
-    MyGroupedTraits = New Dictionary(Of String, Collection)
+    MyGroupedTraits = New Dictionary(Of String, Collection)(StringComparer.OrdinalIgnoreCase)
 
     ' Results are reset before this range check, so a type outside 0 to 12 leaves empty lists
     ' rather than the previous build's.
@@ -450,7 +450,7 @@ Public Class GroupedTraitListBuilder
             End If
           Next
 
-          If UseChoicesList Then
+          If UseChoicesList AndAlso MyGroupedTraits.ContainsKey("") Then
             OtherValuesCollection = MyGroupedTraits("")
 
             For Each GroupName In MyValuesToGroupBy
@@ -476,11 +476,15 @@ Public Class GroupedTraitListBuilder
               AllNumericValues(curTrait) = MyValuesToGroupBy(curTrait + 1)
             Next
             SortDoubleArray(AllNumericValues)
+            Dim OldValues As Collection = MyValuesToGroupBy
             MyValuesToGroupBy = New Collection
             For curTrait = 0 To UBound(AllNumericValues)
-              ' Group names are rebuilt from Double.ToString, so the list holds the numbers' own
-              ' text form.
-              MyValuesToGroupBy.Add(AllNumericValues(curTrait).ToString, AllNumericValues(curTrait).ToString)
+              ' Group names keep their original text, placed in the numbers' sorted order.
+              For Each v As String In OldValues
+                If CDbl(v) = AllNumericValues(curTrait) AndAlso Not MyValuesToGroupBy.Contains(v) Then
+                  MyValuesToGroupBy.Add(v, v)
+                End If
+              Next
             Next
 
 
