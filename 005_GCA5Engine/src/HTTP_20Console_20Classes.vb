@@ -412,7 +412,7 @@ ConsoleColumnFinished:
                     If Reader.Name = "consolesingleblock" Then
                         MyBlock = New GMConsoleItem
                         MyBlock.XMLRead(Reader)
-                        Blocks.Add(MyBlock)
+                        AddBlock(MyBlock)
                     End If
                 Case System.Xml.XmlNodeType.EndElement
                     If Reader.Name = ClosingBlock Then GoTo XMLReadBlocksFinished
