@@ -72,6 +72,7 @@ Imports System.Xml
     ''' </summary>
     Public Sub Clear()
         Name = ""
+        Description = ""
         Lines = New Collection
         Notes = New Collection
     End Sub
