@@ -231,7 +231,9 @@ Public Class LibrarySettings
         ShowLC_SetByFile = UserSettings.ShowLC_SetByFile
     End Sub
     Public Sub CopyTo(Target As LibrarySettings)
-        Target = New LibrarySettings(Me)
+        For Each P As System.Reflection.PropertyInfo In GetType(LibrarySettings).GetProperties()
+            P.SetValue(Target, P.GetValue(Me, Nothing), Nothing)
+        Next
     End Sub
 
     ''' <summary>
