@@ -282,9 +282,15 @@ Public Class LoadOut
     For i = 1 To OrderedLayers.Count
       LayerItem = OrderedLayers.Item(i)
       itm = LayerItem.Item
-      ' The target gets a new collection holding these same LayerItem entries, keyed by their
-      ' item.
-      TargetCopy.OrderedLayers.Add(LayerItem, itm.CollectionKey)
+      ' The target gets a new collection holding copies of these LayerItem entries, keyed by
+      ' their item.
+      Dim NewLayerItem As GCA5Engine.LayerItem = New GCA5Engine.LayerItem
+      NewLayerItem.Item = itm
+      NewLayerItem.IsInnate = LayerItem.IsInnate
+      NewLayerItem.CountAsLayer = LayerItem.CountAsLayer
+      NewLayerItem.IsFlexible = LayerItem.IsFlexible
+      NewLayerItem.FootnoteSymbol = LayerItem.FootnoteSymbol
+      TargetCopy.OrderedLayers.Add(NewLayerItem, itm.CollectionKey)
     Next i
 
     TargetCopy.UserOrderedLayers = UserOrderedLayers
@@ -294,9 +300,8 @@ Public Class LoadOut
     TargetCopy.ShieldArcs = New Collection
     For i = 1 To ShieldItems.Count
       TargetCopy.ShieldItems.Add(ShieldItems(i))
-      ' ShieldArcs is read by position here, so it must list arcs in the same order as
-      ' ShieldItems.
-      TargetCopy.ShieldArcs.Add(ShieldArcs(i), ShieldItems(i).CollectionKey)
+      ' ShieldArcs is read by each shield's key here.
+      TargetCopy.ShieldArcs.Add(ShieldArcs(ShieldItems(i).CollectionKey), ShieldItems(i).CollectionKey)
     Next i
 
     Body.CopyTo(TargetCopy.Body)
@@ -929,8 +934,8 @@ Public Class LoadOut
 
           Else
             ' A trait without a location adds its DB to the shield total rather than to any body
-            ' location.
-            ShieldBonus = ShieldBonus + CDbl(ItmDB)
+            ' location. Armor items are counted in the armor-items loop below.
+            If Not ArmorItems.Contains(curItm.CollectionKey) Then ShieldBonus = ShieldBonus + CDbl(ItmDB)
           End If
         End If
 
