@@ -129,8 +129,9 @@ Imports System.Xml
         Get
             If Index Is Nothing Then Return Nothing
             If TypeOf Index Is Integer Then
-                If Index = 0 Then Return Nothing
+                If Index < 1 Then Return Nothing
                 If Index > MyLoadOutsByName.Count Then Return Nothing
+                Return MyLoadOutsBySafeName.Item(CInt(Index))
             ElseIf TypeOf Index Is String Then
                 If Index.trim() = "" Then Return Nothing
             Else
