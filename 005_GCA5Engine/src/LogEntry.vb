@@ -54,7 +54,7 @@ Imports System.IO
     End Function
 
     Function SortDate() As String
-        Return Format(pEntryDate, "u")
+        Return Format(CDate(pEntryDate), "u")
 
     End Function
 
