@@ -276,10 +276,11 @@ Public Class ModeManager
         ' Copies all modes to the Target
         Dim SrcMode As Mode, NewMode As Mode
         For Each SrcMode In MyModes
-            ' Each target mode is a new object owned by this manager's owner, so source modes are
+            ' Each target mode is a new object owned by the target's owner, so source modes are
             ' not shared. Modes are appended, and duplicate keys are skipped.
-            NewMode = New Mode(MyOwner)
+            NewMode = New Mode(Target.Owner)
             SrcMode.CopyTo(NewMode)
+            NewMode.Owner = Target.Owner
             Target.AddMode(NewMode)
         Next
     End Sub  'CopyTo
