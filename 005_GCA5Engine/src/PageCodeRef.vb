@@ -71,6 +71,7 @@
         BookCode = BookString
         ' An unknown book code leaves an empty Book and PDFPage 0.
         Book = New BookRef
+        PDF = ""
         PDFPage = 0
         If BookCodes.ContainsKey(BookCode.ToLower) Then
             'Lookup page number and determine appropriate PDF
