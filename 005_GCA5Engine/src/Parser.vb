@@ -648,6 +648,8 @@ Public Class Parser
             If OK Then
                 If LCase(Mid(Source, i, Len(Sep))) = LCase(Sep) Then
                     CurField = CurField + 1
+                    ' Continue after the whole separator, as LongParseWithMatching does.
+                    i = i + Max(Len(Sep) - 1, 0)
                 End If
             End If
         Next
