@@ -277,11 +277,12 @@ Imports System.Drawing
         ' Returns the requested parameter
         '
         Get
-            Dim TempFont As New Font("Times New Roman", 12.0)
+            Dim TempFont As Font
             If Not CurSectionName = "" AndAlso Not PropertyName = "" Then
                 Return FontValue(CurSectionName, PropertyName)
             End If
 
+            TempFont = New Font("Times New Roman", 12.0)
             Return TempFont
         End Get
         Set(value As Font)
@@ -735,11 +736,11 @@ ByVal DefaultValue As Color) As Color
         ' Returns the requested parameter
         '
         Get
-            ' A new 12-point Times New Roman font is created on every read, even when a stored
-            ' value is returned instead.
-            Dim TempFont As New Font("Times New Roman", 12.0)
+            ' A new 12-point Times New Roman font is created only when no stored value is
+            ' returned.
+            Dim TempFont As Font
             If SectionName = "" OrElse PropertyName = "" Then
-                Return TempFont
+                Return New Font("Times New Roman", 12.0)
             End If
 
             If MySections.Contains(SectionName) Then
@@ -747,8 +748,10 @@ ByVal DefaultValue As Color) As Color
                 If CurSection.Contains(PropertyName) Then
                     CurProperty = CurSection(PropertyName)
                     TempFont = ReturnFontFromInfoString(CurProperty.Value)
+                    Return TempFont
                 End If
             End If
+            TempFont = New Font("Times New Roman", 12.0)
             Return TempFont
 
         End Get
@@ -822,7 +825,7 @@ ByVal DefaultValue As Font) As Font
                 CurProperty = CurSection(PropertyName)
             End If
             CurProperty.Value = ReturnFontInfoString(value)
-            CurProperty.Type = SettingTypes.ColorType
+            CurProperty.Type = SettingTypes.FontType
             CurProperty.Section = SectionName
             CurProperty.Name = PropertyName
         End Set
@@ -1067,9 +1070,13 @@ Optional ByVal DefaultValue As Boolean = False) As Boolean
                     ' The brackets are stripped and the name is trimmed, so "[ Display ]" loads as
                     ' section "Display".
                     CurSectionName = CurLine.Substring(1, Len(CurLine) - 2).Trim
-                    CurSection = New Collection
-                    MySections.Add(CurSection, CurSectionName)
-                    MySectionNames.Add(CurSectionName, CurSectionName)
+                    If MySections.Contains(CurSectionName) Then
+                        CurSection = MySections(CurSectionName)
+                    Else
+                        CurSection = New Collection
+                        MySections.Add(CurSection, CurSectionName)
+                        MySectionNames.Add(CurSectionName, CurSectionName)
+                    End If
                 End If
                 Continue For
             End If
