@@ -30,7 +30,7 @@ Public Class SheetActionField
 	Public Property ActionType As SheetAction
 
 
-	Public Property HighlightPen As New Pen(New SolidBrush(Color.FromArgb(128, Color.ForestGreen)), 4)
+	Public Property HighlightPen As New Pen(Color.FromArgb(128, Color.ForestGreen), 4)
 	Public Property EdgeAlign As EdgeAlign = EdgeAlign.Inside
 	Public Property Dock As PanelDockStyle = PanelDockStyle.None
 	Public Property Image As Image = Nothing
