@@ -129,6 +129,7 @@ Public Class SortedCatCollection
             pError = 9
             Exit Sub
         Else
+            pTypeCounts(CType(pItems.Item(CurSortOrder.Item(Index - 1)), Category).ItemType) -= 1
             pItems.Remove(CurSortOrder.Item(Index - 1))
             CurSortOrder.RemoveAt(Index - 1)
         End If
@@ -142,6 +143,7 @@ Public Class SortedCatCollection
             pError = 5
             Exit Sub
         Else
+            pTypeCounts(CType(pItems.Item(Index), Category).ItemType) -= 1
             CurSortOrder.RemoveAt(ItemNum)
             pItems.Remove(Index)
         End If
