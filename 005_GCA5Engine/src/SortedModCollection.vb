@@ -72,6 +72,8 @@ Public Class SortedModCollection
             pItems.Add(newItem, Key)
             CurSortOrder.Insert(NewPosition, Key)
         Catch ex As Exception
+            pError = Err.Number
+            If pItems.Contains(Key) Then pItems.Remove(Key)
             MsgBox("clsSortedModCollection.Add: " & Err.Number & ": " & ex.Message & vbCrLf & "Stack Trace: " & vbCrLf & ex.StackTrace)
         End Try
 
