@@ -302,10 +302,10 @@ Imports System.Text
                             Notify(Indent(1) & Values(intLoop), Priority.None)
                             Notify(Indent(1) & "Line: " & EngineConfig.ReadingLineNumber, Priority.Blue)
                         End If
-                        Name = Values(intLoop)
-                        If CurrentFileBeingProcessed <> "" Then
+                        If CurrentFileBeingProcessed <> "" AndAlso Name <> "" Then
                             AddTouchListEntry(CurrentFileBeingProcessed, "{\b\cf2 DupeTag:} 'Name' replaced with: '" & Values(intLoop) & "'.")
                         End If
+                        Name = Values(intLoop)
                     Case = "nameext"
                         If NameExt <> "" AndAlso EngineConfig.VerboseBookProcessing Then
                             Notify("System Trait: " & FullName, Priority.Red)
@@ -317,10 +317,10 @@ Imports System.Text
                             Notify(Indent(1) & Values(intLoop), Priority.None)
                             Notify(Indent(1) & "Line: " & EngineConfig.ReadingLineNumber, Priority.Blue)
                         End If
-                        NameExt = Values(intLoop)
-                        If CurrentFileBeingProcessed <> "" Then
+                        If CurrentFileBeingProcessed <> "" AndAlso NameExt <> "" Then
                             AddTouchListEntry(CurrentFileBeingProcessed, "{\b\cf2 DupeTag:} 'NameExt' replaced with: '" & Values(intLoop) & "'.")
                         End If
+                        NameExt = Values(intLoop)
                     ' Category, x and page merge a repeated value into the existing one through
                     ' InsertListIntoList. Name, nameext and all other tags keep only the last
                     ' value.
