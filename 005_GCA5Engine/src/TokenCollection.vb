@@ -59,11 +59,11 @@ End Class
     Public Sub Add(ByVal newItem As Token, Optional ByVal Key As String = "")
         pError = 0
         ' A duplicate key is ignored silently: the existing token stays and ErrorCode remains 0.
-        If pItems.Contains(Key) Then
+        If Key <> "" AndAlso pItems.Contains(Key) Then
             Exit Sub
         Else
             Try
-                pItems.Add(newItem, Key)
+                pItems.Add(newItem, If(Key = "", Nothing, Key))
             Catch ex As Exception
                 MsgBox("TokenCollection.Add: " & Err.Number & ": " & ex.Message & vbCrLf & "Stack Trace: " & vbCrLf & ex.StackTrace)
                 Notify("TokenCollection.Add: " & Err.Number & ": " & ex.Message & vbCrLf & "Stack Trace: " & vbCrLf & ex.StackTrace, Priority.None)
