@@ -479,6 +479,7 @@ Public Class TraitSelectorCriteria
     End Function
 
     Public Overrides Function ToString() As String
+        If MySubCriteria <> "" Then Return MyTag + " " + MyComparison.ToUpper + " " + MySubCriteria + " " + MyTagValue.Trim
         Return MyTag + " " + MyComparison.ToUpper + " " + MyTagValue
     End Function
 End Class
