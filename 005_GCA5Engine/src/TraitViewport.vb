@@ -350,7 +350,7 @@ Public Class TraitViewport
                     End If
                     ' A combined category is dropped only when no library trait in this view uses
                     ' it.
-                    If Not MySystemCats.Contains(CatKey) Then
+                    If Not MySystemCats.Contains(CatKey) AndAlso MyCombinedCats.Contains(CatKey) Then
                         MyCombinedCats.Remove(CatKey)
                         CharacterCatRemoved = True
                     End If
