@@ -199,16 +199,15 @@ Public Class TraitViewportDisplay
         MyColumns = New Collection
         Dim Temp As String()
 
-        ' Element names are remembered and acted on when their text node arrives. Names are
-        ' matched in lower case because XMLWrite writes them that way. The loop stops at this
+        ' Element names are remembered and acted on when their text node arrives; the columns,
+        ' fieldobjects and groupingoptions blocks are read as soon as their element starts. Names
+        ' are matched in lower case because XMLWrite writes them that way. The loop stops at this
         ' display's own end element.
         Do While Reader.Read
 
             Select Case Reader.NodeType
                 Case Xml.XmlNodeType.Element
                     NodeName = Reader.Name
-                Case Xml.XmlNodeType.Text
-                    Dim CurrentText As String = Reader.Value
 
                     Select Case NodeName
 
@@ -219,6 +218,12 @@ Public Class TraitViewportDisplay
                             XMLReadFieldObjectsBlock(Reader)
                         Case "groupingoptions"
                             GroupingOptions.XMLRead(Reader)
+
+                    End Select
+                Case Xml.XmlNodeType.Text
+                    Dim CurrentText As String = Reader.Value
+
+                    Select Case NodeName
 
                         Case "Name".ToLower
                             Me.Name = CurrentText
