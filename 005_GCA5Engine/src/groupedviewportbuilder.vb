@@ -117,7 +117,7 @@ End Sub
 ''' </summary>
 Public Sub BuildGroupedTraits()
 	MyValuesToGroupBy = New Collection
-	MyGroupedTraits = New Dictionary(of String,Collection)
+	MyGroupedTraits = New Dictionary(of String,Collection)(System.StringComparer.OrdinalIgnoreCase)
 	if CInt(MyViewport.Definition.TraitType) > CInt(GCATraitType.Technique) then Exit Sub
 	if CInt(MyViewport.Definition.TraitType) < CInt(GCATraitType.Trait) then Exit Sub
   
@@ -342,9 +342,15 @@ Public Sub BuildGroupedTraits()
 			  	values(index) = CDbl(MyValuesToGroupBy.Item(index + 1))
       	Next
 			  SortDoubleArray(values)
+				Dim oldvalues As Collection = MyValuesToGroupBy
         MyValuesToGroupBy = New Collection
 	  		For index = 0 to Ubound(values)
-			  	MyValuesToGroupBy.Add(values(index).ToString, values(index).ToString)
+					For each valuetotag In oldvalues
+						If CDbl(valuetotag) = values(index) AndAlso Not(MyValuesToGroupBy.Contains(valuetotag)) Then
+							MyValuesToGroupBy.Add(valuetotag, valuetotag)
+							Exit For
+						End If
+					Next
       	Next
 			Else
 				Dim sortedvalues As New SortedStringCollection
