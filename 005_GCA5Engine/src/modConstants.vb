@@ -398,6 +398,7 @@ Public Module modConstants
 
         SVEH = AddressOf XMLSchemaReadingHandler
         XS = System.Xml.Schema.XmlSchema.Read(XSR, SVEH)
+        XSR.Close()
         XSS.Add(XS)
 
         Dim settings As XmlReaderSettings = New XmlReaderSettings()
@@ -472,6 +473,7 @@ Public Module modConstants
 
         SVEH = AddressOf XMLSchemaReadingHandler
         XS = System.Xml.Schema.XmlSchema.Read(XSR, SVEH)
+        XSR.Close()
         XSS.Add(XS)
 
         Dim settings As XmlReaderSettings = New XmlReaderSettings()
