@@ -7,6 +7,8 @@ Option Explicit On
 ''' </summary>
 Public Module modEval
 
+    <System.ThreadStatic> Private EvalFailed As Boolean
+
     ' MathParser
     Public Function Evaluate(ByVal Equation As String) As Double
         ' Precedence, strongest first: brackets, ^, then * / \ MOD, then + -, then >= <= <>,
@@ -49,8 +51,9 @@ Public Module modEval
                 If RightO = 0 Then GoTo GetOut
                 NewRight = Mid(TempCh, RightO + 1)
                 TempCh = Mid(TempCh, 2, RightO - 2)
+                EvalFailed = False
                 rv = Evaluate(TempCh)
-                If InStr(TempCh, "%") <> 0 Then GoTo GetOut
+                If EvalFailed Then GoTo GetOut
                 Equation = NewLeft & Trim(Str(rv)) & NewRight
                 PosOfOp = InStr(Equation, "(")
             End While
@@ -109,7 +112,7 @@ Public Module modEval
                     If second = 0 Then GoTo GetOut
                     rv = first / second
                 ElseIf PosOfOp = pos(3) Then
-                    If second = 0 Then GoTo GetOut
+                    If CLng(second) = 0 Then GoTo GetOut
                     ' With Option Strict Off, \ converts both Double operands to Long before
                     ' dividing, so fractional operands are rounded first.
                     rv = first \ second
@@ -266,6 +269,7 @@ Public Module modEval
         End If
 
 GetOut:
+        EvalFailed = True
         outval = 0.0
         Equation = "%" & Equation
         Return outval
