@@ -82,6 +82,7 @@ Partial Public Module modHelperFunctions
 
         Do
             If TypeOf unknownOwner Is GCATrait Then Return unknownOwner
+            If unknownOwner Is Nothing OrElse TypeOf unknownOwner Is GCACharacter Then Return Nothing
             unknownOwner = unknownOwner.Owner
         Loop
 
@@ -487,14 +488,15 @@ Partial Public Module modHelperFunctions
     End Sub
 
     Public Function PlainText(rtfText As String) As String
-        Dim RichText As New RichTextBox()
-        Try
-            ' Text that is not valid RTF is returned unchanged.
-            RichText.Rtf = rtfText
-        Catch ex As Exception
-            Return rtfText
-        End Try
-        Return RichText.Text
+        Using RichText As New RichTextBox()
+            Try
+                ' Text that is not valid RTF is returned unchanged.
+                RichText.Rtf = rtfText
+            Catch ex As Exception
+                Return rtfText
+            End Try
+            Return RichText.Text
+        End Using
     End Function
 
     Private Function FormatStringProcessor(ret As String) As String
