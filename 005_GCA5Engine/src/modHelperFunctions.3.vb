@@ -2,6 +2,7 @@ Imports System.Windows.Forms
 Imports System.Xml
 Imports System.Drawing
 Imports System.Drawing.Printing
+Imports System.Collections.Generic
 
 Partial Public Module modHelperFunctions
 
@@ -97,6 +98,23 @@ Partial Public Module modHelperFunctions
     End Function
 
     ''' <summary>
+    ''' Returns a copy of the built-in body image that the caller owns.
+    ''' </summary>
+    Private Function NewBodyLocationsImage() As Drawing.Bitmap
+        Using ResourceImage As Drawing.Bitmap = My.Resources.image_body_locations_small
+            Return New Drawing.Bitmap(ResourceImage)
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Adds a drawing object to a list whose entries are disposed later, and returns it.
+    ''' </summary>
+    Private Function KeepForDisposal(Of T As IDisposable)(ByVal Owned As List(Of IDisposable), ByVal Item As T) As T
+        Owned.Add(Item)
+        Return Item
+    End Function
+
+    ''' <summary>
     ''' Retrieves a scaled down graphic of the protection body with protection boxes
     ''' </summary>
     ''' <param name="Settings"></param>
@@ -125,6 +143,7 @@ Partial Public Module modHelperFunctions
         Dim ProtectionMessage As String
         Dim TargetSize As Size
         Dim ProtectionMessageImage As Bitmap
+        Dim BodyImageIsOwned As Boolean
 
         'Settings
         TargetStringFormat = New StringFormat
@@ -143,7 +162,7 @@ Partial Public Module modHelperFunctions
         ImageScaleFactor = 1
         ' Without a character, the built-in body image is returned at its own size, with no
         ' scaling, boxes or message.
-        MyBodyImage = New Drawing.Bitmap(My.Resources.image_body_locations_small)
+        MyBodyImage = NewBodyLocationsImage()
         TargetLoadout = New LoadOut
         If Settings.Character Is Nothing Then
             Return MyBodyImage
@@ -178,18 +197,21 @@ Partial Public Module modHelperFunctions
         End If
 
         'Do all the work within the selected loadout
+        MyBodyImage.Dispose()
+        BodyImageIsOwned = True
         TargetLoadout = Settings.LoadOut
         If Not TargetLoadout.BodyImage.Image Is Nothing Then
             Try
                 ' A failure reading the embedded body image is reported, and the built-in image is
                 ' used instead.
                 MyBodyImage = TargetLoadout.BodyImage.Image
+                BodyImageIsOwned = False
             Catch ex As Exception
                 Notify("Bad Body Image embedded in character", Priority.Red)
-                MyBodyImage = New Bitmap(My.Resources.image_body_locations_small)
+                MyBodyImage = NewBodyLocationsImage()
             End Try
         Else
-            MyBodyImage = New Bitmap(My.Resources.image_body_locations_small)
+            MyBodyImage = NewBodyLocationsImage()
         End If
         ' A width of 0 means the body image's own width, and that value is written back into
         ' Settings.
@@ -209,6 +231,7 @@ Partial Public Module modHelperFunctions
             TextSize = TestGraphics.MeasureString(ProtectionMessage, TargetFont, DeleteMeRect.Width, TargetStringFormat)
             TextHeight = Math.Round(TextSize.Height) + 1
             TestGraphics.Dispose()
+            TestBitmap.Dispose()
         End If
 
         TempPoint = New Point(0, 0)
@@ -228,6 +251,7 @@ Partial Public Module modHelperFunctions
         ' The canvas is cleared first so transparent parts of the body image show the back colour.
         MyGraphics.Clear(TargetColorSettings.BackColor)
         MyGraphics.DrawImage(MyBodyImage, DeleteMeRect)
+        If BodyImageIsOwned Then MyBodyImage.Dispose()
 
         Dim i As Integer
         Dim myLocation As BodyItem
@@ -419,6 +443,7 @@ Partial Public Module modHelperFunctions
         Dim att As Drawing.Imaging.ImageAttributes
         Dim LayersMessageLeftBound As Integer
         Dim LayersTextWidth As Integer
+        Dim OwnedGdiObjects As New List(Of IDisposable)
 
         'Make stringformat objects for drawing
         HeaderStringFormat = New StringFormat
@@ -449,9 +474,9 @@ Partial Public Module modHelperFunctions
         BoxHeight = 0
         AnonRect = New RectangleF(0, 0, 0, 0)
         HasUnstackedItems = False
-        LayersBrush = New SolidBrush(Color.Red)
-        NotificationBrush = New SolidBrush(Color.Gray)
-        NotificationTextBrush = New SolidBrush(Color.White)
+        LayersBrush = KeepForDisposal(OwnedGdiObjects, New SolidBrush(Color.Red))
+        NotificationBrush = KeepForDisposal(OwnedGdiObjects, New SolidBrush(Color.Gray))
+        NotificationTextBrush = KeepForDisposal(OwnedGdiObjects, New SolidBrush(Color.White))
         IsStacked = False
 
         'Decide on some settings
@@ -576,15 +601,17 @@ Partial Public Module modHelperFunctions
 
             'Fill the rectangle
             g.FillRectangle(myPathGradientBrush, MainRectangle)
+            myPathGradientBrush.Dispose()
+            MyPath.Dispose()
         End If
 
-        BackColorBrush = New System.Drawing.SolidBrush(TargetColorSettings.BackColor)
-        LineColorPen = New Pen(TargetColorSettings.BorderColor)
+        BackColorBrush = KeepForDisposal(OwnedGdiObjects, New System.Drawing.SolidBrush(TargetColorSettings.BackColor))
+        LineColorPen = KeepForDisposal(OwnedGdiObjects, New Pen(TargetColorSettings.BorderColor))
         ' Multiple layers get a red outer border when AllowRedForLayersIssues is set. That border
         ' is drawn last and is not inset, so it reaches one pixel beyond the fill on the right and
         ' bottom.
-        If MyBodyPart.Layers > 1 AndAlso Settings.AllowRedForLayersIssues Then LineColorPen = New Pen(Color.Red)
-        If IsStacked Then LineColorPen = New Pen(Color.Gold)
+        If MyBodyPart.Layers > 1 AndAlso Settings.AllowRedForLayersIssues Then LineColorPen = KeepForDisposal(OwnedGdiObjects, New Pen(Color.Red))
+        If IsStacked Then LineColorPen = KeepForDisposal(OwnedGdiObjects, New Pen(Color.Gold))
 
         'Draw the fillrect and square
         g.FillRectangle(BackColorBrush, PosX, PosY, PieceSize.Width, PieceSize.Height)
@@ -607,24 +634,24 @@ Partial Public Module modHelperFunctions
         ' colour is used instead. The border and fore colours below follow the same rule.
         If TargetColorSettings.TitleBackColor = Nothing OrElse TargetColorSettings.TitleBackColor = Color.Transparent Then
             'No title backback color specified
-            BackBrush = New System.Drawing.SolidBrush(TargetColorSettings.HeaderBackColor)
+            BackBrush = KeepForDisposal(OwnedGdiObjects, New System.Drawing.SolidBrush(TargetColorSettings.HeaderBackColor))
         Else
             'Title backcolor was specified
-            BackBrush = New System.Drawing.SolidBrush(TargetColorSettings.TitleBackColor)
+            BackBrush = KeepForDisposal(OwnedGdiObjects, New System.Drawing.SolidBrush(TargetColorSettings.TitleBackColor))
         End If
         If TargetColorSettings.TitleBorderColor = Nothing OrElse TargetColorSettings.TitleBorderColor = Color.Transparent Then
             'No title bordercolor was specified
-            SquarePen = New System.Drawing.Pen(TargetColorSettings.HeaderBorderColor)
+            SquarePen = KeepForDisposal(OwnedGdiObjects, New System.Drawing.Pen(TargetColorSettings.HeaderBorderColor))
         Else
             'Title bordercolor was specified
-            SquarePen = New System.Drawing.Pen(TargetColorSettings.TitleBorderColor)
+            SquarePen = KeepForDisposal(OwnedGdiObjects, New System.Drawing.Pen(TargetColorSettings.TitleBorderColor))
         End If
         If TargetColorSettings.TitleForeColor = Nothing OrElse TargetColorSettings.TitleForeColor = Color.Transparent Then
             'No title forecolor was specified
-            TextBrush = New System.Drawing.SolidBrush(TargetColorSettings.HeaderForeColor)
+            TextBrush = KeepForDisposal(OwnedGdiObjects, New System.Drawing.SolidBrush(TargetColorSettings.HeaderForeColor))
         Else
             'Title forecolor was specified
-            TextBrush = New System.Drawing.SolidBrush(TargetColorSettings.TitleForeColor)
+            TextBrush = KeepForDisposal(OwnedGdiObjects, New System.Drawing.SolidBrush(TargetColorSettings.TitleForeColor))
 
         End If
 
@@ -633,10 +660,10 @@ Partial Public Module modHelperFunctions
         LayersBrush = BackBrush
         If MyBodyPart.Layers > 1 AndAlso Settings.AllowRedForLayersIssues Then
             'Make the color red because we have multiple layers of armor
-            SquarePen = New System.Drawing.Pen(Color.Red)
-            BackBrush = New System.Drawing.SolidBrush(Color.Red)
-            TextBrush = New System.Drawing.SolidBrush(Color.White)
-            LayersBrush = New System.Drawing.SolidBrush(Color.Red)
+            SquarePen = KeepForDisposal(OwnedGdiObjects, New System.Drawing.Pen(Color.Red))
+            BackBrush = KeepForDisposal(OwnedGdiObjects, New System.Drawing.SolidBrush(Color.Red))
+            TextBrush = KeepForDisposal(OwnedGdiObjects, New System.Drawing.SolidBrush(Color.White))
+            LayersBrush = KeepForDisposal(OwnedGdiObjects, New System.Drawing.SolidBrush(Color.Red))
         End If
         TargetPoint = New Point(PosX, PosY + DiffHeight)
         TargetSize = New Size(PieceWidth, BlockHeight)
@@ -658,6 +685,8 @@ Partial Public Module modHelperFunctions
             TargetPoint = New Point(PosX + TextWidth + 1, PosY + DiffHeight + ((BlockHeight - 16) \ 2))
             LocationBitmap = My.Resources.alpha_16_layers
             g.DrawImage(LocationBitmap, New Rectangle(TargetPoint.X, TargetPoint.Y, 16, 16), 0, 0, LocationBitmap.Width, LocationBitmap.Height, GraphicsUnit.Pixel, att)
+            LocationBitmap.Dispose()
+            att.Dispose()
 
             'Offset the text when drawing it horizontally
             TextSize = g.MeasureString(LayersText, TargetFont, TextWidth, HeaderStringFormat)
@@ -695,7 +724,7 @@ Partial Public Module modHelperFunctions
                 ' when HasUnstackedItems is set, so this branch always runs before them.
                 LayersBrush = Brushes.MistyRose
             Else
-                LayersBrush = New System.Drawing.SolidBrush(TargetColorSettings.AltTraitBackColor)
+                LayersBrush = KeepForDisposal(OwnedGdiObjects, New System.Drawing.SolidBrush(TargetColorSettings.AltTraitBackColor))
             End If
             ' The column starts 17 px from the right edge but is 18 px wide, so it also covers the
             ' pixel where the outer border is drawn afterwards.
@@ -778,9 +807,9 @@ Partial Public Module modHelperFunctions
         End If
 
         'Draw the DR line
-        BackBrush = New System.Drawing.SolidBrush(TargetColorSettings.TraitBackColor)
-        SquarePen = New System.Drawing.Pen(TargetColorSettings.TraitBorderColor)
-        TextBrush = New System.Drawing.SolidBrush(TargetColorSettings.TraitForeColor)
+        BackBrush = KeepForDisposal(OwnedGdiObjects, New System.Drawing.SolidBrush(TargetColorSettings.TraitBackColor))
+        SquarePen = KeepForDisposal(OwnedGdiObjects, New System.Drawing.Pen(TargetColorSettings.TraitBorderColor))
+        TextBrush = KeepForDisposal(OwnedGdiObjects, New System.Drawing.SolidBrush(TargetColorSettings.TraitForeColor))
         TargetPoint = New Point(PosX, PosY + DiffHeight)
         TargetSize = New Size(TextWidth, BlockHeight)
         LocationBox = New RectangleF(TargetPoint, TargetSize)
@@ -821,6 +850,8 @@ Partial Public Module modHelperFunctions
             g.FillRectangle(LayersBrush, LocationBox)
             LocationBitmap = My.Resources.alpha_16_physical
             g.DrawImage(LocationBitmap, New Rectangle(TargetPoint.X, TargetPoint.Y, 16, 16), 0, 0, LocationBitmap.Width, LocationBitmap.Height, GraphicsUnit.Pixel, att)
+            LocationBitmap.Dispose()
+            att.Dispose()
 
         End If
 
@@ -847,12 +878,12 @@ Partial Public Module modHelperFunctions
             End If
 
             'Draw the DB line
-            SquarePen = New System.Drawing.Pen(TargetColorSettings.BorderColor)
+            SquarePen = KeepForDisposal(OwnedGdiObjects, New System.Drawing.Pen(TargetColorSettings.BorderColor))
             g.DrawLine(SquarePen, PosX, PosY + DiffHeight, PosX + PieceSize.Width, PosY + DiffHeight)
             DiffHeight = DiffHeight + 1
-            BackBrush = New System.Drawing.SolidBrush(TargetColorSettings.AltTraitBackColor)
-            SquarePen = New System.Drawing.Pen(TargetColorSettings.AltTraitBorderColor)
-            TextBrush = New System.Drawing.SolidBrush(TargetColorSettings.AltTraitForeColor)
+            BackBrush = KeepForDisposal(OwnedGdiObjects, New System.Drawing.SolidBrush(TargetColorSettings.AltTraitBackColor))
+            SquarePen = KeepForDisposal(OwnedGdiObjects, New System.Drawing.Pen(TargetColorSettings.AltTraitBorderColor))
+            TextBrush = KeepForDisposal(OwnedGdiObjects, New System.Drawing.SolidBrush(TargetColorSettings.AltTraitForeColor))
             TargetPoint = New Point(PosX, PosY + DiffHeight)
             TargetSize = New Size(TextWidth, BlockHeight)
             LocationBox = New RectangleF(TargetPoint, TargetSize)
@@ -886,6 +917,8 @@ Partial Public Module modHelperFunctions
 
                 LocationBitmap = My.Resources.alpha_16_deflect
                 g.DrawImage(LocationBitmap, New Rectangle(TargetPoint.X, TargetPoint.Y, 16, 16), 0, 0, LocationBitmap.Width, LocationBitmap.Height, GraphicsUnit.Pixel, att)
+                LocationBitmap.Dispose()
+                att.Dispose()
             End If
 
             DiffHeight = DiffHeight + BlockHeight
@@ -894,6 +927,10 @@ Partial Public Module modHelperFunctions
 
         'Draw the outer border
         g.DrawRectangle(LineColorPen, PosX, PosY, PieceSize.Width, PieceSize.Height)
+
+        For Each OwnedObject As IDisposable In OwnedGdiObjects
+            OwnedObject.Dispose()
+        Next
 
     End Sub
 
