@@ -324,6 +324,7 @@ Partial Public Module modHelperFunctions
                 Dim MyBackGroundBrush = New System.Drawing.SolidBrush(Settings.BackColor)
                 MyRect = New Rectangle(MyNamePoint, MyBoxSize)
                 MyGraphics.FillRectangle(MyBackGroundBrush, MyRect)
+                MyBackGroundBrush.Dispose()
 
                 'Draw the name in a different background
                 MyRect = New Rectangle(MyNamePoint, NameSize)
@@ -331,9 +332,13 @@ Partial Public Module modHelperFunctions
                 ' Multi-layer locations get a MistyRose name band and a red border, whatever the
                 ' settings colours are.
                 If MyBodyItem.Layers > 1 Then
-                    MyGraphics.FillRectangle(New SolidBrush(Color.MistyRose), MyRect)
+                    Using NameBrush As New SolidBrush(Color.MistyRose)
+                        MyGraphics.FillRectangle(NameBrush, MyRect)
+                    End Using
                 Else
-                    MyGraphics.FillRectangle(New SolidBrush(Settings.ShadeColor), MyRect)
+                    Using NameBrush As New SolidBrush(Settings.ShadeColor)
+                        MyGraphics.FillRectangle(NameBrush, MyRect)
+                    End Using
                 End If
                 MyGraphics.DrawString(MyName, Settings.TextFont, MyBrush2, MyLayout, MySF)
 
@@ -343,7 +348,9 @@ Partial Public Module modHelperFunctions
                 If MyBodyItem.Layers > 1 Then
                     MyGraphics.DrawRectangle(Pens.Red, New Rectangle(MyNamePoint, MyBoxSize))
                 Else
-                    MyGraphics.DrawRectangle(New Pen(Settings.BorderColor), New Rectangle(MyNamePoint, MyBoxSize))
+                    Using BorderPen As New Pen(Settings.BorderColor)
+                        MyGraphics.DrawRectangle(BorderPen, New Rectangle(MyNamePoint, MyBoxSize))
+                    End Using
                 End If
 
             End If
