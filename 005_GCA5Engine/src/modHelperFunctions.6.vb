@@ -59,9 +59,10 @@ Partial Public Module modHelperFunctions
 
             ' The RichTextBox only turns the RTF description into plain text. Setting Rtf throws
             ' an ArgumentException if the description is not valid RTF.
-            Dim RTFFixMe As New System.Windows.Forms.RichTextBox
-            RTFFixMe.Rtf = MyChar.Description
-            Template = Template & "," & vbCrLf & Space(3) & "description(" & MakeLineBreakSafe(RTFFixMe.Text) & ")"
+            Using RTFFixMe As New System.Windows.Forms.RichTextBox
+                RTFFixMe.Rtf = MyChar.Description
+                Template = Template & "," & vbCrLf & Space(3) & "description(" & MakeLineBreakSafe(RTFFixMe.Text) & ")"
+            End Using
 
             Template = Template & "," & vbCrLf & Space(3) & "appearance(" & MakeLineBreakSafe(.Appearance) & ")"
             Template = Template & "," & vbCrLf & Space(3) & "race(" & .Race & ")"
