@@ -192,9 +192,11 @@ Partial Public Module modHelperFunctions
               ' Write it back out, then continue processing
 
               GDFFileWriter.WriteLine(TmpString)
-              ' The header was already written here, so the outer loop resumes on the line after
-              ' it with ListAIsIn already set.
-              Exit Do
+              ' The header was already written here. If it opens one of the twelve lists that is
+              ' still unprocessed, that list's lines are read on here; otherwise the outer loop
+              ' resumes on the line after it with ListAIsIn already set.
+              ListToUse = Array.IndexOf(ListHeaders, ListAIsIn)
+              If ListToUse < 1 OrElse ListsProcessed(ListToUse) Then Exit Do
             Else
 
               ' If we're not at the end of the current list yet, then look for the less than sign
@@ -366,7 +368,7 @@ Partial Public Module modHelperFunctions
     GroupsAlreadyWritten = New Collection
 
     For Each CurrentModifier In SaveItems
-      If GroupHeaders.Contains(CurrentModifier.Group) Then
+      If GroupHeaders.Contains("<" & CurrentModifier.Group.ToLower & ">") Then
         ' Do nothing
       Else
         ' Both collections are keyed in lower case, so lookups ignore case. The header text
@@ -712,7 +714,7 @@ Partial Public Module modHelperFunctions
     SourceImage.Save(ImageStream, System.Drawing.Imaging.ImageFormat.Png)
 
     ' Convert image stream to byte array
-    ImageBytes = ImageStream.GetBuffer()
+    ImageBytes = ImageStream.ToArray()
     ImageStream.Dispose()
 
     ' Convert the byte array into a string, using Base64 encoding
@@ -740,7 +742,7 @@ Partial Public Module modHelperFunctions
     ' Build the bitmap
     convBMP = New System.Drawing.Bitmap(ImageStream)
 
-    ImageStream.Dispose()
+    ' The stream is left open: the bitmap reads from it for as long as the bitmap lives.
 
     ' Return results
     Return convBMP
@@ -761,7 +763,7 @@ Partial Public Module modHelperFunctions
     SourceImage.Save(ImageStream, System.Drawing.Imaging.ImageFormat.Png)
 
     ' Convert image stream to byte array
-    ImageBytes = ImageStream.GetBuffer()
+    ImageBytes = ImageStream.ToArray()
     ImageStream.Dispose()
 
     ' Compress the byte array
@@ -794,7 +796,7 @@ Partial Public Module modHelperFunctions
     ' Build the bitmap
     convBMP = New System.Drawing.Bitmap(ImageStream)
 
-    ImageStream.Dispose()
+    ' The stream is left open: the bitmap reads from it for as long as the bitmap lives.
 
     ' Return results
 
