@@ -600,7 +600,7 @@ Partial Public Module modHelperFunctions
             Return rtfText
         End If
         ' RichTextBox is the easiest way of removing RTF codes from Rich Text
-        If rtfText.StartsWith("{\rtf)") Then
+        If rtfText.StartsWith("{\rtf") Then
             Try
                 TmpScratchRTF.Rtf = rtfText
                 CleanText = TmpScratchRTF.Text
@@ -639,7 +639,7 @@ Partial Public Module modHelperFunctions
         End If
         ' RichTextBox is the easiest way of removing RTF codes from Rich Text
         Dim minText As String
-        If RTFText.StartsWith("{\rtf)") Then
+        If RTFText.StartsWith("{\rtf") Then
             Try
                 ScratchRTF.Rtf = RTFText
             Catch nostart As Exception
@@ -675,7 +675,9 @@ Partial Public Module modHelperFunctions
     End Sub
 
     Public Sub RTF_Insert(ByVal InsertionPoint As Integer, ByVal RTFText As String)
-        ScratchRTF.SelectedRtf.Insert(InsertionPoint, RTFText)
+        ScratchRTF.SelectionStart = InsertionPoint
+        ScratchRTF.SelectionLength = 0
+        ScratchRTF.SelectedRtf = RTFText
     End Sub
 
     ''' <summary>
@@ -696,8 +698,8 @@ Partial Public Module modHelperFunctions
             TmpScratchRTF.Text = OriginalText
             TmpScratchRTF.SelectionStart = 0
             TmpScratchRTF.SelectionLength = TmpScratchRTF.Text.Length
-            ScratchRTF.SelectionFont = System.Drawing.SystemFonts.DefaultFont()
-        ElseIf OriginalText.StartsWith("{\rtf)") Then
+            TmpScratchRTF.SelectionFont = System.Drawing.SystemFonts.DefaultFont()
+        ElseIf OriginalText.StartsWith("{\rtf") Then
             Try
                 TmpScratchRTF.Rtf = OriginalText
             Catch nostart As Exception
@@ -708,7 +710,7 @@ Partial Public Module modHelperFunctions
                     TmpScratchRTF.Text = OriginalText
                     TmpScratchRTF.SelectionStart = 0
                     TmpScratchRTF.SelectionLength = TmpScratchRTF.Text.Length
-                    ScratchRTF.SelectionFont = System.Drawing.SystemFonts.DefaultFont()
+                    TmpScratchRTF.SelectionFont = System.Drawing.SystemFonts.DefaultFont()
                 End Try
             End Try
         Else
@@ -719,7 +721,7 @@ Partial Public Module modHelperFunctions
                 TmpScratchRTF.Text = OriginalText
                 TmpScratchRTF.SelectionStart = 0
                 TmpScratchRTF.SelectionLength = TmpScratchRTF.Text.Length
-                ScratchRTF.SelectionFont = System.Drawing.SystemFonts.DefaultFont()
+                TmpScratchRTF.SelectionFont = System.Drawing.SystemFonts.DefaultFont()
             End Try
         End If
         rtfText = TmpScratchRTF.Rtf
