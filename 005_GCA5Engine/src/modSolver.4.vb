@@ -345,7 +345,7 @@ Partial Public Module modSolver
             WorkItem = CalcItem
         Else
             WorkItem = RootOwnerItem(CalcItem)
-            If WorkItem Is Nothing Then Return 0
+            If WorkItem Is Nothing Then Return ""
         End If
         Collector = WorkItem.GetApplicableTargetTagBonusStrings(Statement)
         Return Collector
