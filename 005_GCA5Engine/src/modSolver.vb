@@ -194,6 +194,9 @@ Partial Public Module modSolver
                         ReturnValue = SolverReturnItemsInLibraryGroup(ParseString, CalcItem)
                     Case "@itemsinlibrarylist"
                         ReturnValue = SolverReturnItemsInLibraryList(ParseString, CalcItem)
+                    Case Else
+                        ReturnValue = 0
+                        Notify("Solver was trying to process an expression in '" & CalcItem.FullName & "' and encountered an unknown function '" & Parameter1 & "', which was evaluated as 0.", Priority.Red)
                 End Select
                 ' Str puts a leading space before positive values and writes very large or small
                 ' ones as, for example, " 1E+20". The parser would split that at "+", so it is
@@ -201,6 +204,8 @@ Partial Public Module modSolver
                 ReplaceString = Str(ReturnValue)
                 If InStr(ReplaceString, "E") > 0 Then ReplaceString = ReturnValue.ToString(MegaValueFixer)
                 Expression = ToEvaluate & ReplaceString & Parameters
+            Else
+                Exit Do
             End If
             L = InStr(Expression, "@")
         Loop
@@ -266,6 +271,8 @@ Partial Public Module modSolver
         If InStr(1, tString, "@bonusmults") <> 0 Then Return ReturnValue
         If InStr(1, tString, "@random") <> 0 Then Return ReturnValue
         If InStr(1, tString, "@roll") <> 0 Then Return ReturnValue
+        If InStr(1, tString, "@named") <> 0 Then Return ReturnValue
+        If InStr(1, tString, "@last") <> 0 Then Return ReturnValue
         If InStr(1, tString, "@itemsinlist") <> 0 Then Return ReturnValue
         If InStr(1, tString, "@itemsinlibrarygroup") <> 0 Then Return ReturnValue
         If InStr(1, tString, "@itemsinlibrarylist") <> 0 Then Return ReturnValue
