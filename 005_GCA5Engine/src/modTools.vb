@@ -71,10 +71,10 @@ Public Module modTools
         End Select
         depth = 1
         For Pos = 2 To Len(work)
-            If Mid(work, Pos, 1) = opener Then
-                depth = depth + 1
-            ElseIf Mid(work, Pos, 1) = closer Then
+            If Mid(work, Pos, 1) = closer Then
                 depth = depth - 1
+            ElseIf Mid(work, Pos, 1) = opener Then
+                depth = depth + 1
             End If
             If depth = 0 Then Return Pos
         Next
@@ -1126,10 +1126,12 @@ Public Module modTools
                     Case 2
                         WinHandle = "Windows 8"
                     Case 3
-                        WinHandle = "Windows 10"
+                        WinHandle = "Windows 8.1"
                     Case Else
                         WinHandle = "Windows Vista"
                 End Select
+            Case 10
+                WinHandle = "Windows 10"
             Case Else
                 WinHandle = "Unknown Windows Version (" & OS.VersionString & " " & Win.ToString & ")"
         End Select
