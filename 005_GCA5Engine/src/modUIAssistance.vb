@@ -176,11 +176,9 @@ Public Module modUIAssistance
         ' Notify all targets.
         For Each NotifyTarget In NotifyTargets
             NotifyTarget.Notify(LogText, Priority)
-            ' Speech runs inside the target loop. With two notify targets the text is spoken
-            ' twice, and with none it isn't spoken at all. Speak blocks until each utterance has
-            ' finished.
-            If Speaker IsNot Nothing Then Speaker.Speak(LogText)
         Next
+        ' Speak blocks until the utterance has finished.
+        If Speaker IsNot Nothing Then Speaker.Speak(LogText)
 
     End Sub
 
@@ -192,10 +190,9 @@ Public Module modUIAssistance
         ' Notify all targets.
         For Each NotifyTarget In NotifyTargets
             NotifyTarget.Notify(LogText, Priority)
-            ' SpeakAsync queues the utterance and returns at once. With several targets the copies
-            ' queue up and play one after another.
-            If Speaker IsNot Nothing Then Speaker.SpeakAsync(LogText)
         Next
+        ' SpeakAsync queues the utterance and returns at once.
+        If Speaker IsNot Nothing Then Speaker.SpeakAsync(LogText)
 
     End Sub
 
@@ -697,19 +694,20 @@ Public Module modUIAssistance
             ResyncTraitList(WorkChar, 1, UnsyncedItems)
 
             ' Put the original TL value back.
+            If TL = "" Then TL = WorkChar.Campaign.BaseTL
             Pos = WorkChar.ItemPositionByNameAndExt("Tech Level", 1, 0)
-            ' The Tech Level base value is set from Campaign.BaseTL. A numeric BaseTL such as "8"
-            ' leaves WorkChar.TL empty, and a non-numeric one is stored in WorkChar.TL as it
-            ' stands.
+            ' The Tech Level base value is set from the saved TL, or Campaign.BaseTL when none was
+            ' saved. A numeric value such as "8" leaves WorkChar.TL empty, and a non-numeric one is
+            ' stored in WorkChar.TL as it stands.
             If Pos > 0 Then
                 ' We found the trait. Store back to the character's Basevalue
-                WorkChar.Items.Item(Pos).TagItem("basevalue") = WorkChar.Campaign.BaseTL
+                WorkChar.Items.Item(Pos).TagItem("basevalue") = TL
 
                 ' Make sure the TL value in the character collection is held.
-                If IsNumeric(WorkChar.Campaign.BaseTL) Then
+                If IsNumeric(TL) Then
                     WorkChar.TL = ""
                 Else
-                    WorkChar.TL = WorkChar.Campaign.BaseTL
+                    WorkChar.TL = TL
                 End If
 
                 ' Calculating the TechLevel item will pick up the new TL value.
