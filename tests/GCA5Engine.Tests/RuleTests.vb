@@ -181,4 +181,13 @@ Public Class RuleTests
             Assert.NotNull(C.ItemByNameAndExt(Name, 0, 0))
         Next
     End Sub
+
+    <Fact>
+    Public Sub FormulasWithAZeroDivisorGiveZero()
+        Dim ST As GCATrait = Trait(NewChar(), "ST", TraitTypes.Stats)
+        Assert.Equal(3.0, Solver("7\2", ST))
+        ' A whole-number divisor that rounds to 0, and a failing bracket inside a longer formula.
+        Assert.Equal(0.0, Solver("7\0.4", ST))
+        Assert.Equal(0.0, Solver("2+(1/0)", ST))
+    End Sub
 End Class
