@@ -586,10 +586,10 @@
                             Notify(Indent(1) & TagValue(x), Priority.None)
                             Notify(Indent(1) & "Line: " & EngineConfig.ReadingLineNumber, Priority.Blue)
                         End If
-                        Name = TagValue(x)
-                        If CurrentFileBeingProcessed <> "" Then
+                        If CurrentFileBeingProcessed <> "" AndAlso Name <> "" Then
                             AddTouchListEntry(CurrentFileBeingProcessed, "{\b\cf2 DupeTag:} 'Name' replaced with: '" & TagValue(x) & "'.")
                         End If
+                        Name = TagValue(x)
                     Case "nameext"
                         If NameExt <> "" AndAlso EngineConfig.VerboseBookProcessing Then
                             Notify("Modifier: " & FullName, Priority.Red)
@@ -601,10 +601,10 @@
                             Notify(Indent(1) & TagValue(x), Priority.None)
                             Notify(Indent(1) & "Line: " & EngineConfig.ReadingLineNumber, Priority.Blue)
                         End If
-                        NameExt = TagValue(x)
-                        If CurrentFileBeingProcessed <> "" Then
+                        If CurrentFileBeingProcessed <> "" AndAlso NameExt <> "" Then
                             AddTouchListEntry(CurrentFileBeingProcessed, "{\b\cf2 DupeTag:} 'NameExt' replaced with: '" & TagValue(x) & "'.")
                         End If
+                        NameExt = TagValue(x)
                     Case "group"
                         If Group <> "" AndAlso EngineConfig.VerboseBookProcessing Then
                             Notify("Modifier: " & FullName, Priority.Red)
@@ -616,10 +616,10 @@
                             Notify(Indent(1) & TagValue(x), Priority.None)
                             Notify(Indent(1) & "Line: " & EngineConfig.ReadingLineNumber, Priority.Blue)
                         End If
-                        Group = TagValue(x)
-                        If CurrentFileBeingProcessed <> "" Then
+                        If CurrentFileBeingProcessed <> "" AndAlso Group <> "" Then
                             AddTouchListEntry(CurrentFileBeingProcessed, "{\b\cf2 DupeTag:} 'Group' replaced with: '" & TagValue(x) & "'.")
                         End If
+                        Group = TagValue(x)
                     Case "vars"
                         VarBuilder(TagValue(x))
                     Case "touchlist"
