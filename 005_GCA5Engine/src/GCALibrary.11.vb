@@ -454,8 +454,8 @@ Partial Public Class GCALibrary
 
             'backup is possible if multiple slash types
             If Trial > 0 Then
-                ' The walk-back moves only while name, extension and type all still match. With
-                ' TypeWanted 0 it stays at the hit unless that entry's ItemType is also 0.
+                ' The walk-back moves only while name, extension and type (if one is wanted) all
+                ' still match, so it ends at the first such entry.
                 High = Trial
                 For Mid = High To StartPos Step -1
                     CompName = CStr(LCase(Items.Item(Mid).Name))
@@ -463,7 +463,7 @@ Partial Public Class GCALibrary
                     iTemp = Items.Item(Mid).ItemType
                     If ItemName <> CompName Then Exit For
                     If ItemExt <> CompExt Then Exit For
-                    If TypeWanted <> iTemp Then Exit For
+                    If TypeWanted <> 0 AndAlso TypeWanted <> iTemp Then Exit For
                     Trial = Mid
                 Next Mid
             End If
