@@ -19,6 +19,23 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub LibraryLoadsNoLinesOfAnIfInsideAFalseIfAndLoadsDespiteAChecksumFileWithoutSizes()
+        IO.File.WriteAllText(Folder & "books\nestedif.gdf", "Version=3" & vbCrLf & "[ADVANTAGES]" & vbCrLf &
+            "#IF bookloaded = ""none.gdf""" & vbCrLf & "#IF bookloaded = ""basic.gdf""" & vbCrLf & "Inner, 5" & vbCrLf & "#ENDIF" & vbCrLf &
+            "#ELSE" & vbCrLf & "Outer Else, 5" & vbCrLf & "#ENDIF" & vbCrLf)
+        IO.File.WriteAllText(Folder & "libraries\nestedif.gds", "files(""%app%\books\basic.gdf"", ""%app%\books\nestedif.gdf"")")
+        Dim L As GCALibrary = Sys().AddLibrary_NoFastLoad(Folder & "libraries\nestedif.gds")
+        Assert.Equal(0, L.ItemPositionByNameAndExt("Inner", TraitTypes.Ads, 0))
+        Assert.NotEqual(0, L.ItemPositionByNameAndExt("Outer Else", TraitTypes.Ads, 0))
+
+        ' A checksum file written while the index and fast files were missing has empty sizes.
+        Dim File As String = Folder & "libraries\nosizes.gds"
+        IO.File.WriteAllText(File, "files(""%app%\books\basic.gdf"")")
+        IO.File.WriteAllText(File & ".fstcrc", "hashes(x)" & vbCrLf & "sizes(1)" & vbCrLf & "indexhash()" & vbCrLf & "indexsize()" & vbCrLf & "fasthash()" & vbCrLf & "fastsize()")
+        Assert.NotEqual(0, Sys().AddLibrary(File).ItemPositionByNameAndExt("Bow", TraitTypes.Skills, 0))
+    End Sub
+
+    <Fact>
     Public Sub TransformSwitchesItsTraits()
         Dim C As GCACharacter = NewChar()
         Dim Vision As GCATrait = Add(C, "Night Vision", TraitTypes.Ads)
