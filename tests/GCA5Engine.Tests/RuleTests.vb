@@ -155,6 +155,28 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub WeaponDamageTakesDiceMultipliersCapsAndScaledAdds()
+        Dim C As GCACharacter = NewChar()
+        Dim Bow As GCATrait = Add(C, "Short Bow", TraitTypes.Equipment)
+        Bow.TagItem("damage") = "2dx3+1"
+        Bow.Calculate()
+        Assert.Equal("6", Bow.TagItem("dmg"))
+        ' A cap without dice is no cap.
+        Bow.TagItem("damage") = "2d+1"
+        Bow.TagItem("maxdam") = "3"
+        Bow.Calculate()
+        Assert.Equal("2d+1", Bow.TagItem("chardamage"))
+        Bow.DeleteTag("maxdam")
+        ' Twice 1d-1 is 1.43 dice: 1d+2.
+        Dim Giver As GCATrait = Add(C, "Night Vision", TraitTypes.Ads)
+        Giver.TagItem("gives") = "x2 to EQ:Short Bow::damage"
+        C.AddBonusesFromOwner(Giver)
+        Bow.TagItem("damage") = "1d-1"
+        Bow.Calculate()
+        Assert.Equal("1d+2", Bow.TagItem("chardamage"))
+    End Sub
+
+    <Fact>
     Public Sub NeedsCompareStatsAndSkillsAndTemplatesAddTheirTraits()
         Dim C As GCACharacter = NewChar()
         Dim Still As String = ""
