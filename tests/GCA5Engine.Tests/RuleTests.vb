@@ -177,6 +177,17 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub ScoreSetPastTheTopLevelLeavesTheTraitAsItWas()
+        Dim C As GCACharacter = NewChar()
+        Dim Sturdy As GCATrait = Add(C, "Sturdy", TraitTypes.Ads)
+        Sturdy.Increment()
+        Sturdy.Increment()
+        Assert.Equal(-1, Sturdy.SetScoreTo(5))
+        Sturdy.Decrement()
+        Assert.Equal(2, Sturdy.Level)
+    End Sub
+
+    <Fact>
     Public Sub NeedsCompareStatsAndSkillsAndTemplatesAddTheirTraits()
         Dim C As GCACharacter = NewChar()
         Dim Still As String = ""
