@@ -123,4 +123,16 @@ Public Class JobTests
         Assert.True(Read.AutoAddNeeds)
         Assert.Equal("Ann", Read.DefaultPlayerName)
     End Sub
+
+    <Fact>
+    Public Sub ResyncKeepsTheTechLevelSetInCampaignSettings()
+        Dim C As GCACharacter = NewChar()
+        ' As the campaign settings dialog sets a TL of 7.
+        C.Campaign.BaseTL = "7"
+        Trait(C, "Tech Level", TraitTypes.Stats).SetScoreTo(7)
+        Dim Options As New DialogOptions_Resync
+        Options(TraitTypes.Stats) = True
+        ProcessResync(C, Options)
+        Assert.Equal("7", C.TL)
+    End Sub
 End Class
