@@ -223,4 +223,19 @@ Public Class RuleTests
         Assert.Equal(0.0, Solver("7\0.4", ST))
         Assert.Equal(0.0, Solver("2+(1/0)", ST))
     End Sub
+
+    <Fact>
+    Public Sub SolverGivesFreshRollsZeroForUnknownFunctionsAndEndsOnAStrayAtSign()
+        Dim ST As GCATrait = Trait(NewChar(), "ST", TraitTypes.Stats)
+        Solver("@roll(1, 1)", ST)
+        Assert.Equal(1.0, Solver("@lastroll()", ST))
+        Solver("@roll(2, 1)", ST)
+        Assert.Equal(2.0, Solver("@lastroll()", ST))
+        Assert.Equal(5.0, Solver("@max(1, 5) + @nosuch(3)", ST))
+        Dim Result As Double = -1
+        Dim Solve As New Threading.Thread(Sub() Result = Solver("2 + a@b", ST)) With {.IsBackground = True}
+        Solve.Start()
+        Assert.True(Solve.Join(30000), "Solver did not finish")
+        Assert.Equal(2.0, Result)
+    End Sub
 End Class
