@@ -1794,7 +1794,7 @@ Public Class BoxTraitList_Plugin
             MyTraits.OrderItems()
         End If
         ValuesToGroupBy = New Collection
-        GroupedTraits = New Dictionary(Of String, Collection)
+        GroupedTraits = New Dictionary(Of String, Collection)(StringComparer.OrdinalIgnoreCase)
 
         ' Category grouping makes one group per category of this trait type, or only for those in
         ' SpecifiedCatsList, plus an "" group. Category names must be distinct, since both the
@@ -1953,7 +1953,7 @@ Public Class BoxTraitList_Plugin
                         End If
                     End If
                 Next
-                If SpecifiedCatsOnly Then
+                If SpecifiedCatsOnly AndAlso GroupedTraits.ContainsKey("") Then
                     Dim UngroupedCat As Collection = GroupedTraits.Item("")
                     For Each itm As String In ValuesToGroupBy
                         If itm <> "" Then
@@ -1980,11 +1980,15 @@ Public Class BoxTraitList_Plugin
                     Next
 
                     SortDoubleArray(VA)
+                    Dim OldValues As Collection = ValuesToGroupBy
                     ValuesToGroupBy = New Collection
                     For cIdx = 0 To UBound(VA)
-                        ' The keys are rebuilt from Double.ToString, so the group order follows
-                        ' the sorted array.
-                        ValuesToGroupBy.Add(VA(cIdx).ToString, VA(cIdx).ToString)
+                        ' The keys keep their original text, placed in the sorted array's order.
+                        For Each itm As String In OldValues
+                            If CDbl(itm) = VA(cIdx) AndAlso Not ValuesToGroupBy.Contains(itm) Then
+                                ValuesToGroupBy.Add(itm, itm)
+                            End If
+                        Next
                     Next
 
                 Else
