@@ -130,4 +130,29 @@ Public Class TraitsMenuTests
               End Sub)
         Assert.True(W.Run(Function() Sys.CurChar.ItemPositionByNameAndExt("Good Posture", TraitTypes.Perks) > 0))
     End Sub
+
+    <Fact>
+    Public Sub TagGroupingListsTraitsWhateverTheSpellingOfTheirValues()
+        ' Advantages grouped by a tag: values differing only in case, numbers written two ways, and
+        ' chosen values that every trait matches each still list both traits.
+        Dim A = AddAndSelect("Alertness", TraitTypes.Advantage), V = AddAndSelect("Night Vision", TraitTypes.Advantage)
+        Dim Shown = W.Run(Function() W.Dialogs.Count)
+        For Each Values In {({"Foo", "foo", ""}), ({"1.50", "2", ""}), ({"Alpha", "Alpha", "Alpha"})}
+            W.Run(Sub()
+                      A.TagItem("grp") = Values(0)
+                      V.TagItem("grp") = Values(1)
+                      With Sys.CurChar.TraitGrouping(TraitTypes.Advantage)
+                          .GroupingType = TraitGroupingType.ByTag
+                          .SpecifiedTag = "grp"
+                          .SpecifiedValuesOnly = Values(2) <> ""
+                          .SpecifiedValuesList = Values(2)
+                      End With
+                  End Sub)
+            W.Call("UpdateUIUnifiedView")
+            ' A failed rebuild is reported in a message box.
+            Assert.Equal(Shown, W.Run(Function() W.Dialogs.Count))
+            Pick(A)
+            Pick(V)
+        Next
+    End Sub
 End Class
