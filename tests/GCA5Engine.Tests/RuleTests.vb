@@ -188,6 +188,30 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub ShieldsKeepTheirArcsInACopiedLoadOutAndALoneDBCountsOnce()
+        Dim C As GCACharacter = NewChar()
+        Dim L As New LoadOut("Test", C)
+        ' Two items given a DB, as shields have; the first is moved to the left arm.
+        For Each Name As String In {"Boots", "Helmet"}
+            Dim T As GCATrait = Add(C, Name, TraitTypes.Equipment)
+            T.TagItem("db") = "1"
+            L.Items.Add(T)
+            L.ArmorItemsAdd(T)
+        Next
+        Dim First As GCATrait = L.ShieldItems(1)
+        L.ChangeShieldArc(First, "Left Arm")
+        Dim Copy As New LoadOut
+        L.CopyTo(Copy)
+        Assert.Equal("Left Arm", Copy.ShieldArcs(First.CollectionKey))
+        ' A worn advantage with a DB and no location adds its DB to the shield DB once.
+        Dim Ad As GCATrait = Add(C, "Alertness", TraitTypes.Ads)
+        Ad.TagItem("db") = "3"
+        Dim L2 As New LoadOut("Test 2", C)
+        L2.ArmorItemsAdd(Ad)
+        Assert.Equal(3, L2.ShieldDB)
+    End Sub
+
+    <Fact>
     Public Sub NeedsCompareStatsAndSkillsAndTemplatesAddTheirTraits()
         Dim C As GCACharacter = NewChar()
         Dim Still As String = ""
