@@ -135,4 +135,15 @@ Public Class JobTests
         ProcessResync(C, Options)
         Assert.Equal("7", C.TL)
     End Sub
+
+    <Fact>
+    Public Sub SavingTraitsToADataFileWritesOneUserItemsBlockAList()
+        Dim C As GCACharacter = NewChar()
+        Dim Alert As GCATrait = Add(C, "Alertness", TraitTypes.Ads)
+        Dim Frail As GCATrait = Add(C, "Frail", TraitTypes.Disads)
+        Dim File As String = Folder & "user.gdf"
+        IO.File.WriteAllLines(File, {"[ADVANTAGES]", "Old Advantage", "[DISADVANTAGES]", "<User Items>", "Old Disadvantage"})
+        WriteTraitsToGDF(File, New Collection From {Alert, Frail})
+        Assert.Equal(2, IO.File.ReadAllLines(File).Count(Function(Line) Line = "<User Items>"))
+    End Sub
 End Class
