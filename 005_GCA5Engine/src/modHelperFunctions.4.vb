@@ -66,6 +66,7 @@ Partial Public Module modHelperFunctions
             OffsetPoint = New Point(0, TargetImageHeight - WorkSize.Height - 1)
             g.DrawImage(MyShieldArcs, New Rectangle(OffsetPoint, WorkSize), 0, 0, .Width, .Height, GraphicsUnit.Pixel)
         End With
+        MyShieldArcs.Dispose()
 
 
         MySF.Alignment = StringAlignment.Center
