@@ -212,6 +212,22 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub BonusRebuiltFromItsPartsKeepsItsMultiplierAndRetypedWithoutFromIsNoLongerGains()
+        Dim C As GCACharacter = NewChar()
+        Dim B As New Bonus
+        B.Owner = Add(C, "Alertness", TraitTypes.Ads)
+        ' The bonus builder rebuilds the text from the parts and parses it back.
+        B.CreateBonusFromText("*2 to ST:HT")
+        B.ResetBonusPartsFromText(B.TextFromBonusParts())
+        Assert.Equal(2, B.BonusType)
+        ' Typed over: a gains bonus retyped without a from clause.
+        B.ResetBonusPartsFromText("+1 to me from ST:IQ")
+        B.ResetBonusPartsFromText("+1 to ST:HT")
+        Assert.False(B.IsGains)
+        Assert.Equal("ht", B.TargetName)
+    End Sub
+
+    <Fact>
     Public Sub NeedsCompareStatsAndSkillsAndTemplatesAddTheirTraits()
         Dim C As GCACharacter = NewChar()
         Dim Still As String = ""
