@@ -87,6 +87,30 @@ Public Class EditDialogTests
     End Sub
 
     <Fact>
+    Public Sub ChosenTargetStaysChosenWhenTheTargetPickIsConfirmed()
+        ' The knife is given a tech level, so the pick list shows it as "Hunting Knife/TL..".
+        Dim Knife = W.Run(Function()
+                              Dim L = Sys.CurChar.Library
+                              Return CType(W.Form.AddLibraryItemsToCharacter(New Collection From {L.Items(L.ItemPositionByNameAndExt("Hunting Knife", TraitTypes.Equipment, 0))})(1), GCATrait).FullNamePrefixed
+                          End Function)
+        Dim Before = W.DialogAction
+        W.DialogAction = Sub(F)
+                             If TypeOf F Is frmQuickPick Then CType(F, frmQuickPick).btnOK.PerformClick() Else Before(F)
+                         End Sub
+        Try
+            Dim T = Edit("Alertness", TraitTypes.Advantages, Sub(A)
+                                                                  A.EditItem.TagItem("gives") = "+1 to %chosentargets%"
+                                                                  A.EditItem.TagItem("chosentargets") = Knife
+                                                                  A.BuildDisplay()
+                                                                  A.btnTargets.PerformClick()
+                                                              End Sub, True)
+            Assert.Equal(Knife, W.Run(Function() T.TagItem("chosentargets")))
+        Finally
+            W.DialogAction = Before
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CancelLeavesTheTraitAsItWas()
         Dim State = Function(T As GCATrait) T.Level & "/" & T.Points & "/" & T.TagItem("count") & "/" & T.TagItem("cost") & "/" & T.TagItem("weight")
         Dim Before = ""
