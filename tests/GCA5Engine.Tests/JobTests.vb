@@ -146,4 +146,29 @@ Public Class JobTests
         WriteTraitsToGDF(File, New Collection From {Alert, Frail})
         Assert.Equal(2, IO.File.ReadAllLines(File).Count(Function(Line) Line = "<User Items>"))
     End Sub
+
+    <Fact>
+    Public Sub SavedCharacterWithARepeatedTransformOrLoadoutKeepsItsNameAndTheRest()
+        Dim C As GCACharacter = NewChar()
+        C.Name = "Ann"
+        C.Transforms.CreateTransform("Wolf").AddItem(Add(C, "Alertness", TraitTypes.Ads))
+        C.Transforms.CreateTransform("Bear")
+        C.LoadOuts.CreateLoadout("Combat")
+        C.LoadOuts.CreateLoadout("Travel")
+        Dim File As String = Folder & "repeated.gca5"
+        C.FileWriteGCA5(File)
+        ' The first transform and loadout are listed twice.
+        Dim X As String = IO.File.ReadAllText(File)
+        For Each Block As String In {"transform", "loadout"}
+            Dim i As Integer = X.IndexOf("<" & Block & ">")
+            Dim j As Integer = X.IndexOf("</" & Block & ">") + Block.Length + 3
+            X = X.Insert(j, X.Substring(i, j - i))
+        Next
+        IO.File.WriteAllText(File, X)
+        Sys().FileOpen(New Collection From {File})
+        Dim R As GCACharacter = Sys().CurChar
+        Assert.Equal("Ann", R.Name)
+        Assert.True(R.Transforms.Contains("Bear"))
+        Assert.True(R.LoadOuts.Contains("Travel"))
+    End Sub
 End Class
