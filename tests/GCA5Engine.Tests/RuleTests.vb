@@ -278,4 +278,18 @@ Public Class RuleTests
         Assert.True(Solve.Join(30000), "Solver did not finish")
         Assert.Equal(2.0, Result)
     End Sub
+
+    <Fact>
+    Public Sub TemplateAddOrIncreaseRaisesTraitsTheCharacterHasAndOwnsThem()
+        Dim C As GCACharacter = NewChar()
+        Dim Alert As GCATrait = Add(C, "Alertness", TraitTypes.Ads)
+        Dim Guide As GCATrait = C.Items("k" & C.CreateNewItem(TraitTypes.Packages, C.Library.ReturnAdTagList("Guide, cost(0), owns(yes), addorincrease(AD:Alertness = 1)")))
+        Assert.Equal(2, Alert.Level)
+        Assert.Equal(Alert.IDKey.ToString, Guide.TagItem("pkids"))
+        ' A locked trait is raised too, not set back to the template's level.
+        Dim Keen As GCATrait = Add(C, "Keen Eye", TraitTypes.Ads)
+        Keen.TagItem("locked") = "yes"
+        C.CreateNewItem(TraitTypes.Packages, C.Library.ReturnAdTagList("Warden, cost(0), addorincrease(AD:Keen Eye = 1)"))
+        Assert.Equal(2, Keen.Level)
+    End Sub
 End Class
