@@ -164,10 +164,10 @@ Partial Public Class GCACharacter
                         ModFound = False
                         ' Only the first item that matches the target name is changed. Mod names
                         ' are compared without regard to case.
-                        For Each ModItem In Items.Item(CInt(TargetListLong(1))).Mods
+                        For Each ModItem In Items.Item(TargetListLong(1)).Mods
                             If LCase(ModItem.FullName) = LCase(ModName(tarw)) Then
                                 ModFound = True
-                                RemoveMod(Items.Item(CInt(TargetListLong(1))), ModItem.CollectionKey)
+                                RemoveMod(Items.Item(TargetListLong(1)), ModItem.CollectionKey)
                                 ' Only the first mod with the name is removed. Leaving here also
                                 ' avoids going on through Mods after RemoveMod has changed it.
                                 Exit For
@@ -179,9 +179,9 @@ Partial Public Class GCACharacter
                     Next
                     ' Links are rebuilt before the recalc is pushed and trickled, so dependants
                     ' see the target without the removed mods.
-                    Call CreateAffectsLinks(Items.Item(CInt(TargetListLong(1))))
-                    Call PushRecalcItems(Items.Item(CInt(TargetListLong(1))))
-                    Items.Item(CInt(TargetListLong(1))).Calculate()
+                    Call CreateAffectsLinks(Items.Item(TargetListLong(1)))
+                    Call PushRecalcItems(Items.Item(TargetListLong(1)))
+                    Items.Item(TargetListLong(1)).Calculate()
                     Call TrickleRecalcItems()
                 Else
                     If EngineConfig.VerboseTemplateProcessing Then Notify("RemoveMods() unable to find specified target: " & name, Priority.None)
