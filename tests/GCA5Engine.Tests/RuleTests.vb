@@ -292,4 +292,14 @@ Public Class RuleTests
         C.CreateNewItem(TraitTypes.Packages, C.Library.ReturnAdTagList("Warden, cost(0), addorincrease(AD:Keen Eye = 1)"))
         Assert.Equal(2, Keen.Level)
     End Sub
+
+    <Fact>
+    Public Sub TemplateAddModsAndRemoveModsChangeTheirTarget()
+        Dim C As GCACharacter = NewChar()
+        Dim Alert As GCATrait = Add(C, "Alertness", TraitTypes.Ads)
+        C.HandleAddMods(Alert, "Enhancements:Extended to AD:Alertness")
+        Assert.Equal(1, Alert.Mods.Count)
+        C.HandleRemoveMods(Alert, "Extended from AD:Alertness")
+        Assert.Equal(0, Alert.Mods.Count)
+    End Sub
 End Class
