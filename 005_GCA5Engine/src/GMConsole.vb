@@ -637,8 +637,8 @@ Public Class GMConsoleItem
     Public Sub XMLWrite(ByVal Writer As XmlWriter)
         Writer.WriteStartElement("consolesingleblock")
         Writer.WriteElementString("blocktype", CType(BlockType, Integer))
-        Writer.WriteElementString("additionaltrailingspace", CInt(AdditionalTrailingSpace))
-        Writer.WriteElementString("minimumheight", CInt(MinimumHeight))
+        Writer.WriteElementString("additionaltrailingspace", AdditionalTrailingSpace)
+        Writer.WriteElementString("minimumheight", MinimumHeight)
 
         If TraitListBlock IsNot Nothing Then
             ' The wrapper element is written here, while GMConsoleItemTraitList.XMLWrite writes
