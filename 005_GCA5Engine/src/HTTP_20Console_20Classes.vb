@@ -207,7 +207,7 @@ ConsoleAdjustmentBlockFinished:
 
         ' The date is written in the current culture's format, and TryParse on reading uses the
         ' current culture too, so both sides must agree for it to load.
-        Writer.WriteElementString("changeapplied", CStr(MyChangeApplied.ToString))
+        Writer.WriteElementString("changeapplied", MyChangeApplied.ToString)
         'Write out fpplus and hpplus, fpminus and hpminus
         'In the first two, it is adding the points to the total (opposite of damage taken)
         'In the last two, it is removing points (as if damage was taken)
