@@ -148,7 +148,7 @@ Imports GCA5Engine.modTools
         Return compResult + 1
     End Function
     Public Function Count() As Integer
-        Count = CInt(pItems.Count)
+        Count = pItems.Count
     End Function
 
     Public Sub Remove(ByVal Index As String)
@@ -496,7 +496,7 @@ End Class
         Return compResult + 1
     End Function
     Public Function Count() As Integer
-        Count = CInt(pItems.Count)
+        Count = pItems.Count
     End Function
     Public Function Item(ByVal Index As String) As TagRefItem
         pError = 0
@@ -652,7 +652,7 @@ End Class
         Return compResult + 1
     End Function
     Public Function Count() As Integer
-        Count = CInt(pItems.Count)
+        Count = pItems.Count
     End Function
     Public Function Item(ByVal Index As String) As TargetTagRefItem
         pError = 0
