@@ -65,8 +65,7 @@
     End Sub
 
     Public Function Count() As Integer
-        Dim Value As Integer = pItems.Count
-        Return Value
+        Return pItems.Count
     End Function
 
     Public Sub Remove(ByVal Index As String)
