@@ -131,8 +131,8 @@ Public Class SheetOption
 		Type = OptionType.YesNo
 		' Leaves List as one Nothing element rather than an empty array, so StringFromList
 		' still has a List(0) and returns "".
-		Dim aaa(0) As String
-		List = aaa
+		Dim BlankList(0) As String
+		List = BlankList
 		DefaultValue = New Object
 		Value = New Object
 		UserPrompt = ""
@@ -166,9 +166,9 @@ Public Class SheetOption
 			' Both start as a single False, not an array, so StringFromListValue returns ""
 			' until a list value is set.
 			Case OptionType.ListArray		'array of boolean values, checkbox multi true false list
-				Dim aaaa(0) As Boolean
-				DefaultValue = aaaa(0)
-				Value = aaaa(0)
+				Dim Flags(0) As Boolean
+				DefaultValue = Flags(0)
+				Value = Flags(0)
 			Case OptionType.ListFlag, OptionType.ListNumber
 				DefaultValue = 0
 				Value = 0
@@ -203,8 +203,8 @@ Public Class SheetOption
 		Dim P As New Parser
 		P.ParseWithMatching(InitString, Separator, Matching)
 		Dim Num As Integer = P.NumFields - 1
-		Dim aaa(Num) As String
-		List = aaa
+		Dim NewList(Num) As String
+		List = NewList
 		For Idx As Integer = 0 To Num
 			List(Idx) = Trim(P.Field(Idx))
 		Next
@@ -239,8 +239,8 @@ Public Class SheetOption
 		Dim P As New Parser
 		P.ParseWithMatching(InitString, Separator, Matching)
 		Dim Num As Integer = P.NumFields - 1
-		Dim aaa(Num) As String
-		List = aaa
+		Dim NewList(Num) As String
+		List = NewList
 		For Idx As Integer = 0 To Num
 			List(Idx) = Trim(P.Field(Idx))
 		Next
