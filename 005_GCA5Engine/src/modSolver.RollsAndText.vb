@@ -648,7 +648,7 @@ Partial Public Module modSolver
         If TypeOf CalcItem Is GCACharacter Then Return
 
         Dim NewLine As String
-        Dim XYZ As String
+        Dim LeftStr As String
         Dim ParPos As Integer
         Dim MidStr As String
         Dim nLevel As Double
@@ -669,12 +669,12 @@ Partial Public Module modSolver
         Dim m As Integer = InStr(LCase(NewLine), "%level") 'match position for "%level"
         Do While m > 0
             NoCache = True  'Since we are changing for different ListIndex/counts, preclude use of tcache
-            XYZ = Left(NewLine, m - 1)
+            LeftStr = Left(NewLine, m - 1)
             ' The offset of 6 skips the six characters of "%level".
             MidStr = Mid(NewLine, m + 6)
 
             nLevel = CalcItem.Level
-            NewLine = XYZ & Str(nLevel) & MidStr
+            NewLine = LeftStr & Str(nLevel) & MidStr
             m = InStr(LCase(NewLine), "%level")
         Loop
 
@@ -682,11 +682,11 @@ Partial Public Module modSolver
         m = InStr(LCase(NewLine), "%count") 'match position for "%count"
         Do While m > 0
             NoCache = True  'Since we are changing for different ListIndex/counts, preclude use of tcache
-            XYZ = Left(NewLine, m - 1)
+            LeftStr = Left(NewLine, m - 1)
             MidStr = Mid(NewLine, m + 6)
             ' Val returns 0 when the count tag is empty or not numeric.
             nLevel = Val(CalcItem.TagItem("count"))
-            NewLine = XYZ & Str(nLevel) & MidStr
+            NewLine = LeftStr & Str(nLevel) & MidStr
             m = InStr(LCase(NewLine), "%count")
         Loop
 
@@ -694,7 +694,7 @@ Partial Public Module modSolver
         m = InStr(LCase(NewLine), "$textvalue(")
         Do While m > 0
             NoCache = True
-            XYZ = Left(NewLine, m - 1)
+            LeftStr = Left(NewLine, m - 1)
             ' The offset of 11 skips the eleven characters of "$textvalue(".
             MidStr = Mid(NewLine, m + 11)
 
@@ -705,7 +705,7 @@ Partial Public Module modSolver
                 VarToFind = Left(MidStr, ParPos - 1)
                 MidStr = Mid(MidStr, ParPos + 1)
                 VarToReplace = GetItemTextVal(VarToFind, CalcItem)
-                NewLine = (XYZ & VarToReplace & MidStr)
+                NewLine = (LeftStr & VarToReplace & MidStr)
             End If
 
             ' Searching from m + 1 moves past an occurrence that could not be resolved, so the
@@ -717,7 +717,7 @@ Partial Public Module modSolver
         m = InStr(LCase(NewLine), "$val(")
         Do While m > 0
             NoCache = True
-            XYZ = Left(NewLine, m - 1)
+            LeftStr = Left(NewLine, m - 1)
             ' The offset of 5 skips the five characters of "$val(".
             MidStr = Mid(NewLine, m + 5)
 
@@ -726,7 +726,7 @@ Partial Public Module modSolver
                 VarToFind = Left(MidStr, ParPos - 1)
                 MidStr = Mid(MidStr, ParPos + 1)
                 VarToReplace = GetItemTextVal(VarToFind, CalcItem)
-                NewLine = XYZ & VarToReplace & MidStr
+                NewLine = LeftStr & VarToReplace & MidStr
             End If
 
             ' Searching from m + 1 moves past an occurrence that could not be resolved, so the
