@@ -138,7 +138,7 @@ Partial Public Module modHelperFunctions
         Dim TargetColorSettings As BoxSettingsTraits
         Dim TargetLoadout As LoadOut
         Dim MyBodyImage As Drawing.Bitmap
-        Dim DeleteMeRect As Rectangle
+        Dim BodyImageRect As Rectangle
         Dim TempPoint As Point
         Dim ProtectionMessage As String
         Dim TargetSize As Size
@@ -219,16 +219,16 @@ Partial Public Module modHelperFunctions
         ' This is floating division. A body 200 px wide with 150 desired gives 0.75, so a 400 px
         ' height becomes 300.
         ImageScaleFactor = Settings.DesiredWidthInPixels / MyBodyImage.Width
-        DeleteMeRect = New Rectangle(New Point(0, 0), New Size(Settings.DesiredWidthInPixels, ImageScaleFactor * MyBodyImage.Height))
+        BodyImageRect = New Rectangle(New Point(0, 0), New Size(Settings.DesiredWidthInPixels, ImageScaleFactor * MyBodyImage.Height))
         TargetFont = Settings.TextFont
 
         TextHeight = 0
         If Not ProtectionMessage = "" Then
             ' The message is measured on a scratch bitmap with the body width as the wrap limit,
             ' so a long message takes several lines. The +1 px guards against rounding down.
-            Dim TestBitmap As New Bitmap(DeleteMeRect.Width, DeleteMeRect.Height)
+            Dim TestBitmap As New Bitmap(BodyImageRect.Width, BodyImageRect.Height)
             Dim TestGraphics As Graphics = System.Drawing.Graphics.FromImage(TestBitmap)
-            TextSize = TestGraphics.MeasureString(ProtectionMessage, TargetFont, DeleteMeRect.Width, TargetStringFormat)
+            TextSize = TestGraphics.MeasureString(ProtectionMessage, TargetFont, BodyImageRect.Width, TargetStringFormat)
             TextHeight = Math.Round(TextSize.Height) + 1
             TestGraphics.Dispose()
             TestBitmap.Dispose()
@@ -237,7 +237,7 @@ Partial Public Module modHelperFunctions
         TempPoint = New Point(0, 0)
         ' The output is the scaled body plus a strip below it for the message. TextHeight stays 0
         ' when there is no message.
-        TargetSize = New Size(DeleteMeRect.Width, DeleteMeRect.Height + TextHeight)
+        TargetSize = New Size(BodyImageRect.Width, BodyImageRect.Height + TextHeight)
         MyTitleRect = New Rectangle(TempPoint, TargetSize)
 
         'Create a complete image with bodyparts and DR
@@ -250,7 +250,7 @@ Partial Public Module modHelperFunctions
 
         ' The canvas is cleared first so transparent parts of the body image show the back colour.
         MyGraphics.Clear(TargetColorSettings.BackColor)
-        MyGraphics.DrawImage(MyBodyImage, DeleteMeRect)
+        MyGraphics.DrawImage(MyBodyImage, BodyImageRect)
         If BodyImageIsOwned Then MyBodyImage.Dispose()
 
         Dim i As Integer
@@ -270,7 +270,7 @@ Partial Public Module modHelperFunctions
         'Draw the shield arcs
         If Settings.IncludeShieldArcs Then
             ' Arcs are drawn after the boxes so they lie on top.
-            DrawProtectionShieldArcsInset(MyGraphics, TargetLoadout, DeleteMeRect.Height, ImageScaleFactor, Settings)
+            DrawProtectionShieldArcsInset(MyGraphics, TargetLoadout, BodyImageRect.Height, ImageScaleFactor, Settings)
         End If
 
         If Not ProtectionMessage = "" Then
