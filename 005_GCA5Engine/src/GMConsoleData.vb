@@ -181,8 +181,7 @@ End Class
     Public Function RollString() As String
         ' Format is total=die values for trait, so a RollTotal of 12 gives a string starting
         ' "12=".
-        Dim s As String = Me.RollTotal & "=" & Me.RollDieValues & " for " & Me.RollTrait
-        Return s
+        Return Me.RollTotal & "=" & Me.RollDieValues & " for " & Me.RollTrait
     End Function
     Public Function TimeString() As String
         ' Both parts use the current culture's short formats.
