@@ -2,7 +2,7 @@ Imports GCA5Engine
 
 ' The Click handlers of the menu and toolbar items whose routine takes arguments, toggles a
 ' setting or has none of its own. The items that run one routine as it stands are joined by
-' Handles on that routine (Show*, Character*, the trait actions of frmMain.20 ...).
+' Handles on that routine (Show*, Character*, the trait actions of frmMain.TraitCommands.vb ...).
 Partial Public Class frmMain
 
     Private Sub menuFileNew_Click(sender As Object, e As EventArgs) Handles menuFileNew.Click, toolbitNew.ButtonClick, toolbitNewDefault.Click, mnuFileNewChoose.Click, toolbitNewChoose.Click
