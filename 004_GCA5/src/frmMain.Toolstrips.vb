@@ -270,7 +270,7 @@ Partial Public Class frmMain
         Dim strTemp As String = ""
         ' A saved file location of (0, 0) is taken as nothing saved, and the strips keep their
         ' current places.
-        If sngXPosCalc(0) = New Point(CInt(0), CInt(0)) Then Exit Sub
+        If sngXPosCalc(0) = New Point(0, 0) Then Exit Sub
         ' This is the same single-pass ordering as in LockToolbars. Here it only decides the order
         ' in which the strips are placed, not where each one goes.
         For IntCount As Integer = 0 To UBound(sngXPosCalc) - 1
