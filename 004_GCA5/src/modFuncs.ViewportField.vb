@@ -100,7 +100,7 @@ Partial Public Module modFuncs
         Dim pt As New Point(0, t)
         Dim sz As New SizeF(w, h)
 
-        If (CBool((e.State And DrawItemState.Selected) = DrawItemState.Selected)) Then
+        If ((e.State And DrawItemState.Selected) = DrawItemState.Selected) Then
 
             ' Dividing by 2 with / keeps the fraction and \ drops it, so they differ only for odd
             ' rows (3/2 = 1.5, 3\2 = 1), which get the alternate colours.
@@ -112,33 +112,33 @@ Partial Public Module modFuncs
                 g.FillRectangle(brshDrawBrush, New RectangleF(pt, sz))
                 ' The pen width is subtracted so the border stays inside the row instead of
                 ' spilling onto the next item.
-                g.DrawRectangle(DrawPen, CInt(pt.X), CInt(pt.Y), sz.Width - DrawPen.Width, sz.Height - DrawPen.Width)
+                g.DrawRectangle(DrawPen, pt.X, pt.Y, sz.Width - DrawPen.Width, sz.Height - DrawPen.Width)
             Else
                 brshTextBrush = Viewport.Display.Decoration.SelectedTraitTextBrush
                 If HideMe = True Then FadeBrush.Dispose() : FadeBrush = New SolidBrush(Color.FromArgb(FadeItemLevel, Viewport.Display.Decoration.SelectedTraitTextColor)) : brshTextBrush = FadeBrush
                 brshDrawBrush = Viewport.Display.Decoration.SelectedTraitDrawBrush
                 DrawPen = Viewport.Display.Decoration.SelectedTraitDrawPen
                 g.FillRectangle(brshDrawBrush, New RectangleF(pt, sz))
-                g.DrawRectangle(DrawPen, CInt(pt.X), CInt(pt.Y), sz.Width - DrawPen.Width, sz.Height - DrawPen.Width)
+                g.DrawRectangle(DrawPen, pt.X, pt.Y, sz.Width - DrawPen.Width, sz.Height - DrawPen.Width)
             End If
 
         ElseIf IsHilited Then
             brshDrawBrush = Viewport.Display.Decoration.HilitedTraitDrawBrush
             DrawPen = Viewport.Display.Decoration.HilitedTraitDrawPen
             g.FillRectangle(brshDrawBrush, New RectangleF(pt, sz))
-            g.DrawRectangle(DrawPen, CInt(pt.X), CInt(pt.Y), sz.Width - DrawPen.Width, sz.Height - DrawPen.Width)
+            g.DrawRectangle(DrawPen, pt.X, pt.Y, sz.Width - DrawPen.Width, sz.Height - DrawPen.Width)
         Else
 
             If (e.Index / 2 <> e.Index \ 2) Then 'this and the next line produce and odd/even test
                 brshDrawBrush = Viewport.Display.Decoration.TraitDrawBrushAlt
                 DrawPen = Viewport.Display.Decoration.TraitDrawPenAlt
                 g.FillRectangle(brshDrawBrush, New RectangleF(pt, sz))
-                g.DrawRectangle(DrawPen, CInt(pt.X), CInt(pt.Y), sz.Width - DrawPen.Width, sz.Height - DrawPen.Width)
+                g.DrawRectangle(DrawPen, pt.X, pt.Y, sz.Width - DrawPen.Width, sz.Height - DrawPen.Width)
             Else
                 brshDrawBrush = Viewport.Display.Decoration.TraitDrawBrush
                 DrawPen = Viewport.Display.Decoration.TraitDrawPen
                 g.FillRectangle(brshDrawBrush, New RectangleF(pt, sz))
-                g.DrawRectangle(DrawPen, CInt(pt.X), CInt(pt.Y), sz.Width - DrawPen.Width, sz.Height - DrawPen.Width)
+                g.DrawRectangle(DrawPen, pt.X, pt.Y, sz.Width - DrawPen.Width, sz.Height - DrawPen.Width)
             End If
 
         End If
@@ -158,7 +158,7 @@ Partial Public Module modFuncs
         ' of at least the column count.
         Dim rowData(cColUB) As String
         For cCol = 1 To Viewport.Display.Columns().Count
-            curColumn = CType(Viewport.Display.Column(cCol), TraitViewportDisplayColumn)
+            curColumn = Viewport.Display.Column(cCol)
             If curColumn.Tag = "" Then
                 'do nothing
             Else
