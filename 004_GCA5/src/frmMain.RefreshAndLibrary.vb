@@ -75,7 +75,7 @@ Partial Public Class frmMain
 
         ' Assumes tab pages are index-aligned with Sys.Characters.
         For I = 0 To Sys.Characters.Count - 1
-            If CBool(Sys.Characters(I).Dirty) Then
+            If Sys.Characters(I).Dirty Then
                 tabCharacters.TabPages(I).Text = Sys.Characters(I).FullName & "*"
                 ' Image 1 and a trailing "*" mark unsaved changes. Image 0 and the bare name mark
                 ' a clean character.
