@@ -255,10 +255,10 @@ Partial Public Class frmMain
         AddHandler Sys.CharactersPending, AddressOf HandlePendingCharacters
         AddHandler Sys.CharactersLoaded, AddressOf CharactersLoaded
 
-        Dim Science = AppDomain.CurrentDomain
+        Dim MyAppDom = AppDomain.CurrentDomain
 
         ' This logs the exception but cannot stop the process from terminating.
-        AddHandler Science.UnhandledException, AddressOf MyHandler
+        AddHandler MyAppDom.UnhandledException, AddressOf MyHandler
 
         ' *- 6 - Set up any loggers and event logs for GCA
         DebugRunInit()
