@@ -731,10 +731,10 @@ Partial Public Class frmMain
         ClearMySelections()
         Me.MyCurrentListType = Nothing
         For Each a As KeyValuePair(Of String, ActivePluginControl) In Me.ActiveControlPlugins
-            Dim cargo As Control = a.Value.Instance
+            Dim ctl As Control = a.Value.Instance
             ' Each plugin instance is converted to IUnifiedViewBox. An instance that does not
             ' implement it makes the conversion throw.
-            Dim c As GCA5.Interfaces.IUnifiedViewBox = cargo
+            Dim c As GCA5.Interfaces.IUnifiedViewBox = ctl
             c.ClearSelection()
         Next
     End Sub
