@@ -135,15 +135,15 @@ Partial Public Class frmMain
 
             ' AllowDrop must be on, or the pane's DragEnter, DragOver and DragDrop handlers never
             ' fire.
-            DirectCast(SheetViewPane, System.Windows.Forms.Control).AllowDrop = True
-            DirectCast(SheetViewPane, System.Windows.Forms.Control).Dock = System.Windows.Forms.DockStyle.Fill
+            SheetViewPane.AllowDrop = True
+            SheetViewPane.Dock = System.Windows.Forms.DockStyle.Fill
             SheetViewPane.Document = Me.C1PrintDocument1
             SheetViewPane.HideMargins = C1.Win.C1Preview.HideMarginsFlags.None
-            DirectCast(SheetViewPane, System.Windows.Forms.Control).Location = New System.Drawing.Point(0, 0)
-            DirectCast(SheetViewPane, System.Windows.Forms.Control).Name = "MyPreviewPane"
+            SheetViewPane.Location = New System.Drawing.Point(0, 0)
+            SheetViewPane.Name = "MyPreviewPane"
             SheetViewPane.ShowRulers = C1.Win.C1Preview.ShowRulersFlags.None
-            DirectCast(SheetViewPane, System.Windows.Forms.Control).Size = New System.Drawing.Size(417, 348)
-            DirectCast(SheetViewPane, System.Windows.Forms.Control).TabIndex = 1
+            SheetViewPane.Size = New System.Drawing.Size(417, 348)
+            SheetViewPane.TabIndex = 1
 
             AddHandler SheetViewPane.ItemsSelected, AddressOf ClassicTraitsListItemsSelected
 
@@ -154,7 +154,7 @@ Partial Public Class frmMain
             AddHandler SheetViewPane.ZoomChanged, AddressOf MiserPreviewPane1_ZoomChanged
             AddHandler SheetViewPane.EditingEnded, AddressOf MiserPreviewPane1_EditingEnded
             AddHandler SheetViewPane.EditingStarted, AddressOf MiserPreviewPane1_EditingStarted
-            DirectCast(SheetViewPane, System.Windows.Forms.Control).Show()
+            SheetViewPane.Show()
 
             RefreshCharDisplay()
         Else
