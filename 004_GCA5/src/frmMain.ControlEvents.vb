@@ -633,7 +633,7 @@ Partial Public Class frmMain
 
         ' GetSelectedItems is called late-bound on whichever box raised the event. WaitOnEvents
         ' must be reset on every exit path, including the early one.
-        Dim p_selection As SortedTraitCollection = DirectCast(sender, Object).GetSelectedItems
+        Dim p_selection As SortedTraitCollection = sender.GetSelectedItems
         If p_selection Is Nothing Then
             WaitOnEvents = False
             Exit Sub
@@ -655,7 +655,7 @@ Partial Public Class frmMain
         WaitOnEvents = True
         ' This follows the same pattern as copying items: with no selection nothing is copied, and
         ' WaitOnEvents is reset before leaving.
-        Dim p_selection As SortedTraitCollection = DirectCast(sender, Object).GetSelectedItems
+        Dim p_selection As SortedTraitCollection = sender.GetSelectedItems
         If p_selection Is Nothing Then
             WaitOnEvents = False
             Exit Sub
