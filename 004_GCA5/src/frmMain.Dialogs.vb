@@ -913,7 +913,7 @@ Partial Public Class frmMain
 							' Selected items are only queued here. The recalculation runs
 							' once, after the loop.
 							Sys.CurChar.PushRecalcItems(itm)
-							Sys.CurChar.ListChanged(CType(itm.ItemType, TraitTypes)) = True
+							Sys.CurChar.ListChanged(itm.ItemType) = True
 						End If
 					Next
 
