@@ -1125,7 +1125,7 @@ Public Class frmMain
 
         NewPackageBlock = New PackageBlock
         NewPackageBlock.Font = Me.Font
-        NewPackageBlock.Width = CType(450, Integer)
+        NewPackageBlock.Width = 450
         If Instructions.FontSize > 0 Then
             NewPackageBlock.Width = CType(450 * (Instructions.FontSize / 8.25), Integer)
         End If
@@ -1255,7 +1255,7 @@ Public Class frmMain
         Dim strManifest As String = curMan.CollectionKey
         NewPackageBlock = New PackageBlock
         NewPackageBlock.Font = Me.Font
-        NewPackageBlock.Width = CType(450, Integer)
+        NewPackageBlock.Width = 450
         If Instructions.FontSize > 0 Then
             NewPackageBlock.Width = CType(450 * (Instructions.FontSize / 8.25), Integer)
         End If
@@ -1403,7 +1403,7 @@ Public Class frmMain
     Private Sub OptionalPackagesBuildEmptyBlock()
         NewPackageBlock = New PackageBlock
         NewPackageBlock.Font = Me.Font
-        NewPackageBlock.Width = CType(450, Integer)
+        NewPackageBlock.Width = 450
         If Instructions.FontSize > 0 Then
             NewPackageBlock.Width = CType(450 * (Instructions.FontSize / 8.25), Integer)
         End If
@@ -1442,7 +1442,7 @@ Public Class frmMain
     Private Sub WorkBuildEmptyBlock()
         NewPackageBlock = New PackageBlock
         NewPackageBlock.Font = Me.Font
-        NewPackageBlock.Width = CType(450, Integer)
+        NewPackageBlock.Width = 450
         If Instructions.FontSize > 0 Then
             NewPackageBlock.Width = CType(450 * (Instructions.FontSize / 8.25), Integer)
         End If
@@ -1751,7 +1751,7 @@ Public Class frmMain
                     Notify(strManifest)
                 End If
                 For Each curAction As String In MyCatalog.Comparison(strManifest).InstalledFilesNoLongerInManifest
-                    Notify("    " & CStr(curAction))
+                    Notify("    " & curAction)
                 Next
             End If
         Next
