@@ -97,7 +97,6 @@ Private _Tag as Object = Nothing
         Do While reader.Read
             Select Case reader.NodeType
                 Case Xml.XmlNodeType.Element
-                    Dim trackname As String = reader.Name
                     elname = reader.Name
 
                 ' Empty elements give no Text node, so their fields are left as they were.

@@ -33,7 +33,6 @@ Public Class LoginCredential
         While reader.Read()
             Select Case reader.NodeType
                 Case Xml.XmlNodeType.Element
-                    Dim tt As String = reader.Name
                     DestinationVariableName = reader.Name
                 Case Xml.XmlNodeType.Text
                     Dim text As String = reader.Value()

@@ -73,7 +73,7 @@ Public Class TreeFarm : Implements System.Collections.IEnumerable
         Else
 
 
-            Dim NewlyCreatedTree As New FileTree(), OldSubTree As FileTree
+            Dim NewlyCreatedTree As New FileTree()
             NewlyCreatedTree.Name = NameOfTree
             MyFileTrees.Add(NewlyCreatedTree.CollectionKey, NewlyCreatedTree)
 
