@@ -154,8 +154,7 @@ Public Class Catalog
     ''' Passes an empty installed list, so every optional package is left out.
     ''' </summary>
     Public Function GetActionList(Optional ByVal RequiredPackagesOnly As Boolean = False) As Collection
-        Dim InstalledPkgs As New Collection
-        Return GetActionList(InstalledPkgs, RequiredPackagesOnly)
+        Return GetActionList(New Collection, RequiredPackagesOnly)
     End Function
     ''' <summary>
     ''' The key is lower-cased before lookup. It must be present, since Comparison gives Nothing
