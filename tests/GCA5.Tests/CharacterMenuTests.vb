@@ -1,4 +1,4 @@
-' Issue 17 (items 1-4): Protection, Transforms, Resync and Lock Toolbars, each through frmMain's own
+' Protection, Transforms, Resync and Lock Toolbars, each through frmMain's own
 ' handler on a new character of the shipped library; the dialogs they open are driven through the
 ' fixture's DialogAction the way a user would.
 Imports GCA5

@@ -1,4 +1,4 @@
-' The issue-8 dialogs, opened through frmMain's own handlers; each dialog is driven (through the
+' frmMain's dialogs, opened through its own handlers; each dialog is driven (through the
 ' fixture's DialogAction) the way a user would: fill it, click its button; no dialog stays open.
 Imports GCA5
 Imports GCA5Engine

@@ -1,4 +1,4 @@
-' Dialogs that ended the program under Mono (issue 12), opened through frmMain's own handlers and
+' Dialogs that must not end the program under Mono, opened through frmMain's own handlers and
 ' driven (through the fixture's DialogAction) as a user would.
 Imports GCA5
 Imports GCA5Engine

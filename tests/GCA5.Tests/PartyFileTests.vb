@@ -1,4 +1,4 @@
-' Issue 16: party files (Party → Save, File → Open of the file) and a file that is no character,
+' Party files (Party → Save, File → Open of the file) and a file that is no character,
 ' through frmMain's own handlers as the program joins them.
 Imports GCA5Engine
 Imports Xunit

@@ -1,4 +1,4 @@
-' Issue 15: Tools → Plugins, Sheet Options, Manage Your Library and Export through frmMain as the
+' Tools → Plugins, Sheet Options, Manage Your Library and Export through frmMain as the
 ' program made it; each dialog is answered (through the fixture's DialogAction) as a user would.
 Imports GCA5
 Imports GCA5Engine

@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports GCA5Engine
 Imports Xunit
 
-' The Traits menu's Needs, Parent and Component jobs and clicks on the Classic view's rows (issue 14),
+' The Traits menu's Needs, Parent and Component jobs and clicks on the Classic view's rows,
 ' each on a new character through frmMain as the program made it: the menu is opened (its Click sets
 ' which items are enabled), then the item is clicked.
 <Collection("Main window")>

@@ -1,6 +1,6 @@
 Imports Xunit
 
-' The issue-17 windows: the floater, the working window and the Groups view, through frmMain as the
+' The floater, the working window and the Groups view, through frmMain as the
 ' program made it.
 <Collection("Main window")>
 Public Class WindowTests
