@@ -303,7 +303,7 @@ Public Class usrSheetOptionListSelectedOrdered
         If m_DropTargetIndex >= 0 Then
             Dim TargetField As Sled = CType(Me.Fields.Item(m_DropTargetIndex), Sled)
             With TargetField
-                lstUser.Invalidate(New Rectangle(0, CInt(.Top - MyVerticalOffset), lstUser.ClientSize.Width, CInt(.Height)))
+                lstUser.Invalidate(New Rectangle(0, .Top - MyVerticalOffset, lstUser.ClientSize.Width, .Height))
             End With
         End If
 
@@ -358,11 +358,11 @@ Public Class usrSheetOptionListSelectedOrdered
 
                 If Not LastTarget Is Nothing Then   'remove immediately selected item
                     With LastTarget
-                        lstUser.Invalidate(New Rectangle(0, CInt(.Top - MyVerticalOffset), lstUser.ClientSize.Width, CInt(.Height)))
+                        lstUser.Invalidate(New Rectangle(0, .Top - MyVerticalOffset, lstUser.ClientSize.Width, .Height))
                     End With
                 End If
                 With Target
-                    lstUser.Invalidate(New Rectangle(0, CInt(.Top - MyVerticalOffset), lstUser.ClientSize.Width, CInt(.Height)))
+                    lstUser.Invalidate(New Rectangle(0, .Top - MyVerticalOffset, lstUser.ClientSize.Width, .Height))
                 End With
             End If
             m_DropTargetIndex = -1
@@ -383,7 +383,7 @@ Public Class usrSheetOptionListSelectedOrdered
                 MyVerticalOffset = CInt(Me.Fields.Item(Me.lstUser.TopIndex).Top)
             End If
             With TargetField
-                lstUser.Invalidate(New Rectangle(0, CInt(.Top - MyVerticalOffset), lstUser.ClientSize.Width, CInt(.Height)))
+                lstUser.Invalidate(New Rectangle(0, .Top - MyVerticalOffset, lstUser.ClientSize.Width, .Height))
             End With
         End If
         m_DropTargetIndex = -1
@@ -435,11 +435,11 @@ Public Class usrSheetOptionListSelectedOrdered
             If Not iX = m_DropTargetIndex Then
                 If Not LastTarget Is Nothing Then   'remove immediately selected item
                     With Me.lstUser.ClientRectangle
-                        lstUser.Invalidate(New Rectangle(0, CInt(LastTarget.Top - MyVerticalOffset), lstUser.ClientSize.Width, CInt(LastTarget.Height)))
+                        lstUser.Invalidate(New Rectangle(0, LastTarget.Top - MyVerticalOffset, lstUser.ClientSize.Width, LastTarget.Height))
                     End With
                 End If
                 With Me.lstUser.ClientRectangle
-                    lstUser.Invalidate(New Rectangle(0, CInt(Target.Top - MyVerticalOffset), lstUser.ClientSize.Width, CInt(Target.Height)))
+                    lstUser.Invalidate(New Rectangle(0, Target.Top - MyVerticalOffset, lstUser.ClientSize.Width, Target.Height))
                 End With
             End If
             m_DropTargetIndex = iX
@@ -450,7 +450,7 @@ Public Class usrSheetOptionListSelectedOrdered
             Dim last As Sled
             If Not LastTarget Is Nothing Then 'remove the last high light
                 With Me.lstUser.ClientRectangle
-                    lstUser.Invalidate(New Rectangle(0, CInt(LastTarget.Top - MyVerticalOffset), lstUser.ClientSize.Width, CInt(LastTarget.Height)))
+                    lstUser.Invalidate(New Rectangle(0, LastTarget.Top - MyVerticalOffset, lstUser.ClientSize.Width, LastTarget.Height))
                 End With
             End If
             If Fields.Count > 0 Then
@@ -460,7 +460,7 @@ Public Class usrSheetOptionListSelectedOrdered
                 If myPoint.Y > last.Top - MyVerticalOffset + last.Height Then
                     DropUnder = True
                     With Me.lstUser.ClientRectangle
-                        lstUser.Invalidate(New Rectangle(0, CInt(last.Top - MyVerticalOffset), lstUser.ClientSize.Width, CInt(last.Height)))
+                        lstUser.Invalidate(New Rectangle(0, last.Top - MyVerticalOffset, lstUser.ClientSize.Width, last.Height))
                     End With
                 End If
             End If
