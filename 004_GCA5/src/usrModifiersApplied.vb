@@ -1309,7 +1309,7 @@ Public Class usrModifiersApplied
                     CurObject.ObjectType = GCA5Engine.FOType.Minus
                     ' Button tops use CurField.Top, counted from the start of the list and set in
                     ' UpdateCharList, which is why ReBuildCharItems runs that first.
-                    CurObject.Point = New Point(xMiddle - CInt(IconColWidth), CurField.Top + YOffset)
+                    CurObject.Point = New Point(xMiddle - IconColWidth, CurField.Top + YOffset)
                     CurObject.Size = New Size(IconColWidth, IconColWidth)
                     CurField.FieldObjects.Add(CurObject)
 
