@@ -733,8 +733,7 @@ Public Class usrEditCombo
         Dim CollectionOfClone As GCATrait
 
         For Each TheTrait In AddTheseAfter
-            Dim x As Object = TheTrait
-            If TypeOf x Is SystemTrait Then
+            If TypeOf TheTrait Is SystemTrait Then
                 TheSysTrait = DirectCast(TheTrait, SystemTrait)
                 SysKeyPlusOneBeforeAdd = MyCharacter.LastKey
                 ' A library trait is first added to the character, and the combo stores the key of
