@@ -69,8 +69,7 @@ Public Class usrBonusBuilder
     ''' change.
     ''' </summary>
     Private Sub txtBonus_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtBonus.Validated
-        Dim s As String = Me.txtBonus.Text
-        MyBonus.ResetBonusPartsFromText(s)
+        MyBonus.ResetBonusPartsFromText(Me.txtBonus.Text)
         Me.RefreshForm()
         RaiseEvent BonusChanged(Me)
     End Sub
