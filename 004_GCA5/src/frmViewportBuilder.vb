@@ -109,8 +109,7 @@ Public Class frmViewportBuilder
         Next
         Me.cmbTraitTypes.ResumeLayout()
 
-        Dim strCriteria As String = Me.MyViewportDefinition.CriteriaNoTraits()
-        Me.txtCriteria.Text = strCriteria
+        Me.txtCriteria.Text = Me.MyViewportDefinition.CriteriaNoTraits()
 
         Loading = False
     End Sub
