@@ -812,9 +812,7 @@ Public Class usrAdvancedEditGrid
 
   Private Sub XMLSchemaReadingHandler(ByVal sender As Object, ByVal e As System.Xml.Schema.ValidationEventArgs)
 
-    Dim s As String = e.Exception.ToString() & Chr(10) & "line: " & e.Exception.LineNumber
-
-    MsgBox(s)
+    MsgBox(e.Exception.ToString() & Chr(10) & "line: " & e.Exception.LineNumber)
   End Sub
 
 #End Region
