@@ -683,9 +683,7 @@ Public Class frmOrderLayers
 
         ' With several rows selected, the toolbar reflects the last one.
         For Each L As LayerItem In lstBox.SelectedItems
-            Dim TI As GCATrait = L.Item
-
-            col.Add(TI)
+            col.Add(L.Item)
             HaveItems = True
 
             UpdateToolbars(L)
