@@ -122,7 +122,7 @@ Public Class frmDisplayScoreBuilder
 		frmWorking.Font = Me.Font
 		frmWorking.Show(Me)
 		' Needs at least one item; the character is taken from the first one.
-		Dim import_char As GCACharacter = DirectCast(pEditItems.Item(1), Object).owner
+		Dim import_char As GCACharacter = pEditItems.Item(1).owner
 		Dim gtrt As GCATrait
 		Dim undoitem As CUndoItem
 		Dim origName As String, origsubName As String
