@@ -29,11 +29,11 @@ Public Class usrSheetOptionListFlag
             ' ItemCheck fires before the tick changes, so e.NewValue is the state being set. Each
             ' item owns one power of two, so adding or subtracting its bit keeps the value equal
             ' to the sum of ticked items, e.g. items 0 and 2 ticked give 1 + 4 = 5.
-            MyCurValue = CObj(MyOption.Value) + FlagValues(e.Index)
+            MyCurValue = MyOption.Value + FlagValues(e.Index)
             MyOption.Value = MyCurValue
         Else
             Flags(e.Index) = False
-            MyCurValue = CObj(MyOption.Value) - FlagValues(e.Index)
+            MyCurValue = MyOption.Value - FlagValues(e.Index)
             MyOption.Value = MyCurValue
         End If
 
