@@ -511,10 +511,9 @@ errexit:
         Dim strName As String
         strName = GetType(ConfigUI).Assembly.FullName
         Assembly.ReflectionOnlyLoad(strName)
-        Dim cdA As AppDomain = AppDomain.CurrentDomain
         ' Every assembly already loaded in the current domain is scanned, framework assemblies
         ' included. Only types implementing IBasicPlugin are kept.
-        For Each a As Assembly In cdA.GetAssemblies
+        For Each a As Assembly In AppDomain.CurrentDomain.GetAssemblies
             ExamineAssembly(a, "GCA5.Interfaces.IBasicPlugin", aAvailPlugins)
         Next
         ' Return array of plugins found
