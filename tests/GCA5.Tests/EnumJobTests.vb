@@ -1,4 +1,4 @@
-' Jobs that run through the enum values of Enums004.vb and Enums.vb, through the program's own code.
+' Jobs that run through the enum values of 004's Enums.vb and the engine's Enums.vb, through the program's own code.
 Imports GCA5
 Imports GCA5Engine
 Imports Xunit
