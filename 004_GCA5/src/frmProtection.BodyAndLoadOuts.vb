@@ -280,7 +280,6 @@ Partial Public Class frmProtection
                         TheImageDisplay = MyBodyPartDisplays.Item(bip.Name)
                         TheImageDisplay.BodyPart = bip
 
-                        'Issue 322
                         TheImageDisplay.IsSelected = False
                         If MyActiveBodyPart IsNot Nothing Then
                             ' Selection is matched by name, not by object, because BodyPart was
@@ -289,7 +288,6 @@ Partial Public Class frmProtection
                                 TheImageDisplay.IsSelected = True
                             End If
                         End If
-                        'End Issue 322
 
                         If bip.DB = "" OrElse bip.DB = "0" Then
                             TheImageDisplay.ShowDB = False
@@ -335,11 +333,10 @@ Partial Public Class frmProtection
             ' Exactly six arc labels are expected, matched in order to FacingDB(1) through
             ' FacingDB(6).
             For i = 1 To 6
-                MyShieldArcLabels.Item(i).text = MyCurrentLoadOut.FacingDB(i)   'Issue 563 Protection Page GUI work
+                MyShieldArcLabels.Item(i).text = MyCurrentLoadOut.FacingDB(i)
             Next
         End If
 
-        'Issue 563 Protection page GUI work
         Dim OldInsetImage As Bitmap = MyInsetImage
         Select Case MyCurrentLoadOut.HexMask
             Case "++++++"                                                                               'Full
@@ -494,11 +491,11 @@ Partial Public Class frmProtection
         ' An embedded image is used as it is; any other image is loaded first.
         If MyCurrentLoadOut.BodyImage.IsEmbedded = True Then
             MySourceImage = MyCurrentLoadOut.BodyImage.Image
-            MyBodyImageFile = MyCurrentLoadOut.BodyImage.FullyQualifiedFileName     'Handled by ReloadLoadOutsList now 'Issue 338
+            MyBodyImageFile = MyCurrentLoadOut.BodyImage.FullyQualifiedFileName     'Handled by ReloadLoadOutsList now
         Else
             MyCurrentLoadOut.BodyImage.LoadImage()
             MySourceImage = MyCurrentLoadOut.BodyImage.Image
-            MyBodyImageFile = MyCurrentLoadOut.BodyImage.FullyQualifiedFileName     'Handled by ReloadLoadOutsList now 'Issue 338
+            MyBodyImageFile = MyCurrentLoadOut.BodyImage.FullyQualifiedFileName     'Handled by ReloadLoadOutsList now
         End If
 
         MyApplicableTraits = MyCurrentLoadOut.AllPossibleArmorItems                 'Find all applicable traits.
@@ -577,7 +574,7 @@ Partial Public Class frmProtection
         End If
 
         MySourceImage = SpareImageReference.Image
-        MyBodyImageFile = SpareImageReference.FullyQualifiedFileName       'Handled by ReloadLoadOutsList 'Issue 338
+        MyBodyImageFile = SpareImageReference.FullyQualifiedFileName       'Handled by ReloadLoadOutsList
 
         pnlDisplay.Invalidate()
     End Sub
@@ -598,7 +595,7 @@ Partial Public Class frmProtection
         MyCurrentLoadOut.BodyImage.Clear()
         ' A cached embedded image is used directly and the method returns without loading from
         ' disk.
-        If MyImageStore.Contains(SpareImageReference.CollectionKey) Then                    'Issue 563 Lazy loading
+        If MyImageStore.Contains(SpareImageReference.CollectionKey) Then                    'Lazy loading
             MyCurrentLoadOut.BodyImage = MyImageStore.Item(SpareImageReference.CollectionKey)
             If MyCurrentLoadOut.BodyImage.IsEmbedded = True Then
                 MySourceImage = MyCurrentLoadOut.BodyImage.Image
@@ -610,17 +607,17 @@ Partial Public Class frmProtection
             End If
         End If
 
-        Try                                                                                 'Issue 563 Lazy loading
+        Try                                                                                 'Lazy loading
             SpareImageReference.LoadImage()
         Catch ex As Exception
         End Try
 
         ' Only a reference that loaded as embedded is cached and applied.
         If SpareImageReference.IsEmbedded Then
-            If MyImageStore.Contains(SpareImageReference.CollectionKey) = False Then MyImageStore.Add(SpareImageReference)      'Issue 563 Lazy loading
+            If MyImageStore.Contains(SpareImageReference.CollectionKey) = False Then MyImageStore.Add(SpareImageReference)      'Lazy loading
             MyCurrentLoadOut.BodyImage = SpareImageReference
             MySourceImage = MyCurrentLoadOut.BodyImage.Image
-            MyBodyImageFile = MyCurrentLoadOut.BodyImage.FullyQualifiedFileName             'Issue 563 cleaned up Weirdness here
+            MyBodyImageFile = MyCurrentLoadOut.BodyImage.FullyQualifiedFileName
         End If
 
 
@@ -645,10 +642,10 @@ Partial Public Class frmProtection
             ' Unlike the string overload, this load has no Try; an exception escapes after
             ' BodyImage has been cleared.
             BodyImageReference.LoadImage()
-        End If                                  'Issue 563 Lazy loading
+        End If                                  'Lazy loading
         MyCurrentLoadOut.BodyImage = BodyImageReference                     'Happens when the image gets actually changed.
         MySourceImage = MyCurrentLoadOut.BodyImage.Image
-        MyBodyImageFile = MyCurrentLoadOut.BodyImage.FullyQualifiedFileName 'Done by ReloadLoadOutsList 'Issue 338
+        MyBodyImageFile = MyCurrentLoadOut.BodyImage.FullyQualifiedFileName 'Done by ReloadLoadOutsList
         CreateBody()
         pnlDisplay.Invalidate()
     End Sub
