@@ -1534,7 +1534,7 @@ Public Class BoxTraitList_Plugin
     ''' </summary>
     Private Sub ClearOrderByToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClearOrderByToolStripMenuItem.Click
         CharSortCol = 0
-        modFuncs.UIConfig.OrderByColumn(MyItemType) = CInt(0)
+        modFuncs.UIConfig.OrderByColumn(MyItemType) = 0
         modFuncs.UIConfig.OrderBy(MyItemType) = ""
         Rebuild()
     End Sub
@@ -3239,11 +3239,11 @@ Public Class BoxTraitList_Plugin
             'Already set to this column.
             'If ascending this time, we want descending.
             s_Char = "-"
-            CharSortCol = 0 - CInt(Col)
+            CharSortCol = 0 - Col
         Else
             ' On the third click of the same column, the stored sort is cleared and the box
             ' rebuilt straight away.
-            If CharSortCol = 0 - CInt(Col) Then
+            If CharSortCol = 0 - Col Then
                 CharSortCol = 0
                 csStr = ""
                 UIConfig.OrderByColumn(MyItemType) = CharSortCol
@@ -3254,7 +3254,7 @@ Public Class BoxTraitList_Plugin
 
 
                 s_Char = "+"
-                CharSortCol = CInt(Col)
+                CharSortCol = Col
             End If
         End If
 
@@ -3283,7 +3283,7 @@ Public Class BoxTraitList_Plugin
             addendum = ",fullname+$"
             csStr = csStr & addendum
         End If
-        UIConfig.OrderByColumn(MyItemType) = CInt(CharSortCol)
+        UIConfig.OrderByColumn(MyItemType) = CharSortCol
         UIConfig.OrderBy(MyItemType) = csStr
         Rebuild()
     End Sub
