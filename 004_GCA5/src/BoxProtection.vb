@@ -633,8 +633,8 @@ Public Class BoxProtection
                     TextFormat.Alignment = StringAlignment.Near
             End Select
             sText = TraitNotes(nColPointer)
-            nColLeft = CInt(LayersColLefts(nColPointer))
-            nColWidth = CInt(LayersColWidths(nColPointer))
+            nColLeft = LayersColLefts(nColPointer)
+            nColWidth = LayersColWidths(nColPointer)
 
             DrawBrushLoc = New Point(nColLeft, nextRow) 'define here so it will work for all entries in all columns
             DrawBrushSize = New SizeF(CType(nColWidth, Single), CType(LayersLineHeight, Single))
@@ -1004,8 +1004,8 @@ Public Class BoxProtection
                     TextFormat.Alignment = StringAlignment.Near
             End Select
             sText = TraitNotes(nColPointer)
-            nColLeft = CInt(ColLefts(nColPointer))
-            nColWidth = CInt(ColWidths(nColPointer))
+            nColLeft = ColLefts(nColPointer)
+            nColWidth = ColWidths(nColPointer)
 
             DrawBrushLoc = New Point(nColLeft, nextRow) 'define here so it will work for all entries in all columns
             DrawBrushSize = New SizeF(CType(nColWidth, Single), CType(RowLineHeight, Single))
@@ -1871,7 +1871,7 @@ Public Class BoxProtection
         ColLefts(0) = IconColWidth
         ColWidths(0) = cw
         For nColumn = 1 To nColumnCount
-            ColLefts(nColumn) = CInt(ColLefts(nColumn - 1) + ColWidths(nColumn - 1))
+            ColLefts(nColumn) = ColLefts(nColumn - 1) + ColWidths(nColumn - 1)
             ColWidths(nColumn) = nListBoxWidth - ColLefts(nColumn)
         Next
         g.Dispose()
