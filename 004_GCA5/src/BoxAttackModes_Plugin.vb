@@ -800,7 +800,7 @@ Public Class BoxAttackModes_Plugin
                                 Exit For
                             End Try
 
-                            curField.TotalSymbolsWidth = CInt(curField.TotalSymbolsWidth + myImage.Width)
+                            curField.TotalSymbolsWidth = curField.TotalSymbolsWidth + myImage.Width
 
                         End If
                     Next counter2
