@@ -520,9 +520,9 @@ Partial Public Class frmProtection
 
         ' 33 and 112 are the left and right text columns in unscaled image pixels, so they scale
         ' with the image.
-        intLeft = CInt(CInt(33 * ImageScaleFactor))
+        intLeft = CInt(33 * ImageScaleFactor)
         intCenter = CInt(intW / 2)
-        intRight = CInt(CInt(112 * ImageScaleFactor))
+        intRight = CInt(112 * ImageScaleFactor)
 
         ' Draw protection text information
         ' First item
