@@ -511,13 +511,13 @@ Public Class usrProtectionPart
             ' The count is right-aligned against the icon, and its box is filled with the header
             ' brush first so it covers any title text running underneath. Example: 3 layers draws
             ' "(3)".
-            Dim FinalBoxStart As Integer = CInt(m_out_X - FinalBoxSize)
+            Dim FinalBoxStart As Integer = m_out_X - FinalBoxSize
             TraitPoint = New Point(FinalBoxStart, top + 1)
             BoxSize = New SizeF(FinalBoxSize, TitleHeight - 2)
             TraitRect = New RectangleF(TraitPoint, BoxSize)
             g.FillRectangle(m_Brush, TraitRect)
             TraitPoint = New Point(FinalBoxStart, top)
-            BoxSize = New SizeF(CInt(FinalBoxSize + 1), TitleHeight)
+            BoxSize = New SizeF(FinalBoxSize + 1, TitleHeight)
             TraitRect = New RectangleF(TraitPoint, BoxSize)
             g.DrawString(LayersString, TraitFont, m_BorderBrush, TraitRect, DF)
         End If
@@ -643,7 +643,7 @@ Public Class usrProtectionPart
             StringHeight = DBBoxHeight
             ' The DB row is anchored to the bottom of the panel rather than placed under DR, so
             ' any leftover height lies between the two rows.
-            top = CInt(m_out_Y - StringHeight - 1)
+            top = m_out_Y - StringHeight - 1
             m_Pen.Dispose()
             m_Pen = New Pen(MyColors.BorderColor)
             g.DrawLine(m_Pen, m_back_X, top, StringWidth, top)
