@@ -99,7 +99,7 @@ Public Class PartyConsoleTraitList
             If Not MyTraits Is Nothing Then
                 ' Selection is found by CollectionKey in MyTraits, then matched by IDKey among the
                 ' list rows. A trait that is not listed clears the selection.
-                If value IsNot Nothing AndAlso MyTraits.Contains(CStr(value.CollectionKey)) Then
+                If value IsNot Nothing AndAlso MyTraits.Contains(value.CollectionKey) Then
                     ' overwrite the item
                     MySelectedItem = value
 
