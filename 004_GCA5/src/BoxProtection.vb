@@ -729,7 +729,7 @@ Public Class BoxProtection
         '---check if there are any notes for this item
         If ThisItemAsGCATrait.DRNotesCount > 0 Then
             sngWidth = LayersColWidths(0) + LayersColWidths(1) + LayersColWidths(2)
-            TextSize = g.MeasureString(ThisItemAsGCATrait.DRNotesText(" • "), DRNotesFont, CType(sngWidth, Single))
+            TextSize = g.MeasureString(ThisItemAsGCATrait.DRNotesText(" • "), DRNotesFont, sngWidth)
             sngMaxHeight += TextSize.Height
             ' CInt rounds the fractional notes height. For example, 15 + 14 + 26.4 gives 55.
             e.ItemHeight = CInt(LayersCaptionHeight + LayersLineHeight + sngMaxHeight)
@@ -770,7 +770,7 @@ Public Class BoxProtection
         '---check if there are any notes for this item
         If ThisItemAsGCATrait.DRNotesCount > 0 Then
             sngWidth = ColWidths(0) + ColWidths(1)
-            TextSize = g.MeasureString(ThisItemAsGCATrait.DRNotesText(" • "), DRNotesFont, CType(sngWidth, Single))
+            TextSize = g.MeasureString(ThisItemAsGCATrait.DRNotesText(" • "), DRNotesFont, sngWidth)
             sngMaxHeight += TextSize.Height
             e.ItemHeight = CaptionHeight + RowLineHeight + sngMaxHeight
             ListHeights(e.Index) = e.ItemHeight
@@ -2425,7 +2425,7 @@ Public Class BoxProtection
             '---check if there are any notes for this item
             If .DRNotesCount > 0 Then
                 sngWidth = ShieldColWidths(0) + ShieldColWidths(1)
-                TextSize = g.MeasureString(.DRNotesText(" • "), DRNotesFont, CType(sngWidth, Single))
+                TextSize = g.MeasureString(.DRNotesText(" • "), DRNotesFont, sngWidth)
                 sngMaxHeight += TextSize.Height
                 e.ItemHeight = CType(sngMaxHeight, Int32)
                 ShieldListHeights(e.Index) = e.ItemHeight
