@@ -70,7 +70,7 @@ Public Class BoxMoveInfoShell_Plugin : Implements IUnifiedViewBox
 
     Public Sub RefreshColors() Implements GCA5.Interfaces.IPlugin.RefreshColors
         ' The profile is reloaded before SetBorder so the border takes the current scheme's color.
-        MyColorProfile = EngineConfig.SystemBoxColors.CharacterTraitColors(1)
+        MyColorProfile = EngineConfig.SystemBoxColors.CharacterTraitColors(TraitBoxScheme.CurrentScheme)
         Me.SetBorder()
         ' Passing True repaints child controls as well as this one.
         Me.Invalidate(True) ' To Repaint MyBase.
@@ -86,7 +86,7 @@ Public Class BoxMoveInfoShell_Plugin : Implements IUnifiedViewBox
             MyChar = value
             ' The inner box does the drawing, so it must get the same character.
             usrMoveInfoBox.Character = MyChar
-            MyColorProfile = EngineConfig.SystemBoxColors.CharacterTraitColors(1)
+            MyColorProfile = EngineConfig.SystemBoxColors.CharacterTraitColors(TraitBoxScheme.CurrentScheme)
             Me.SetBorder()
         End Set
     End Property
