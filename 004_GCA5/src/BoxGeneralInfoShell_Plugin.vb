@@ -102,10 +102,9 @@ Public Class BoxGeneralInfoShell_Plugin
     ''' Always returns Nothing, so callers must cope with a null collection.
     ''' </summary>
     Public Function GetSelectedTraits() As SortedTraitCollection Implements Interfaces.IUnifiedViewBox.GetSelectedTraits
-        Dim MyTraits As SortedTraitCollection = Nothing
 
 
-        Return MyTraits
+        Return Nothing
     End Function
 
     Public Function StartupModes() As String() Implements Interfaces.IUnifiedViewBox.StartupModes
