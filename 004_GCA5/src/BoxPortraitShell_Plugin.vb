@@ -113,9 +113,8 @@ Partial Public Class BoxPortraitShell_Plugin
 
     Public Function GetSelectedTraits() As SortedTraitCollection Implements Interfaces.IUnifiedViewBox.GetSelectedTraits
         ' Callers get Nothing, never an empty collection.
-        Dim ReturnList As SortedTraitCollection = Nothing 'should always be nothing
 
-        Return ReturnList
+        Return Nothing 'should always be nothing
     End Function
 
     'Startup modes are only for trait list boxes.  No startup modes available here
