@@ -188,8 +188,7 @@ Partial Public Class BoxReactions_Plugin
 
     Public Function GetSelectedTraits() As GCA5Engine.SortedTraitCollection Implements Interfaces.ISystemBox.GetSelectedTraits
         ' This box has no selectable traits, so it returns Nothing.
-        Dim selectedtraits As SortedTraitCollection = Nothing
-        Return selectedtraits
+        Return Nothing
     End Function
 
     Public Function StartupModes() As String() Implements Interfaces.ISystemBox.StartupModes
