@@ -217,8 +217,7 @@ Public Class MiserPreviewPane
         Dim pageIdx As Integer
         Me.ClientToDocument(pt, pageIdx, loc)
         If pageIdx >= 0 Then
-            Dim ro As C1.C1Preview.RenderObject = FindRenderObject(doc, pageIdx, loc, Me.DpiX, Me.DpiY)
-            Return ro
+            Return FindRenderObject(doc, pageIdx, loc, Me.DpiX, Me.DpiY)
         End If
         Return Nothing
     End Function
@@ -1128,8 +1127,7 @@ Public Class MiserPreviewPane
         Dim rbndPx As C1.C1Preview.RectangleD = (curRO.Document.FromRU(rbnd, C1.C1Preview.UnitTypeEnum.Document, DpiX, DpiY))
         ' The result is in client pixels for the fragment's page, so it moves with scroll and
         ' zoom.
-        Dim rbndFc As RectangleF = DocumentToClient(rf.PageIndex, rbndPx.ToRectangleF())
-        Return rbndFc
+        Return DocumentToClient(rf.PageIndex, rbndPx.ToRectangleF())
     End Function
 
     Private Sub TextBoxLeave(ByVal sender As Object, ByVal e As System.EventArgs)
