@@ -1203,7 +1203,7 @@ Public Class BoxMoveInfo
     Public Sub UpdateYourDirtyItems()
         Dim mySpell As GCATrait
         Dim i As Integer = 0
-        Dim NoDirtyItems As Boolean = False
+        Dim NeedsRebuild As Boolean = False
         Dim CurRow As GridRow
 
         'Look through fields - if "traits" are dirty, update that field only
@@ -1211,20 +1211,19 @@ Public Class BoxMoveInfo
         For i = 0 To Fields.Count - 1
             CurRow = Fields(i).Data
             mySpell = CurRow.Trait
-            ' NoDirtyItems set to True means a rebuild is needed.
-            If mySpell.Dirty Or mySpell.Touched Then NoDirtyItems = True : Exit For
+            If mySpell.Dirty Or mySpell.Touched Then NeedsRebuild = True : Exit For
         Next
 
         ' This compare is case-sensitive, unlike the name match in AdjustLayout.
         If MyCurActiveLoadout <> MyChar.CurrentLoadout Then
-            NoDirtyItems = True
+            NeedsRebuild = True
         End If
 
         If MyLoadWeight <> MyChar.CurrentLoad Then
-            NoDirtyItems = True
+            NeedsRebuild = True
         End If
 
-        If Not NoDirtyItems Then Exit Sub
+        If Not NeedsRebuild Then Exit Sub
         AdjustLayout()
         Me.Invalidate()
 
