@@ -227,7 +227,7 @@ Partial Public Class frmProtection
     End Sub
     Public Sub ShowLayersCharacterInfo()
         Dim ShownTraits As New Collection
-        Dim NoneShown As Boolean = False
+        Dim AnyShown As Boolean = False
         Dim ActiveBodyPart As BodyItem
         Dim ActiveBodyCtr As Integer
         Dim SelectedLayer As LayerItem
@@ -243,7 +243,7 @@ Partial Public Class frmProtection
 
         For Each SelectedLayer In lstLayers.SelectedItems
             ShownTraits.Add(SelectedLayer.Item)
-            NoneShown = True
+            AnyShown = True
 
             'Do the Body hilight
             If MyBodyPartDisplays.Count > 0 Then
@@ -261,9 +261,9 @@ Partial Public Class frmProtection
             End If
         Next
 
-        ' NoneShown is True only when at least one layer was selected, so InfoPrint runs only with
+        ' AnyShown is True only when at least one layer was selected, so InfoPrint runs only with
         ' traits to show.
-        If NoneShown Then
+        If AnyShown Then
             frmMain.InfoPrint(ShownTraits)
         End If
 
