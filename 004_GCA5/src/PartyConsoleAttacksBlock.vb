@@ -111,7 +111,7 @@ Public Class PartyConsoleAttacksBlock
 
     If MyColorProfile Is Nothing Then MyColorProfile = New BoxSettingsTraits
     ' Border colour comes from the melee box's profile, not from MyColorProfile.
-    pnlSurface.BackColor = CType(Me.boxMeleeAttacks.ColorProfile, BoxSettingsBasic).BorderColor
+    pnlSurface.BackColor = Me.boxMeleeAttacks.ColorProfile.BorderColor
     ' Panel height is both attack boxes plus top and bottom border padding; with 54-pixel boxes
     ' and a border of 3 that is 54 + 54 + 6 = 114.
     pnlSurface.ClientSize = New Size(pnlSurface.ClientSize.Width, boxRangedAttacks.Height + boxMeleeAttacks.Height + pnlSurface.Padding.Vertical)
