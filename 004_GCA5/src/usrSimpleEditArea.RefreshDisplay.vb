@@ -234,9 +234,9 @@ Partial Public Class usrSimpleEditArea
                 ' shown whenever chardr or chardb has a value.
                 pnlArmor.Visible = True
 
-                lblArmor.BackColor = CType(EngineConfig.SystemBoxColors.CharacterTraitColors(11), BoxSettingsBasic).HeaderBackColor
-                lblArmor.ForeColor = CType(EngineConfig.SystemBoxColors.CharacterTraitColors(11), BoxSettingsBasic).HeaderForeColor
-                lblArmorBottom.BackColor = CType(EngineConfig.SystemBoxColors.CharacterTraitColors(11), BoxSettingsBasic).HeaderBackColor
+                lblArmor.BackColor = EngineConfig.SystemBoxColors.CharacterTraitColors(11).HeaderBackColor
+                lblArmor.ForeColor = EngineConfig.SystemBoxColors.CharacterTraitColors(11).HeaderForeColor
+                lblArmorBottom.BackColor = EngineConfig.SystemBoxColors.CharacterTraitColors(11).HeaderBackColor
 
 
                 ' set the page
@@ -319,9 +319,9 @@ Partial Public Class usrSimpleEditArea
             ' set the Character's armor details
             pnlArmorCurrent.Visible = True
 
-            lblArmorCurrent.BackColor = CType(EngineConfig.SystemBoxColors.CharacterTraitColors(11), BoxSettingsBasic).HeaderBackColor
-            lblArmorCurrent.ForeColor = CType(EngineConfig.SystemBoxColors.CharacterTraitColors(11), BoxSettingsBasic).HeaderForeColor
-            lblArmorBottomCurrent.BackColor = CType(EngineConfig.SystemBoxColors.CharacterTraitColors(11), BoxSettingsBasic).HeaderBackColor
+            lblArmorCurrent.BackColor = EngineConfig.SystemBoxColors.CharacterTraitColors(11).HeaderBackColor
+            lblArmorCurrent.ForeColor = EngineConfig.SystemBoxColors.CharacterTraitColors(11).HeaderForeColor
+            lblArmorBottomCurrent.BackColor = EngineConfig.SystemBoxColors.CharacterTraitColors(11).HeaderBackColor
 
             ' These three flags are reused as row switches for the current-armor panel. NoDisads
             ' stays True only with a charlocation value, Visible only with at least one DR note,
