@@ -1,5 +1,5 @@
 ''' <summary>
-''' Bits of GCACharacter.Flags that the main program reads (see the list in GCACharacter.2.vb).
+''' Bits of GCACharacter.Flags that the main program reads (see the list in GCACharacter.Variables.vb).
 ''' </summary>
 <Flags()> Public Enum CharacterFlags
     ''' <summary>Set when a character is read from a GCA4 file, so the program resyncs it.</summary>
