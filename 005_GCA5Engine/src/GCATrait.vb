@@ -207,19 +207,19 @@ Imports System.Windows.Forms
 		Get
 			' Notes are stored as the "usernotes" tag, so they can also be read or written
 			' through TagItem.
-			Return CStr(Me.TagItem("usernotes"))
+			Return Me.TagItem("usernotes")
 		End Get
 		Set(ByVal value As String)
 			Me.TagItem("usernotes") = value
 		End Set
 	End Property
 	Public Function GetDescription(Optional ByVal AsPlainText As Boolean = True) As String
-		If AsPlainText Then Return CStr(modHelperFunctions.RTFtoPlainText(Description))
+		If AsPlainText Then Return modHelperFunctions.RTFtoPlainText(Description)
 		Return Description
 	End Function
 	Public Function GetNotes(Optional ByVal AsPlainText As Boolean = True) As String
-		If AsPlainText Then Return CStr(modHelperFunctions.RTFtoPlainText(Me.TagItem("usernotes")))
-		Return CStr(Me.TagItem("usernotes"))
+		If AsPlainText Then Return modHelperFunctions.RTFtoPlainText(Me.TagItem("usernotes"))
+		Return Me.TagItem("usernotes")
 	End Function
 	Public Property Adds() As String
 	Public Property Creates() As String
@@ -247,7 +247,7 @@ Imports System.Windows.Forms
 			If NameExt <> "" Then X = " (" & NameExt & ")"
 			T = Name & X
 
-			Return CStr(T)
+			Return T
 		End Get
 	End Property
 	Public ReadOnly Property FullNameTL() As String Implements IModifiableObject.FullNameTL
@@ -260,7 +260,7 @@ Imports System.Windows.Forms
 			If L <> "" Then T &= "/TL" & L
 			If NameExt <> "" Then T &= " (" & NameExt & ")"
 
-			Return CStr(T)
+			Return T
 		End Get
 	End Property
 	Public ReadOnly Property FullNamePrefixed() As String
@@ -338,7 +338,7 @@ Imports System.Windows.Forms
 			If LN <> "" Then
 				S = S & ", " & LN
 			End If
-			Return CStr(S)
+			Return S
 		End Get
 	End Property
 
@@ -360,7 +360,7 @@ Imports System.Windows.Forms
 			BPT = "" 'base points before modifiers
 			Dim PSolve As New Parser
 
-			Lstr = Trim(CStr(Me.TagItem("levelnames")))
+			Lstr = Trim(Me.TagItem("levelnames"))
 
 			' The names list may start with a bracketed entry giving the caption for level 0
 			' or below, otherwise "none". Example "[Basic], Good, Great": level 0 gives Basic,
@@ -445,7 +445,7 @@ Imports System.Windows.Forms
 			BPT = "" 'base points before modifiers
 			Dim PSolve As New Parser
 
-			Lstr = Trim(CStr(TagItem("shortlevelnames")))
+			Lstr = Trim(TagItem("shortlevelnames"))
 
 			If Lstr <> "" Then
 				LT = "none"
