@@ -385,11 +385,11 @@ Partial Public Class GCATrait
         ' is no need to increment and a zero will be returned.  If the formula exists, calculate it.
 
         If Levels < 0 Then
-            UpPoints = CStr(TagItem("down"))
-            UpFormula = CStr(TagItem("downformula"))
+            UpPoints = TagItem("down")
+            UpFormula = TagItem("downformula")
         Else
-            UpPoints = CStr(TagItem("up"))
-            UpFormula = CStr(TagItem("upformula"))
+            UpPoints = TagItem("up")
+            UpFormula = TagItem("upformula")
         End If
 
 
@@ -434,7 +434,7 @@ Partial Public Class GCATrait
         If MyOwner.InPlay Then
             If MultiplyIt = True Then
                 ' Check to see if there is an adjustment for the in play status....
-                TempString = CStr(TagItem("inplaymult"))
+                TempString = TagItem("inplaymult")
                 ' Applies only when inplaymult is set: cost is scaled, then frozencost is taken
                 ' off. Example: 10 * 2 - 5 = 15.
                 If TempString <> "" Then
@@ -497,7 +497,7 @@ Partial Public Class GCATrait
                 Dim SkType As String
 
                 ' Gets the skill type
-                SkType = CStr(TagItem("type"))
+                SkType = TagItem("type")
                 SkPackage = ReturnSkillTypeFromName(SkType)
                 If SkPackage Is Nothing Then Exit Sub
 
@@ -630,7 +630,7 @@ Partial Public Class GCATrait
 
             Case TraitTypes.Skills, TraitTypes.Spells
                 Dim TType As String
-                TType = CStr(TagItem("type"))
+                TType = TagItem("type")
                 SkPackage = ReturnSkillTypeFromName(TType)
                 If SkPackage Is Nothing Then Exit Sub
 
@@ -931,7 +931,7 @@ Partial Public Class GCATrait
                 CorrectionNeeded /= PointConv
 
                 Dim TType As String
-                TType = CStr(TagItem("type"))
+                TType = TagItem("type")
                 Dim SkPackage As SkillCosts
                 SkPackage = ReturnSkillTypeFromName(TType)
                 ' An unknown type returns 0 without changing points, which callers read the same
@@ -1152,7 +1152,7 @@ Partial Public Class GCATrait
                 Case Else
                     ' The old value is captured before it is overwritten.
                     OldTagListSegmentArray(i) = Me.TagItem(TagItem(i))
-                    Me.TagItem(TagItem(i)) = CStr(TagValue(i))
+                    Me.TagItem(TagItem(i)) = TagValue(i)
 
             End Select
         Next i
@@ -1183,7 +1183,7 @@ Partial Public Class GCATrait
         For i = 1 To UBound(TagItem)
             ' Blank tag names are skipped. Each listed tag's value is replaced, not added to.
             If Not String.IsNullOrWhiteSpace(TagItem(i)) Then
-                TempTagList = CStr(TagValue(i))
+                TempTagList = TagValue(i)
                 Me.TagItem(TagItem(i)) = TempTagList
             End If
         Next
