@@ -640,7 +640,7 @@ Partial Public Class GCATrait
                 SkillWanted = CInt(Val(TagItem("deflevel")))
 
                 ' SetScoreTo takes a level here, so this asks for one level lower.
-                ExpectedScore = CDbl(OrigLevel - 1)
+                ExpectedScore = OrigLevel - 1
                 ScoreAsWanted = Me.SetScoreTo(ExpectedScore)
 
                 If ScoreAsWanted >= 0 Then
