@@ -793,7 +793,7 @@ NoMode:
             TempCount = InStr(TempCount, LCase(TagBonusString), "nosize")
         Loop
 
-        Return CBool(TempNoSize)
+        Return TempNoSize
     End Function
 
 	''' <summary>
