@@ -50,7 +50,7 @@ Partial Public Class GCALibrary
         Else
             ThisBody = New Body
             ThisBody.Name = ActiveBody
-            Bodies.Add(Item:=ThisBody, Key:=CStr(ThisBody.CollectionKey))
+            Bodies.Add(Item:=ThisBody, Key:=ThisBody.CollectionKey)
         End If
 
         ' Lines the body does not recognise are ignored, and are reported only in verbose mode.
