@@ -766,7 +766,7 @@ Partial Public Class GCALibrary
         Dim TempBody As Body
 
         For Each TempBody In Bodies
-            BodyTypeList.Add(TempBody.Name, CStr(TempBody.CollectionKey))
+            BodyTypeList.Add(TempBody.Name, TempBody.CollectionKey)
         Next
 
         Return BodyTypeList
