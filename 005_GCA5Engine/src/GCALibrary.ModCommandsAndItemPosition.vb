@@ -417,8 +417,8 @@ Partial Public Class GCALibrary
         ' An empty list, or a StartPos past the end, returns 0 without searching.
         If (High < Low) Then Return 0
         SepNameAndExt(ItemNameAndExt, ItemName, ItemExt)
-        ItemName = CStr(LCase(ItemName))
-        ItemExt = CStr(LCase(ItemExt))
+        ItemName = LCase(ItemName)
+        ItemExt = LCase(ItemExt)
 
         With Items
             Do 'Until FoundValue
@@ -433,8 +433,8 @@ Partial Public Class GCALibrary
                     Trial = 0
                     Exit Do
                 End If
-                CompName = CStr(LCase(Items.Item(Mid).Name))
-                CompExt = CStr(LCase(Items.Item(Mid).NameExt))
+                CompName = LCase(Items.Item(Mid).Name)
+                CompExt = LCase(Items.Item(Mid).NameExt)
                 Trial = Items.Item(Mid).ItemType
                 ' A nonzero Int32 converts to True here, so the extension and type are compared
                 ' only when TypeWanted is not 0. With 0, the first entry hit on name alone is
@@ -458,8 +458,8 @@ Partial Public Class GCALibrary
                 ' still match, so it ends at the first such entry.
                 High = Trial
                 For Mid = High To StartPos Step -1
-                    CompName = CStr(LCase(Items.Item(Mid).Name))
-                    CompExt = CStr(LCase(Items.Item(Mid).NameExt))
+                    CompName = LCase(Items.Item(Mid).Name)
+                    CompExt = LCase(Items.Item(Mid).NameExt)
                     iTemp = Items.Item(Mid).ItemType
                     If ItemName <> CompName Then Exit For
                     If ItemExt <> CompExt Then Exit For
@@ -498,7 +498,7 @@ Partial Public Class GCALibrary
 
         SepNameAndExt(ItemNameAndExt, ItemName, ItemExt)
         ' Only the name is lowercased; the extension is never compared in this function.
-        ItemName  = CStr(LCase(ItemName))
+        ItemName  = LCase(ItemName)
 
         With ItemsByType.Item(TypeWanted)
             Do 'Until FoundValue
@@ -507,7 +507,7 @@ Partial Public Class GCALibrary
                     Trial = 0
                     Exit Do
                 End If
-                CompName = CStr(LCase(ItemsByType(TypeWanted).Item(Mid).Name))
+                CompName = LCase(ItemsByType(TypeWanted).Item(Mid).Name)
                 CompType = ItemsByType(TypeWanted).Item(Mid).ItemType
                 If (ItemName > CompName) Then : Low = Mid + 1
                 ElseIf ItemName < CompName Then : High = Mid - 1
@@ -520,7 +520,7 @@ Partial Public Class GCALibrary
             If Trial > 0 Then
                 High = Trial
                 For Mid = High To StartPos Step -1
-                    CompName = CStr(LCase(ItemsByType.Item(TypeWanted).Item(Mid).Name))
+                    CompName = LCase(ItemsByType.Item(TypeWanted).Item(Mid).Name)
                     If ItemName <> CompName Then Exit For
                     Trial = Mid
                 Next Mid
@@ -530,7 +530,7 @@ Partial Public Class GCALibrary
             If Trial > 0 Then
                 Low = Trial : High = Items.Count() : Trial = 0
                 For Mid = Low To High
-                    CompName = CStr(LCase(ItemsByType.Item(TypeWanted).Item(Mid).Name))
+                    CompName = LCase(ItemsByType.Item(TypeWanted).Item(Mid).Name)
                     CompType = ItemsByType.Item(TypeWanted).Item(Mid).ItemType
                     If ItemName = CompName AndAlso (TypeWanted = CompType Or TypeWanted = 0) Then
                         Trial = Mid : Exit For
@@ -566,7 +566,7 @@ Partial Public Class GCALibrary
         If (High < Low) Then Return 0
 
         SepNameAndExt(ItemNameAndExt, ItemName, ItemExt)
-        ItemName = CStr(LCase(ItemName))
+        ItemName = LCase(ItemName)
 
         With Items
             Do 'Until FoundValue
@@ -575,7 +575,7 @@ Partial Public Class GCALibrary
                     Trial = 0
                     Exit Do
                 End If
-                CompName = CStr(LCase(Items.Item(Mid).Name))
+                CompName = LCase(Items.Item(Mid).Name)
                 TypeValue = Items.Item(Mid).ItemType
                 If (ItemName > CompName) Then : Low = Mid + 1
                 ElseIf ItemName < CompName Then : High = Mid - 1
@@ -589,7 +589,7 @@ Partial Public Class GCALibrary
                 ' from the earliest candidate.
                 High = Trial
                 For Mid = High To StartPos Step -1
-                    CompName = CStr(LCase(Items.Item(Mid).Name))
+                    CompName = LCase(Items.Item(Mid).Name)
                     If ItemName <> CompName Then Exit For
                     Trial = Mid
                 Next Mid
@@ -601,7 +601,7 @@ Partial Public Class GCALibrary
                 ' names never match, so a type miss gives 0 rather than a neighbouring item.
                 Low = Trial : High = Items.Count : Trial = 0
                 For Mid = Low To High
-                    CompName = CStr(LCase(Items.Item(Mid).Name))
+                    CompName = LCase(Items.Item(Mid).Name)
                     TypeValue = Items.Item(Mid).ItemType
                     If ItemName = CompName AndAlso (TypeWanted = TypeValue Or TypeWanted = 0) Then
                         Trial = Mid : Exit For
