@@ -24,7 +24,7 @@ Partial Public Class GCACharacter
         Dim HandleCountValue As String = ""
         Dim hasLoadOuts As Boolean
         Dim preftext As String
-        Dim foo As Integer
+        Dim CompareType As Integer
 
         Dim dummyTrait As GCATrait
 
@@ -286,7 +286,7 @@ Partial Public Class GCACharacter
             tmpMods = ""
             ' The value part of the entry (for example a level, count or "pts" amount) is moved
             ' into tmpcompnum. An empty tmpcompnum leaves the item's value as added.
-            GetCompareParts(searchArray(v), searchArray(v), tmpcompnum, foo)
+            GetCompareParts(searchArray(v), searchArray(v), tmpcompnum, CompareType)
             RemoveQuotes(searchArray(v))
             RemoveBraces(searchArray(v))
 
@@ -526,7 +526,7 @@ Partial Public Class GCACharacter
                                 tmpMods = HandleCountValue & "+" & tmpMods
                             End If
 
-                            SetExistingItemToValue(dummyTrait.CollectionKey, tmpMods, addedTraitID, foo, "points")
+                            SetExistingItemToValue(dummyTrait.CollectionKey, tmpMods, addedTraitID, CompareType, "points")
                         Else
                             ' What "value" means depends on the type: score for stats, the "count"
                             ' tag for equipment, and level for everything else. Equipment is then
@@ -551,9 +551,9 @@ Partial Public Class GCACharacter
                             End If
 
                             If dummyTrait.ItemType = TraitTypes.Equipment Then
-                                SetExistingItemToValue(dummyTrait.CollectionKey, tmpMods, addedTraitID, foo, "count")
+                                SetExistingItemToValue(dummyTrait.CollectionKey, tmpMods, addedTraitID, CompareType, "count")
                             Else
-                                SetExistingItemToValue(dummyTrait.CollectionKey, tmpMods, addedTraitID, foo, "")
+                                SetExistingItemToValue(dummyTrait.CollectionKey, tmpMods, addedTraitID, CompareType, "")
                             End If
                         End If
                     End If
