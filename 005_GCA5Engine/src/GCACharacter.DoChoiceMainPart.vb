@@ -461,8 +461,7 @@ Partial Public Class GCACharacter
                 ' result tells the caller the choice was abandoned.
                 If ofc.WasCanceled Then
                     ReturnText = leftpart + middlepart + rightpart
-                    Dim FunctionAbort As Boolean = True
-                    Return FunctionAbort
+                    Return True
                 End If
             End If
         End If
