@@ -173,7 +173,7 @@ Partial Public Class GCACharacter
        Case "encumbrancelevel", "enclevel"
          Return EncumbranceLevel.ToString
        Case "encumbrancemovefactor", "encmoveadj", "encmovefactor", "encumbrancemoveadjustment"
-         Return EncumbranceMoveAdjustment.ToString
+         Return EncumbranceMoveAdjustment()
        Case "basesw"
          Return BaseSW
        Case "baseswdice"
