@@ -573,7 +573,7 @@ Public Class SortedTraitCollection
             'we want to add the new item alphabetically after the last defined sort-by
             'tag in the sort order so that the now item does not appear randomly
             'in the collection, which would subsequently jiggle around with each click
-            'of a page or browse button.  This logic addresses bug gcaa_050110_bug3259
+            'of a page or browse button.
         Loop
 
         ' When the search ends, Hi + 1 is the first position whose item sorts after newItem.
