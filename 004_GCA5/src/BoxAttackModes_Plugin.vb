@@ -1074,7 +1074,7 @@ Public Class BoxAttackModes_Plugin
         Dim LargestQuad As Integer = Int(textSize.Width)
 
         ' Twice the width of "99.99", used for the break column.
-        LargestDouble = CInt(LargestQuad * 2)
+        LargestDouble = LargestQuad * 2
 
         textSize = mysurface.MeasureString("999", Me.Font, maxWidth, defStringFormat)
         LargestThree = Int(textSize.Width)

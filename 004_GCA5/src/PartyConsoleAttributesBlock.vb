@@ -271,7 +271,7 @@ Public Class PartyConsoleAttributesBlock
         newDesiredSize = New Size(ControlWidth, txtAdjustFP.Bottom + pnlContent.Margin.Bottom)
         ' pnlContent.Top adds the header height. With the designer layout and a 3-pixel border:
         ' 286 + 3 + 22 + 6 = 317 high.
-        newDesiredSize = New Size(ControlWidth, CInt(newDesiredSize.Height + pnlContent.Top) + pnlSurface.Padding.Vertical)
+        newDesiredSize = New Size(ControlWidth, newDesiredSize.Height + pnlContent.Top + pnlSurface.Padding.Vertical)
 
         DesiredSize = New Size(newDesiredSize.Width, newDesiredSize.Height)
         pnlSurface.ClientSize = New Size(pnlSurface.ClientSize.Width, DesiredSize.Height)

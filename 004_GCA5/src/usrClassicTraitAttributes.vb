@@ -832,7 +832,7 @@ Public Class usrClassicTraitAttributes
             For x = 1 To MyCharacter.CombinedCats.Count
                 With MyCharacter.CombinedCats.Item(x)
                     If .ItemType = MyBaseItemType Then
-                        MyCats.Add(CType(MyCharacter.CombinedCats.Item(x), Category))
+                        MyCats.Add(MyCharacter.CombinedCats.Item(x))
                     End If
                 End With
             Next x

@@ -366,7 +366,7 @@ skip_children:
             lstSysList.BeginUpdate()
             lstSysList.Items.Clear()
             For jj = 1 To MyListItems.Count ' go through the items
-                curItem = CType(MyListItems(jj), SystemTrait)
+                curItem = MyListItems(jj)
                 If curItem.TagItem("invisible") <> "" Then
                     Continue For
                 End If

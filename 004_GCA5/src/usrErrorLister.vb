@@ -114,7 +114,7 @@ Public Class usrErrorLister
         Dim offset As Integer = 0
         If height > 16 Then
             ' Centres the icon vertically. For a 30-pixel row the offset is (30-16)\2 = 7.
-            offset = CInt(height - 16) \ 2
+            offset = (height - 16) \ 2
         End If
         ' draw the image - 16 x 16 (could be anywhere)
         BoxPoint = New Point(0, y + offset)

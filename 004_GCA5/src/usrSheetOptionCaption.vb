@@ -102,7 +102,7 @@ Public Class usrSheetOptionCaption
         ' gives 3 lines, so the height is 45.6 and CInt makes it 46.
         line_count = CInt(Math.Round(controlSize.Height / line_height, 0, MidpointRounding.AwayFromZero))
         ideal_height = CInt(line_count * line_height)
-        alt_height = CInt(ideal_height + Me.lblPrompt.Top)
+        alt_height = ideal_height + Me.lblPrompt.Top
         g.Dispose()
 
         ' The control height is the label bottom, plus the panel offset and bottom margin, plus

@@ -100,7 +100,7 @@ Public Class usrSheetOptionColor
         ' so the height is 30.4 and CInt makes it 30.
         line_count = CInt(Math.Round(controlSize.Height / line_height, 0, MidpointRounding.AwayFromZero))
         ideal_height = CInt(line_count * line_height)
-        alt_height = CInt(ideal_height + Me.lblPrompt.Top)
+        alt_height = ideal_height + Me.lblPrompt.Top
         ' The height never falls below the picker's bottom edge, so a short prompt cannot clip the
         ' picker.
         alt_height = Math.Max(alt_height, Me.usrColorPicker.Top + Me.usrColorPicker.Height)

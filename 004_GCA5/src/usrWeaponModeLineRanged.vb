@@ -103,7 +103,7 @@ Public Class usrWeaponModeLineRanged
         Dim rp As New Point(0, RectYPos)
         Dim sz As SizeF = New SizeF(CSng(LineWidth), maxLineHeight)
         ' The outer box grows to take in the combo box row when it is shown.
-        If pShowDamageBasedOn Then sz = New SizeF(CSng(LineWidth), CSng(maxLineHeight + Me.BasedOnHeights))
+        If pShowDamageBasedOn Then sz = New SizeF(CSng(LineWidth), maxLineHeight + Me.BasedOnHeights)
         Dim br As Brush = New SolidBrush(ShadeColor)
         Dim bp As Pen = New Pen(BorderColor, 1)
         With hGr
@@ -121,7 +121,7 @@ Public Class usrWeaponModeLineRanged
             If pShowDamageBasedOn Then
                 ' The caption sits in the name column, 6 pixels below the first row, beside the
                 ' combo box.
-                rp = New Point(ColLefts(0), RectYPos + CSng(maxLineHeight + 6))
+                rp = New Point(ColLefts(0), RectYPos + (maxLineHeight + 6))
                 sz = New SizeF(CSng(ColWidths(0)), maxLineHeight)
                 rect = New RectangleF(rp, sz)
                 .DrawString("Damage Based On", Font, tbr, rect, tf)
