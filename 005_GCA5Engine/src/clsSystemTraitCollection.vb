@@ -76,7 +76,7 @@ Imports GCA5Engine.modTools
         If CurSortOrder.Count = 0 Then
             pos = 0
         Else
-            pos = CollectionPosition(DirectCast(newItem, SystemTrait))
+            pos = CollectionPosition(newItem)
         End If
 
         If pItems.Contains(newItem.CollectionKey) Then
@@ -109,7 +109,7 @@ Imports GCA5Engine.modTools
         Dim compResult As Integer
         Dim targetName As String = newItem.Name.ToLower()
         Dim targetNameExt As String = newItem.NameExt.ToLower()
-        Dim targetItemType As Integer = DirectCast(newItem, SystemTrait).ItemType
+        Dim targetItemType As Integer = newItem.ItemType
         Dim ThisTrait As SystemTrait
         Dim objNameExt, objName As String
         Dim objItemType As Integer

@@ -357,7 +357,7 @@ Public Module modConstants
 
         For Each Entry In SourceBookCodes
             BR = New BookRef
-            CType(SourceBookCodes(Entry.Key), BookRef).CopyTo(BR)
+            SourceBookCodes(Entry.Key).CopyTo(BR)
             CP.Add(BR.DictionaryKey, BR)
         Next
 
@@ -373,7 +373,7 @@ Public Module modConstants
 
         For Each Entry In SourceLaunchCodes
             L = New LauncherRef
-            CType(SourceLaunchCodes(Entry.Key), LauncherRef).CopyTo(L)
+            SourceLaunchCodes(Entry.Key).CopyTo(L)
             CP.Add(L.DictionaryKey, L)
         Next
 
@@ -539,7 +539,7 @@ Public Module modConstants
         Dim Entry As KeyValuePair(Of String, BookRef)
 
         For Each Entry In BookCodes
-            B = CType(Entry.Value, BookRef)
+            B = Entry.Value
             B.XMLWrite(Writer)
         Next
 
@@ -556,7 +556,7 @@ Public Module modConstants
         Dim Entry As KeyValuePair(Of String, LauncherRef)
 
         For Each Entry In LaunchCodes
-            L = CType(Entry.Value, LauncherRef)
+            L = Entry.Value
             L.XMLWrite(Writer)
         Next
 
