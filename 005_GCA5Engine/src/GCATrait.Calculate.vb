@@ -137,9 +137,8 @@ Partial Public Class GCATrait
         End Select
         NewMitigator = 0
 
-        ' Each modifier overwrites NewMitigator, so only the last modifier in Mods decides the new
-        ' state. An empty tag on that last one resets it to 0 even if an earlier modifier said
-        ' "gives" or "taboo".
+        ' Each modifier with a mitigator tag overwrites NewMitigator, so the last such modifier in
+        ' Mods decides the new state. A modifier without the tag leaves the state as it was.
         For I = 1 To Mods.Count
             Select Case LCase(Mods(I).TagItem("mitigator"))
                 Case "gives"
@@ -147,7 +146,7 @@ Partial Public Class GCATrait
                 Case "taboo"
                     NewMitigator = 2
                 Case ""
-                    NewMitigator = 0
+                    'no mitigator here, keep what an earlier modifier set
                 Case Else
                     NewMitigator = 3
             End Select

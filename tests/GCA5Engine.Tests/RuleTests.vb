@@ -302,4 +302,15 @@ Public Class RuleTests
         C.HandleRemoveMods(Alert, "Extended from AD:Alertness")
         Assert.Equal(0, Alert.Mods.Count)
     End Sub
+
+    <Fact>
+    Public Sub AMitigatorModifierStaysInForceWhenAnotherModifierFollowsIt()
+        Dim C As GCACharacter = NewChar()
+        Dim Alert As GCATrait = Add(C, "Alertness", TraitTypes.Ads)
+        C.CreateNewMod(C.Library.ReturnModTagList("Mitigator, -60%, mitigator(yes)"), "Limitations", Alert)
+        C.AddModFromSystem(C.Library.GetModifier("Noisy from Limitations").SysCollectionKey, Alert)
+        C.RecalculateAll()
+        Assert.Equal("yes", Alert.TagItem("mitigated"))
+        Assert.Equal(Trait(C, "IQ", TraitTypes.Stats).Score, Trait(C, "Perception", TraitTypes.Stats).Score)
+    End Sub
 End Class
