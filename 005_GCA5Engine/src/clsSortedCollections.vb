@@ -266,7 +266,9 @@ Public Class SortedRefCollection
         NewName = NewName.ToLower
 
         Do
-            ' The extension is not compared in this search, so only group, name and type guide it.
+            ' Neither the extension nor the type is compared in this search, since the list is
+            ' ordered by extension before type. Group and name find the run of same-name entries,
+            ' and the scan below picks the entry in it.
             iPos = (iMin + iMax) / 2
             If iMax < iMin Then
                 iLoc = -1
@@ -286,15 +288,9 @@ Public Class SortedRefCollection
                     ElseIf NewName < curname Then
                         iMax = iPos - 1
                     Else
-                        If newType > curtype Then
-                            iMin = iPos + 1
-                        ElseIf newType < curtype Then
-                            iMax = iPos - 1
-                        Else
-                            'Found it, return the position - 1
-                            iLoc = iPos
-                            Exit Do
-                        End If
+                        'Found it, return the position - 1
+                        iLoc = iPos
+                        Exit Do
                     End If
                 End If
             End If
@@ -323,7 +319,7 @@ Public Class SortedRefCollection
             'Check for same name from top of collection
             iPos = iLoc
             iMax = CurSortOrder.Count - 1
-            iLoc = 0
+            iLoc = -1
             For iPos = iPos To iMax
                 curgroup = pItems(CurSortOrder(iPos)).Group.ToLower
                 curname = pItems(CurSortOrder(iPos)).Name.ToLower

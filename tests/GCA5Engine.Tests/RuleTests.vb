@@ -313,4 +313,15 @@ Public Class RuleTests
         Assert.Equal("yes", Alert.TagItem("mitigated"))
         Assert.Equal(Trait(C, "IQ", TraitTypes.Stats).Score, Trait(C, "Perception", TraitTypes.Stats).Score)
     End Sub
+
+    <Fact>
+    Public Sub ASearchWithoutExtensionFindsTheEntryOfItsTypeOrAnyTypeAmongSameNamedOnes()
+        Dim L As New SortedRefCollection
+        L.Add(New RefItem With {.Name = "Bow", .ItemType = TraitTypes.Skills}, "k1")
+        L.Add(New RefItem With {.Name = "Bow", .NameExt = "Long", .ItemType = TraitTypes.Ads}, "k2")
+        L.Add(New RefItem With {.Name = "Bow", .NameExt = "Short", .ItemType = TraitTypes.Ads}, "k3")
+        Assert.Equal(1L, L.ItemPositionNoExt("", "Bow", TraitTypes.Skills))
+        Assert.Equal(1L, L.ItemPositionNoExt("", "Bow", 0))
+        Assert.Equal(0L, L.ItemPositionNoExt("", "Bow", TraitTypes.Spells))
+    End Sub
 End Class
