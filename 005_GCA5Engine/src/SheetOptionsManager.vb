@@ -876,10 +876,10 @@ Imports System.Text
         Return iSettings.UnsignedLongValue(MySheetName, OptionName, OptionDefault)
     End Function
 
-    Public Sub FileSetListFlag(ByVal OptionName As String, ByVal OptionValue As Integer)
+    Public Sub FileSetListFlag(ByVal OptionName As String, ByVal OptionValue As ULong)
         Dim iSettings As New SettingsManager(MySettingsFilePath & MySettingsFileName)
 
-        iSettings.IntegerValue(MySheetName, OptionName, 0) = OptionValue
+        iSettings.UnsignedLongValue(MySheetName, OptionName, 0) = OptionValue
         iSettings.Save()
     End Sub
 

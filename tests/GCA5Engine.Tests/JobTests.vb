@@ -125,6 +125,14 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub SheetListFlagsAreSavedWhole()
+        Dim Options As New SheetOptionsManager("Test", "flags.prefs", Sys().AppDataFolder)
+        Dim Flags As ULong = &H80000001UL
+        Options.FileSetListFlag("Columns", Flags)
+        Assert.Equal(Flags, Options.FileGetListFlag("Columns"))
+    End Sub
+
+    <Fact>
     Public Sub ResyncKeepsTheTechLevelSetInCampaignSettings()
         Dim C As GCACharacter = NewChar()
         ' As the campaign settings dialog sets a TL of 7.
