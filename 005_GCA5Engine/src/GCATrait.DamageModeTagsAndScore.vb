@@ -795,7 +795,7 @@ Partial Public Class GCATrait
                 End If
 
                 ' For Stats, the generic form of score is
-                ' SCORE = (INTEGER)((level + syslevels + bonuslevels)*step + BASEVALUE
+                ' SCORE = level*step + syslevels + bonuslevels + BASEVALUE, as privCalcStatItem adds them
 
                 ' Solve for LEVEL...
                 'HEY: I got a case where "" was not a valid increment.
