@@ -466,8 +466,10 @@ Partial Public Module modSolver
         RemoveBraces(arrPieces(2))
         Dim divisorVal As Double = Solver(arrPieces(2), CalcItem)
         Dim val As Double
-        'integer division
-        val = CLng(checkVal) \ CLng(divisorVal)
+        ' A zero divisor gives 0, as a zero divisor does elsewhere in a formula.
+        If divisorVal = 0 Then Return 0
+        'whole part of the quotient, truncated toward zero
+        val = Fix(checkVal / divisorVal)
         'and the floating point multiply and truncated
         val = divisorVal * val
         'finally the subtraction

@@ -280,6 +280,15 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub ModuloKeepsFractionsAndGivesZeroForAZeroDivisor()
+        Dim ST As GCATrait = Trait(NewChar(), "ST", TraitTypes.Stats)
+        Assert.Equal(1.0, Solver("@modulo(7, 3)", ST))
+        Assert.Equal(1.5, Solver("@modulo(7.5, 2)", ST))
+        Assert.Equal(0.25, Solver("@modulo(1.75, 0.5)", ST))
+        Assert.Equal(0.0, Solver("@modulo(7, 0)", ST))
+    End Sub
+
+    <Fact>
     Public Sub TemplateAddOrIncreaseRaisesTraitsTheCharacterHasAndOwnsThem()
         Dim C As GCACharacter = NewChar()
         Dim Alert As GCATrait = Add(C, "Alertness", TraitTypes.Ads)
