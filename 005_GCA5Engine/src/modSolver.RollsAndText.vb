@@ -164,17 +164,17 @@ Partial Public Module modSolver
 
             If ub < 1 Then ub = 1 'This could happen if the lower bound is greater than the upper bound, and is a last resort check.
 
-            ' Random.Next throws when the minimum exceeds the maximum. That case is caught here
-            ' and yields 0.
+            ' Random.Next excludes its upper bound, hence the +1 so that max is included. It
+            ' throws when the minimum exceeds max + 1. That case is caught here and yields 0.
             Try
-                NextRandom = rnd.Next(lb, ub)
+                NextRandom = rnd.Next(lb, ub + 1)
             Catch ex As Exception
                 NextRandom = 0
             End Try
 
         Else 'gets a 1 to ub
             Try
-                NextRandom = rnd.Next(1, lb)
+                NextRandom = rnd.Next(1, lb + 1)
             Catch ex As Exception
                 NextRandom = 0
             End Try

@@ -289,6 +289,18 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub NamedRandomCanGiveItsMaximum()
+        Dim ST As GCATrait = Trait(NewChar(), "ST", TraitTypes.Stats)
+        Dim ToMax As New List(Of Double), MinToMax As New List(Of Double)
+        For i As Integer = 1 To 100
+            ToMax.Add(Solver("@namedrandom(a, 2)", ST))
+            MinToMax.Add(Solver("@namedrandom(b, 5, 6)", ST))
+        Next
+        Assert.Equal({1.0, 2.0}, ToMax.Distinct.OrderBy(Function(V) V))
+        Assert.Equal({5.0, 6.0}, MinToMax.Distinct.OrderBy(Function(V) V))
+    End Sub
+
+    <Fact>
     Public Sub TemplateAddOrIncreaseRaisesTraitsTheCharacterHasAndOwnsThem()
         Dim C As GCACharacter = NewChar()
         Dim Alert As GCATrait = Add(C, "Alertness", TraitTypes.Ads)
