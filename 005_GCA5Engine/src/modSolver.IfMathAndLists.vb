@@ -639,7 +639,7 @@ Partial Public Module modSolver
         'x = random(low, high)
         'it logically uses a rounded up or down whole value, no subdivision values, and includes the limit values defined
 
-        Dim rndNum As New Random
+        Dim rndNum As Random = SolverRandom
         Dim sSep As String = ","
         Dim dieLow As Integer
         Dim dieHigh As Integer

@@ -39,7 +39,7 @@ Partial Public Module modSolver
         Dim NumberSides As Integer
 
         Dim NextRoll As Integer
-        Dim rnd As New Random()
+        Dim rnd As Random = SolverRandom
 
         Dim ListSeparator As String = ","
         Dim iNum As Integer
@@ -128,7 +128,7 @@ Partial Public Module modSolver
         Dim ub As Integer
 
         Dim NextRandom As Integer
-        Dim rnd As New Random()
+        Dim rnd As Random = SolverRandom
 
         Dim ListSeparator As String = ","
         Dim sName As String = ""
@@ -202,7 +202,7 @@ Partial Public Module modSolver
         Dim NumberSides As Integer
 
         Dim NextRoll As Integer
-        Dim rnd As New Random()
+        Dim rnd As Random = SolverRandom
 
         Dim ListSeparator As String = ","
         Dim iNum As Integer

@@ -13,6 +13,9 @@ Partial Public Module modSolver
     Private NamedRollResults As New Dictionary(Of String, Int32)
     Private NamedRandomResults As New Dictionary(Of String, Int32)
     Private NamedRollValuesResults As New Dictionary(Of String, String)
+    ' One generator for every roll and random call: generators made one after another within the
+    ' same clock tick would share a time-based seed and give the same numbers.
+    Private SolverRandom As New Random()
     Public MegaValueFixer As String = "0." & StrDup(339, "#")
     ''' <summary>
     ''' Shared by every Solver call. It is reset when each call starts and checked just before the
