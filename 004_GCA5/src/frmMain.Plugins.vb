@@ -19,10 +19,10 @@ Partial Public Class frmMain
     Private Sub WalkThisPathForPlugins(path As String, Optional FolderMessage As String = "various")
         Dim scriptContent As String = ""
         Dim pluginRoot = New DirectoryInfo(path)
-        ' Only the immediate subfolders of the root are searched, each as one plugin folder. The
-        ' listing happens before the Try, so the root must exist.
-        Dim dirs = pluginRoot.GetDirectories("*", SearchOption.TopDirectoryOnly)
         Try
+            ' Only the immediate subfolders of the root are searched, each as one plugin folder. A
+            ' root that does not exist is reported below and the start goes on.
+            Dim dirs = pluginRoot.GetDirectories("*", SearchOption.TopDirectoryOnly)
             LogPrint("Finding " & FolderMessage & " plugins...", Priority.Low)
 
             For Each folder In dirs

@@ -70,6 +70,14 @@ Public Class PluginTests
     End Sub
 
     <Fact>
+    Public Sub MissingPluginFolderIsReportedAndTheStartGoesOn()
+        Dim Count = W.Run(Function() Plugins("Plugins").Count), Shown = W.Run(Function() W.Dialogs.Count)
+        W.Call("WalkThisPathForPlugins", W.Folder & "no plugins/", "user")
+        Assert.Equal(Count, W.Run(Function() Plugins("Plugins").Count))
+        Assert.Equal(Shown + 1, W.Run(Function() W.Dialogs.Count))
+    End Sub
+
+    <Fact>
     Public Sub SheetOptionSetInSheetOptionsChangesTheSheetText()
         Dim SetPoints = Sub(Show As Boolean)
                             W.DialogAction = Sub(f)
