@@ -39,8 +39,8 @@ Partial Public Module modFuncs
     Dim myLineFormat As New StringFormat
     Dim ellipsisFormat As New StringFormat
 
-    ' colMAX is the last column index. Type 11 fills columns up to 4, so ColLefts needs an upper
-    ' bound of at least 4 then.
+    ' colMAX is the last column index. Types 9, 10 and 11 fill columns up to 4, so ColLefts needs
+    ' an upper bound of at least 4 then.
     Dim colMAX As Integer = UBound(ColLefts, 1)
     myLineFormat.Alignment = StringAlignment.Near
     myLineFormat.LineAlignment = StringAlignment.Center
@@ -85,22 +85,24 @@ Partial Public Module modFuncs
         End If
       Case 9
         myarrSubText(1) = curItem.DisplayName
-        myarrSubText(3) = curItem.Points & " pts"
+        myarrSubText(2) = curItem.SkillType
+        myarrSubText(4) = curItem.Points & " pts"
         If curItem.TagItem("owned") = "yes" Then
-          myarrSubText(3) = curItem.Points
+          myarrSubText(4) = curItem.Points
         End If
         ' When the sd tag is 2, the combo level is shown instead of the plain level.
-        If curItem.TagItem("sd") = 2 Then
-          myarrSubText(2) = curItem.TagItem("combolevel")
+        If Val(curItem.TagItem("sd")) = 2 Then
+          myarrSubText(3) = curItem.TagItem("combolevel")
         Else
-          myarrSubText(2) = curItem.Level
+          myarrSubText(3) = curItem.Level
         End If
       Case 10
         myarrSubText(1) = curItem.DisplayName
-        myarrSubText(2) = curItem.Level
-        myarrSubText(3) = curItem.Points & " pts"
+        myarrSubText(2) = curItem.SkillType
+        myarrSubText(3) = curItem.Level
+        myarrSubText(4) = curItem.Points & " pts"
         If curItem.TagItem("owned") = "yes" Then
-          myarrSubText(3) = curItem.Points
+          myarrSubText(4) = curItem.Points
         End If
       Case 11
         ' Weight units default to pounds when there is no owner or the owner is not metric.
@@ -149,7 +151,7 @@ Partial Public Module modFuncs
             myarrSubText(1) = curItem.DisplayName & " " & curItem.Score
           Case TraitTypes.skill, TraitTypes.spell
             myarrSubText(1) = curItem.DisplayName
-            If curItem.TagItem("sd") = 2 Then
+            If Val(curItem.TagItem("sd")) = 2 Then
               myarrSubText(1) = myarrSubText(1) & "-" & curItem.TagItem("combolevel")
             Else
               myarrSubText(1) = myarrSubText(1) & "-" & curItem.Level
@@ -338,10 +340,11 @@ Partial Public Module modFuncs
         Next
       End If
       If Viewport.Display.NameColumn > 0 AndAlso Viewport.Display.NameColumn <= Viewport.Display.Columns.Count Then
-        ' curBuf holds the pixels the integer split leaves unused, 1 px in the example above.
+        ' curBuf holds the pixels the integer split leaves unused, 1 px in the example above. They
+        ' go to the name column when it is one of the dynamic columns.
         curBuf = [iF] - (myWid * dyn.Count)
-        If curBuf > 0 Then
-          i = Viewport.Display.Columns("k" & Viewport.Display.NameColumn)
+        If curBuf > 0 AndAlso dyn.Contains("k" & Viewport.Display.NameColumn) Then
+          i = dyn("k" & Viewport.Display.NameColumn)
           myWids(i) = myWids(i) + curBuf
         End If
       End If

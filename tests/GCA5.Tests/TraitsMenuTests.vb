@@ -115,6 +115,52 @@ Public Class TraitsMenuTests
     End Sub
 
     <Fact>
+    Public Sub SkillAndSpellRowsFillTheirTypeLevelAndPointsColumns()
+        For Each Job In {"Knife|9", "Spark|10"}
+            Dim Kind = CInt(Job.Split("|"c)(1)), T = AddAndSelect(Job.Split("|"c)(0), CType(Kind, TraitTypes))
+            ' The row painted in the character list's layout: is there ink in columns 2 to 4?
+            Dim Inked = W.Run(Function()
+                                  Using Box As New ListBox With {.ClientSize = New Size(400, 40)}
+                                      Dim LH = 0, Lefts() As Integer = Nothing, Widths() As Integer = Nothing, Ell = 0
+                                      GCA5.modFuncs.ResetCharacterTraitsListSizes(Kind, LH, Lefts, Widths, Ell, Box)
+                                      Using B As New Bitmap(400, LH), G = Graphics.FromImage(B)
+                                          GCA5.modFuncs.DrawCharacterListBoxItem(Kind, T, Lefts, Widths, Ell, New BoxSettingsTraits, Box, New DrawItemEventArgs(G, Box.Font, New Rectangle(0, 0, 400, LH), 0, DrawItemState.None))
+                                          Return String.Join(",", {2, 3, 4}.Select(Function(c) Enumerable.Range(Lefts(c), Widths(c)).Any(Function(x) Enumerable.Range(1, LH - 2).Any(Function(y) B.GetPixel(x, y).ToArgb <> Color.White.ToArgb))))
+                                      End Using
+                                  End Using
+                              End Function)
+            Assert.Equal(Job & ": True,True,True", Job & ": " & Inked)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ViewportColumnsFillTheListWhenItsWidthDoesNotSplitEvenly()
+        ' Two columns sized by the list's width and one by its sample text; the name column is one of
+        ' the first (1) or the last (2). How far short of the list's right edge the columns end:
+        Dim Gaps = W.Run(Function()
+                              Dim V As New TraitViewport With {.Display = New TraitViewportDisplay}
+                              V.Display.AddColumn("Name", "fullname", "name", "")
+                              V.Display.AddColumn("Points", "points", "points", "99999")
+                              V.Display.AddColumn("Notes", "notes", "notes", "")
+                              Dim Shown As New List(Of Integer)
+                              For Each Name In {1, 2}
+                                  V.Display.NameColumn = Name
+                                  For Each Width In {301, 302}
+                                      Using Box As New ListBox With {.ClientSize = New Size(Width, 40)}
+                                          Dim LH = 0, Lefts() As Integer = Nothing, Widths() As Integer = Nothing, Ell = 0
+                                          GCA5.modFuncs.ResetCharacterViewportSizes(V, LH, Lefts, Widths, Ell, Box)
+                                          Shown.Add(Box.ClientSize.Width - Lefts(5) - Widths(5))
+                                      End Using
+                                  Next
+                              Next
+                              Return Shown
+                          End Function)
+        Assert.Equal({0, 0}, Gaps.Take(2))
+        ' A name column of fixed width keeps it: one of the two widths leaves a pixel over.
+        Assert.Equal(1, Gaps(2) + Gaps(3))
+    End Sub
+
+    <Fact>
     Public Sub ClassicListTakesALibraryTraitDraggedOntoItWhileEmpty()
         Click("toolbitClassicMode")
         W.Call("ChangeClassicTabByTraitType", CInt(TraitTypes.Perks))
