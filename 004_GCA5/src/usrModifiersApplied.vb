@@ -347,8 +347,9 @@ Public Class usrModifiersApplied
         End If
 
         ' ActiveItem is whichever row lstBox_DrawItem painted last, which is not necessarily the
-        ' row under the pointer.
+        ' row under the pointer, so a press on a row takes that row instead.
         Dim curField As GCA5Engine.RefField = ActiveItem.ActiveField
+        If MousePoint.DownListIndex >= 0 Then curField = lstBox.Items(MousePoint.DownListIndex)
         If curField Is Nothing Then
             Exit Sub
         End If

@@ -87,6 +87,38 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub AppliedModifierButtonActsOnTheRowItIsOnWhenAnotherRowWasPaintedLast()
+        ' An Applied Modifiers list, as in the edit dialog: the last row is clicked, then the first (both
+        ' repainted, the last row last), then the delete button at the start of the first row.
+        Dim T = AddTrait("Alertness", TraitTypes.Advantages), Deleted = ""
+        Dim L = W.Run(Function()
+                          For Each N In {"Extended", "Noisy", "Reliable"}
+                              Sys.CurChar.AddModFromSystem(Sys.CurChar.Library.Mods.Cast(Of GCAModifier).First(Function(m) m.Name = N).SysCollectionKey, T)
+                          Next
+                          Dim A As New usrModifiersApplied With {.Owner = T}
+                          AddHandler A.Delete, Sub(Mods, s) Deleted = String.Join(", ", Mods.Cast(Of GCAModifier).Select(Function(m) m.Name))
+                          Dim F As New Form
+                          F.Controls.Add(A)
+                          F.Show()
+                          Return A.lstBox
+                      End Function)
+        Try
+            For Each Row In {2, 0, -1}
+                W.Run(Sub()
+                          Dim P = If(Row < 0, New Point(8, 8), New Point(L.Width \ 2, L.GetItemRectangle(Row).Top + 8))
+                          For Each Name In {"OnMouseDown", "OnMouseUp"}
+                              GetType(Control).GetMethod(Name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(L, {New MouseEventArgs(MouseButtons.Left, 1, P.X, P.Y, 0)})
+                          Next
+                          Application.DoEvents()
+                      End Sub)
+            Next
+        Finally
+            W.Run(Sub() L.FindForm.Close())
+        End Try
+        Assert.Equal("Extended", Deleted)
+    End Sub
+
+    <Fact>
     Public Sub BookOffsetTypedInOptionsPDFsTakesWholeNumbersOnly()
         Dim Shown = "", Before = W.DialogAction
         W.Run(Sub() GCA5Engine.modConstants.BookCodes.Add("T", New BookRef With {.Name = "Test Book", .Code = "T"}))
