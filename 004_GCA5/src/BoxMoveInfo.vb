@@ -1103,6 +1103,10 @@ Public Class BoxMoveInfo
 
         gm.Dispose()
 
+        ' With no rows there are no columns to size; numCols 0 gives the picker the full width in
+        ' AdjustLayout.
+        If MyGrid.Rows.Count = 0 Then numCols = 0 : Exit Sub
+
         'Check column widths and set all together
         MyGrid.SetWidths()
 

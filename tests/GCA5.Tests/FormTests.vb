@@ -119,6 +119,23 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub MoveBoxTakesACharacterWithoutMoveTraits()
+        ' A character without Basic Lift, Dodge or a move trait has no row in the Encumbrance & Move
+        ' box, whether it is the box's first character or follows one with rows; the loadout picker
+        ' then spans the box below the title and the "No traits" line.
+        Dim Pickers = W.Run(Function()
+                                Dim First As New BoxMoveInfo With {.Width = 300}, Later As New BoxMoveInfo With {.Width = 300, .Character = Sys.CurChar}
+                                First.Character = New GCACharacter(Sys, New GCALibrary)
+                                Later.Character = First.Character
+                                Dim Shown = {First, Later}.Select(Function(B) B.cmbLoadouts.Left & "-" & B.cmbLoadouts.Right & "/" & (B.cmbLoadouts.Top > 0)).ToList
+                                First.Dispose()
+                                Later.Dispose()
+                                Return Shown
+                            End Function)
+        Assert.Equal({"3-297/True", "3-297/True"}, Pickers)
+    End Sub
+
+    <Fact>
     Public Sub BookOffsetTypedInOptionsPDFsTakesWholeNumbersOnly()
         Dim Shown = "", Before = W.DialogAction
         W.Run(Sub() GCA5Engine.modConstants.BookCodes.Add("T", New BookRef With {.Name = "Test Book", .Code = "T"}))
