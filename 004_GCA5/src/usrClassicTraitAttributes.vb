@@ -422,6 +422,8 @@ Public Class usrClassicTraitAttributes
 
         ' e.X and e.Y are screen coordinates, hence PointToClient.
         targetIndex = lstCharList.IndexFromPoint(lstCharList.PointToClient(New Point(e.X, e.Y)))
+        ' A drop below the last row has no target and moves nothing.
+        If targetIndex < 0 Then Exit Sub
         targetField = MyMainFields.Item(targetIndex)
         targetTrait = MyMainFields(targetIndex).data
         IsDragChild = False
@@ -540,7 +542,7 @@ Public Class usrClassicTraitAttributes
         If m_DropTargetIndex <> -1 Then
             oldField = MyMainFields.Item(m_DropTargetIndex)
         End If
-        newField = MyMainFields(targetIndex)
+        If targetIndex >= 0 Then newField = MyMainFields(targetIndex)
         'we are probably on some character trait.  This is a valid drop point.
         If targetIndex >= 0 Then
             If targetIndex <> m_DropTargetIndex AndAlso m_DropTargetIndex >= 0 Then
@@ -604,7 +606,7 @@ Public Class usrClassicTraitAttributes
         If m_DropTargetIndex <> -1 Then
             oldField = MyMainFields.Item(m_DropTargetIndex)
         End If
-        newField = MyMainFields(targetIndex)
+        If targetIndex >= 0 Then newField = MyMainFields(targetIndex)
 
         newtop = 0
         If MyMainFields IsNot Nothing Then

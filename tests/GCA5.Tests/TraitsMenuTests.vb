@@ -177,6 +177,34 @@ Public Class TraitsMenuTests
         Assert.True(W.Run(Function() Sys.CurChar.ItemPositionByNameAndExt("Good Posture", TraitTypes.Perks) > 0))
     End Sub
 
+    ''' <summary>The Classic view's Attributes tab, with its lists painted.</summary>
+    Private Function Attributes() As GCA5.usrClassicTraitAttributes
+        Click("toolbitClassicMode")
+        W.Call("ChangeClassicTabByTraitType", CInt(TraitTypes.Stats))
+        W.Run(Sub() W.Form.usrTraitAttributes.Refresh())
+        Return W.Form.usrTraitAttributes
+    End Function
+
+    ''' <summary>Hands a mouse, key, drag or draw event to the control as Windows Forms delivers it.</summary>
+    Private Sub Send(ByVal C As Control, ByVal Method As String, ByVal E As EventArgs)
+        W.Run(Sub() C.GetType.GetMethod(Method, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {E.GetType}, Nothing).Invoke(C, {E}))
+    End Sub
+
+    <Fact>
+    Public Sub ClassicAttributesIgnoreADropBelowTheirLastRow()
+        Dim L = Attributes(), Lst = L.lstCharList
+        Dim First = W.Run(Function() CType(Lst.Items(0), RefField).Data)
+        ' Row 1 dragged to the blank space under the rows.
+        Dim E = W.Run(Function()
+                          Dim P = Lst.PointToScreen(New Point(10, Lst.GetItemRectangle(Lst.Items.Count - 1).Bottom + 4))
+                          Return New DragEventArgs(New DataObject("GCA5.RefField.1", New RefField() {Lst.Items(1)}), 0, P.X, P.Y, DragDropEffects.Move, DragDropEffects.None)
+                      End Function)
+        For Each M In {"OnDragEnter", "OnDragOver", "OnDragDrop"}
+            Send(Lst, M, E)
+        Next
+        Assert.Same(First, W.Run(Function() CType(Lst.Items(0), RefField).Data))
+    End Sub
+
     <Fact>
     Public Sub TagGroupingListsTraitsWhateverTheSpellingOfTheirValues()
         ' Advantages grouped by a tag: values differing only in case, numbers written two ways, and
