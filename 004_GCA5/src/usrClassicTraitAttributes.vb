@@ -276,7 +276,7 @@ Public Class usrClassicTraitAttributes
         End If
     End Sub
 
-    Private Sub lstAllTraits_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lstAllTraits.KeyDown, lstCharList.KeyDown
+    Private Sub lstAllTraits_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lstAllTraits.KeyDown
         'this should grab all of my copy/paste command infrastructure.
         e.Handled = False
         charlist_CTRLPressed = False

@@ -191,6 +191,14 @@ Public Class TraitsMenuTests
     End Sub
 
     <Fact>
+    Public Sub ClassicAttributesCopyOnceAKey()
+        Dim L = Attributes(), Copies = 0
+        AddHandler L.CopyItems, Sub(s) Copies += 1
+        Send(L.lstCharList, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.C))
+        Assert.Equal(1, Copies)
+    End Sub
+
+    <Fact>
     Public Sub ClassicAttributesIgnoreADropBelowTheirLastRow()
         Dim L = Attributes(), Lst = L.lstCharList
         Dim First = W.Run(Function() CType(Lst.Items(0), RefField).Data)
