@@ -1221,7 +1221,9 @@ Public Class usrClassicTraitAttributes
         Dim curField As RefField
         Dim topit As Integer = 0
         Dim x As Integer
-        ' BeginUpdate and EndUpdate hold off repainting while the list is refilled.
+        ' BeginUpdate and EndUpdate hold off repainting while the list is refilled. Refreshing keeps
+        ' the selection changes below from re-reading SelectedItems before it is all restored.
+        Refreshing = True
         lstCharList.BeginUpdate()
         lstCharList.Items.Clear()
         For x = 0 To MyMainFields.Count - 1
@@ -1243,11 +1245,12 @@ Public Class usrClassicTraitAttributes
         For x = 0 To MyAllFields.Count - 1
             lstAllTraits.Items.Add(MyAllFields(x))
             If Not SelectingFromMain Then
-                If SelectedItems.Contains(MyAllFields(x).Data.CollectionKey) Then lstCharList.SelectedItems.Add(MyAllFields(x))
+                If SelectedItems.Contains(MyAllFields(x).Data.CollectionKey) Then lstAllTraits.SelectedItems.Add(MyAllFields(x))
             End If
         Next
 
         lstAllTraits.EndUpdate()
+        Refreshing = False
 
         RefreshGenInfo()
     End Sub

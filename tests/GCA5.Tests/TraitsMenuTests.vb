@@ -199,6 +199,20 @@ Public Class TraitsMenuTests
     End Sub
 
     <Fact>
+    Public Sub ClassicAttributesKeepTheirSelectionThroughARebuild()
+        Dim L = Attributes()
+        For Each List In {L.lstCharList, L.lstAllTraits}
+            W.Run(Sub()
+                      List.ClearSelected()
+                      List.SetSelected(0, True)
+                      List.SetSelected(2, True)
+                      L.ReBuildCharItems()
+                  End Sub)
+            Assert.Equal({0, 2}, W.Run(Function() List.SelectedIndices.Cast(Of Integer).ToArray))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub ClassicAttributesIgnoreADropBelowTheirLastRow()
         Dim L = Attributes(), Lst = L.lstCharList
         Dim First = W.Run(Function() CType(Lst.Items(0), RefField).Data)
