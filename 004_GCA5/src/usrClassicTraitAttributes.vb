@@ -23,8 +23,7 @@ Public Class usrClassicTraitAttributes
     End Class
 
     ''' <summary>
-    ''' Row indices and positions of the last press and release over the main list, taken from
-    ''' ActiveItem.
+    ''' Row indices and positions of the last press and release over the main list; -1 is no row.
     ''' </summary>
     Private Class MouseTrack
         Public DownLocation As New Point
@@ -361,8 +360,7 @@ Public Class usrClassicTraitAttributes
         If MyCharacter Is Nothing Then Exit Sub
 
         Dim curItem As RefField = lstCharList.Items(e.Index)
-        ' Every painted row overwrites ActiveItem, so it holds the last row drawn. The mouse
-        ' handlers read its index and bounds.
+        ' Every painted row overwrites ActiveItem, so it holds the last row drawn.
         ActiveItem = New TrackingItem
         ActiveItem.Bounds = e.Bounds
         ActiveItem.ActiveField = curItem
@@ -700,8 +698,7 @@ Public Class usrClassicTraitAttributes
     Private Sub lstCharList_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lstCharList.MouseDown
         PreserveSelected = False
         MousePoint.DownLocation = e.Location
-        ' ActiveItem is the row DrawItem painted last, not a hit test of e.Location.
-        MousePoint.DownListIndex = ActiveItem.ListIndex
+        MousePoint.DownListIndex = lstCharList.IndexFromPoint(e.Location)
         If e.Button = Windows.Forms.MouseButtons.Left Then
             m_MouseDown = True
             m_X = e.X
@@ -718,7 +715,7 @@ Public Class usrClassicTraitAttributes
             m_Dragging = False
         End If
         MousePoint.UpLocation = e.Location
-        MousePoint.UpListIndex = ActiveItem.ListIndex
+        MousePoint.UpListIndex = lstCharList.IndexFromPoint(e.Location)
         ' Every release over the main list may open the score editor. When it opens, the drag
         ' state is cleared and nothing more happens.
         If Me.PhantomEditStart Then
@@ -1442,7 +1439,7 @@ Public Class usrClassicTraitAttributes
 
         ' Column bounds are inclusive, so a point on the edge shared by two columns goes to the
         ' left one.
-        If MousePoint.DownListIndex = MousePoint.UpListIndex Then
+        If MousePoint.DownListIndex = MousePoint.UpListIndex AndAlso MousePoint.UpListIndex >= 0 Then
 
             For z = 0 To UBound(MainColLefts)
                 If MousePoint.UpLocation.X >= MainColLefts(z) AndAlso MousePoint.UpLocation.X <= MainColLefts(z) + MainColWidths(z) Then
@@ -1461,7 +1458,7 @@ Public Class usrClassicTraitAttributes
             Return False
         End If
 
-        PhantomTrait = ActiveItem.ActiveField.Data
+        PhantomTrait = lstCharList.Items(MousePoint.UpListIndex).Data
 
 
         Dim exit_edit As Boolean = False
@@ -1484,9 +1481,9 @@ Public Class usrClassicTraitAttributes
 
             lstCharList.Controls.Add(PhantomEdit)
             PhantomEdit.BorderStyle = BorderStyle.None
-            ' Placed one pixel below the top of ActiveItem's row, covering just the score column.
-            PhantomEdit.Top = ActiveItem.Bounds.Top + 1
-            PhantomEdit.Height = ActiveItem.Bounds.Height
+            ' Placed one pixel below the top of the clicked row, covering just the score column.
+            PhantomEdit.Top = lstCharList.GetItemRectangle(MousePoint.UpListIndex).Top + 1
+            PhantomEdit.Height = lstCharList.GetItemRectangle(MousePoint.UpListIndex).Height
             PhantomEdit.Left = MainColLefts(x)
             PhantomEdit.Width = MainColWidths(x)
             PhantomEdit.Text = PhantomTrait.TagItem(PhantomTagItem)

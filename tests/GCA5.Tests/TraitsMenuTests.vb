@@ -228,6 +228,22 @@ Public Class TraitsMenuTests
     End Sub
 
     <Fact>
+    Public Sub ClassicAttributeScoreEditsTheClickedRow()
+        Dim L = Attributes(), Lst = L.lstCharList
+        ' A click in the score column of the first row edits that row, whichever row was painted last.
+        Dim T = W.Run(Function() CType(Lst.Items(0), RefField).Data)
+        Dim E = W.Run(Function() New MouseEventArgs(MouseButtons.Left, 1, CType(Field(L, "MainColLefts"), Integer())(Array.IndexOf(CType(Field(L, "SubHeads"), String()), "Score")) + 2, Lst.GetItemRectangle(0).Top + 2, 0))
+        Send(Lst, "OnMouseDown", E)
+        Send(Lst, "OnMouseUp", E)
+        W.Run(Sub()
+                  Dim Box = Lst.Controls.OfType(Of TextBox).Single
+                  Box.Text = "13"
+                  Lst.Focus()
+              End Sub)
+        Assert.Equal("13", W.Run(Function() T.TagItem("score")))
+    End Sub
+
+    <Fact>
     Public Sub TagGroupingListsTraitsWhateverTheSpellingOfTheirValues()
         ' Advantages grouped by a tag: values differing only in case, numbers written two ways, and
         ' chosen values that every trait matches each still list both traits.
