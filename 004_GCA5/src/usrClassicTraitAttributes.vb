@@ -1616,10 +1616,15 @@ Public Class usrClassicTraitAttributes
         bmTest = Nothing
 
         itemFlag = 0
-        ' Index 0 is the "All categories" entry. Any other index n draws MyCats item n, so the
-        ' combo must list the MyCats entries in order right after that first entry.
+        ' Index 0 is the "All categories" entry and index 1 the custom filter when one is used.
+        ' The MyCats entries follow in order, so they start one index later with the custom filter.
         If e.Index = 0 Then
             itemtext = "All categories"
+        ElseIf UIConfig.UseCustomFilter(MyListType) AndAlso e.Index = 1 Then
+            itemtext = UIConfig.CustomFilter(MyListType)
+        ElseIf UIConfig.UseCustomFilter(MyListType) Then
+            itemtext = MyCats.Item(e.Index - 1).Name
+            itemFlag = MyCats.Item(e.Index - 1).Flag
         Else
             itemtext = MyCats.Item(e.Index).Name
             itemFlag = MyCats.Item(e.Index).Flag

@@ -244,6 +244,30 @@ Public Class TraitsMenuTests
     End Sub
 
     <Fact>
+    Public Sub ClassicAttributesCategoryBoxDrawsTheCustomFilter()
+        Dim L = Attributes(), Old = W.Run(Function() GCA5.UIConfig.CustomFilter(1))
+        Try
+            W.Run(Sub()
+                      GCA5.UIConfig.UseCustomFilter(1) = True
+                      GCA5.UIConfig.CustomFilter(1) = "catany: Basic"
+                      L.Rebuild()
+                  End Sub)
+            ' Every entry is drawn, as the owner-drawn box does when it drops down.
+            For i = 0 To W.Run(Function() L.comboCats.Items.Count) - 1
+                Using B As New Bitmap(200, 20), G = Graphics.FromImage(B)
+                    Send(L.comboCats, "OnDrawItem", New DrawItemEventArgs(G, L.comboCats.Font, New Rectangle(0, 0, 200, 20), i, DrawItemState.None))
+                End Using
+            Next
+        Finally
+            W.Run(Sub()
+                      GCA5.UIConfig.UseCustomFilter(1) = False
+                      GCA5.UIConfig.CustomFilter(1) = Old
+                      L.Rebuild()
+                  End Sub)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TagGroupingListsTraitsWhateverTheSpellingOfTheirValues()
         ' Advantages grouped by a tag: values differing only in case, numbers written two ways, and
         ' chosen values that every trait matches each still list both traits.
