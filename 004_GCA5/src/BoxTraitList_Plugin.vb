@@ -892,9 +892,10 @@ Public Class BoxTraitList_Plugin
         MousePoint.DownLocation = e.Location
         MousePoint.DownListIndex = lstBox.IndexFromPoint(New Point(e.X, e.Y))
         ' ActiveItem is whichever row lstBox_DrawItem painted last, which is not necessarily the
-        ' row under the pointer.
+        ' row under the pointer, so a press on a row takes that row instead.
         If ActiveItem Is Nothing Then Exit Sub
         Dim curField As RefField = ActiveItem.ActiveField
+        If MousePoint.DownListIndex >= 0 Then curField = lstBox.Items(MousePoint.DownListIndex)
         If curField Is Nothing Then Exit Sub
 
         m_ActiveField = curField
@@ -3075,7 +3076,7 @@ Public Class BoxTraitList_Plugin
         'Set up a PHANTOM TEXTBOX
         If ActiveItem Is Nothing Then Return False
         If ActiveItem.ActiveField.Data Is Nothing Then Return False
-        If MousePoint.DownListIndex = MousePoint.UpListIndex Then
+        If MousePoint.DownListIndex = MousePoint.UpListIndex AndAlso MousePoint.UpListIndex >= 0 Then
             For iCol = 0 To UBound(CharColLefts)
                 If MousePoint.UpLocation.X >= CharColLefts(iCol) AndAlso MousePoint.UpLocation.X <= CharColLefts(iCol) + CharColWidths(iCol) Then
                     idx = iCol
@@ -3088,7 +3089,7 @@ Public Class BoxTraitList_Plugin
         End If
         If idx = -1 Then Return False
 
-        PhantomTrait = ActiveItem.ActiveField.Data
+        PhantomTrait = lstBox.Items(MousePoint.UpListIndex).Data
         SupportedBox = False
         ' Editable cells are "level" and "points" for types 9 and 10 (unless Maneuver is 2) and
         ' "qty" for type 11. Points edit the "basepoints" tag, and quantity edits the "count" tag.
@@ -3129,8 +3130,8 @@ Public Class BoxTraitList_Plugin
             lstBox.Controls.Add(PhantomEdit)
 
             PhantomEdit.BorderStyle = BorderStyle.None
-            PhantomEdit.Top = ActiveItem.Bounds.Top + 1
-            PhantomEdit.Height = ActiveItem.Bounds.Height
+            PhantomEdit.Top = lstBox.GetItemRectangle(MousePoint.UpListIndex).Top + 1
+            PhantomEdit.Height = lstBox.GetItemRectangle(MousePoint.UpListIndex).Height
             PhantomEdit.Left = CharColLefts(idx)
             PhantomEdit.Width = CharColWidths(idx)
             PhantomEdit.Text = PhantomTrait.TagItem(PhantomTagItem)

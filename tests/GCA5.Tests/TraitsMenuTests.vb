@@ -291,4 +291,66 @@ Public Class TraitsMenuTests
             Pick(V)
         Next
     End Sub
+
+    ''' <summary>Presses and releases the left button at P over the list, as Windows Forms delivers a click.</summary>
+    Private Sub ClickAt(ByVal L As ListBox, ByVal P As Point)
+        W.Run(Sub()
+                  For Each M In {"OnMouseDown", "OnMouseUp"}
+                      GetType(Control).GetMethod(M, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(L, {New MouseEventArgs(MouseButtons.Left, 1, P.X, P.Y, 0)})
+                  Next
+              End Sub)
+    End Sub
+
+    ''' <summary>The Unified view's Skills box, with Bow and Knife added; Bow's row is clicked once.</summary>
+    Private Function SkillsBox(ByRef Bow As GCATrait) As GCA5.BoxTraitList_Plugin
+        Bow = AddAndSelect("Bow", TraitTypes.Skills)
+        AddAndSelect("Knife", TraitTypes.Skills)
+        Dim B = W.Run(Function()
+                          Dim All As Func(Of Control, IEnumerable(Of Control)) = Function(c) c.Controls.Cast(Of Control).SelectMany(Function(k) All(k).Prepend(k))
+                          Return All(W.Form).OfType(Of GCA5.BoxTraitList_Plugin).First(Function(x) x.ItemType = TraitTypes.Skills)
+                      End Function)
+        ClickAt(B.lstBox, W.Run(Function() New Point(B.lstBox.Width \ 3, B.lstBox.GetItemRectangle(0).Top + 2)))
+        Return B
+    End Function
+
+    <Fact>
+    Public Sub UnifiedSkillButtonActsOnItsRowWhenAnotherRowWasPaintedLast()
+        ' Bow's row (the first) is selected and every row repainted, Knife's last; then Bow's plus
+        ' button is clicked.
+        Dim Bow As GCATrait = Nothing, L = SkillsBox(Bow).lstBox, Before = W.Run(Function() Bow.BasePoints)
+        Dim Plus = W.Run(Function()
+                             L.ClearSelected()
+                             L.SetSelected(0, True)
+                             L.Refresh()
+                             Dim O = CType(L.Items(0), RefField).FieldObjects.Cast(Of FieldObject).First(Function(b) b.ObjectType = FOType.Plus)
+                             Return New Point(O.Left + 2, O.Top + 2 - CType(L.Items(L.TopIndex), RefField).Top)
+                         End Function)
+        ClickAt(L, Plus)
+        Assert.True(W.Run(Function() Bow.BasePoints) > Before)
+    End Sub
+
+    <Fact>
+    Public Sub UnifiedSkillCellEditsTheClickedRow()
+        ' With in-column editing on, Bow's Points cell is clicked after every row was repainted.
+        Dim Bow As GCATrait = Nothing, B = SkillsBox(Bow), L = B.lstBox
+        Dim Heads = CType(Field(B, "CharSubHeads"), String()), Lefts = CType(Field(B, "CharColLefts"), Integer())
+        Try
+            W.Run(Sub()
+                      B.AllowInColumnEdits = True
+                      B.RebuildDisplay()
+                      L.Refresh()
+                  End Sub)
+            ClickAt(L, W.Run(Function() New Point(Lefts(Array.IndexOf(Heads, "Points")) + 2, L.GetItemRectangle(0).Top + 2)))
+            W.Run(Sub()
+                      L.Controls.OfType(Of TextBox).Single.Text = "4"
+                      L.Focus()
+                  End Sub)
+        Finally
+            W.Run(Sub()
+                      B.AllowInColumnEdits = False
+                      B.RebuildDisplay()
+                  End Sub)
+        End Try
+        Assert.Equal(4.0, W.Run(Function() Bow.BasePoints))
+    End Sub
 End Class
