@@ -212,7 +212,7 @@ Partial Public Class usrClassicTraitLists
         End If
 
         'can we even consider this?
-        If MousePoint.DownListIndex = MousePoint.UpListIndex Then
+        If MousePoint.DownListIndex = MousePoint.UpListIndex AndAlso MousePoint.UpListIndex >= 0 Then
             For X = 0 To UBound(CharColLefts)
                 If MousePoint.UpLocation.X >= CharColLefts(X) AndAlso _
                     MousePoint.UpLocation.X <= CharColLefts(X) + CharColWidths(X) Then
@@ -229,7 +229,7 @@ Partial Public Class usrClassicTraitLists
             Return False
         End If
 
-        PhantomTrait = ActiveItem.ActiveField.Data
+        PhantomTrait = lstCharList.Items(MousePoint.UpListIndex).Data
         'phantomcolid is one of those magic "this is phantom-editable" values.
         PhantomEditApproved = False
         ' Only list types 9 and 10 (level or points) and 11 (qty) are editable in place, and types
@@ -268,10 +268,10 @@ Partial Public Class usrClassicTraitLists
             AddHandler PhantomEdit.Validating, AddressOf Phantom_Validating
             lstCharList.Controls.Add(PhantomEdit)
             PhantomEdit.BorderStyle = BorderStyle.None
-            ' The box is sized to the active row and the hit column and right-aligned to sit over
+            ' The box is sized to the clicked row and the hit column and right-aligned to sit over
             ' the drawn value.
-            PhantomEdit.Top = ActiveItem.Bounds.Top + 1
-            PhantomEdit.Height = ActiveItem.Bounds.Height
+            PhantomEdit.Top = lstCharList.GetItemRectangle(MousePoint.UpListIndex).Top + 1
+            PhantomEdit.Height = lstCharList.GetItemRectangle(MousePoint.UpListIndex).Height
             PhantomEdit.Left = CharColLefts(phantomColID)
             PhantomEdit.Width = CharColWidths(phantomColID)
             PhantomEdit.Text = PhantomTrait.TagItem(PhantomTagItem)
@@ -544,13 +544,13 @@ Partial Public Class usrClassicTraitLists
             Exit Sub
         End If
 
-        ' Index 0 is the "All categories" entry, and every other index reads MyCats at the same
-        ' index.
+        ' Index 0 is the "All categories" entry. Every other index draws the entry the combo lists
+        ' there, with the flag of this type's category of that name in MyCats, if there is one.
         If e.Index = 0 Then
             myText = "All categories"
         Else
-            myText = MyCats.Item(e.Index).Name
-            myFlag = MyCats.Item(e.Index).Flag
+            myText = comboCats.Items(e.Index)
+            If MyCats.Contains(MyCurrentListType & LCase(myText)) Then myFlag = MyCats.Item(MyCurrentListType & LCase(myText)).Flag
         End If
 
         myStringFormatLeftTop.Alignment = StringAlignment.Near

@@ -353,4 +353,56 @@ Public Class TraitsMenuTests
         End Try
         Assert.Equal(4.0, W.Run(Function() Bow.BasePoints))
     End Sub
+
+    <Fact>
+    Public Sub ClassicSkillCellEditsTheClickedRow()
+        ' The first row's Points cell is clicked after every row was repainted, the last row last.
+        AddAndSelect("Bow", TraitTypes.Skills)
+        AddAndSelect("Knife", TraitTypes.Skills)
+        Click("toolbitClassicMode")
+        W.Call("ChangeClassicTabByTraitType", CInt(TraitTypes.Skills))
+        Dim L = W.Form.usrTraits.lstCharList, T = W.Run(Function() CType(L.Items(0), RefField).Data)
+        Dim Heads = CType(Field(W.Form.usrTraits, "CharSubHeads"), String()), Lefts = CType(Field(W.Form.usrTraits, "CharColLefts"), Integer())
+        W.Run(Sub() L.Refresh())
+        ClickAt(L, W.Run(Function() New Point(Lefts(Array.IndexOf(Heads, "Points")) + 2, L.GetItemRectangle(0).Top + 2)))
+        W.Run(Sub()
+                  L.Controls.OfType(Of TextBox).Single.Text = "4"
+                  L.Focus()
+              End Sub)
+        Assert.Equal(4.0, W.Run(Function() T.BasePoints))
+    End Sub
+
+    <Fact>
+    Public Sub ClassicCategoryBoxDrawsTheEntriesItLists()
+        ' The character lacks one of the library's skill categories, so the box is owner-drawn, and a
+        ' custom filter is listed; each entry draws the text the box lists there.
+        Click("toolbitClassicMode")
+        W.Call("ChangeClassicTabByTraitType", CInt(TraitTypes.Skills))
+        Dim L = W.Form.usrTraits, Old = W.Run(Function() GCA5.UIConfig.CustomFilter(TraitTypes.Skills))
+        Try
+            Dim Wrong = W.Run(Function()
+                                  Sys.CurChar.Cats.Remove(Sys.CurChar.Cats.Cast(Of Category).Last(Function(k) k.ItemType = TraitTypes.Skills).CollectionKey)
+                                  Sys.CurChar.InitCombinedCatList()
+                                  GCA5.UIConfig.UseCustomFilter(TraitTypes.Skills) = True
+                                  GCA5.UIConfig.CustomFilter(TraitTypes.Skills) = "catany: Combat"
+                                  L.ReBuildCharItems()
+                                  Return Enumerable.Range(1, L.comboCats.Items.Count - 1).Where(
+                                      Function(i)
+                                          Using B As New Bitmap(200, 20), G = Graphics.FromImage(B), R As New Bitmap(200, 20), H = Graphics.FromImage(R), F As New StringFormat(StringFormatFlags.NoWrap) With {.LineAlignment = StringAlignment.Center}
+                                              L.comboCats.GetType.GetMethod("OnDrawItem", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(L.comboCats, {New DrawItemEventArgs(G, L.comboCats.Font, New Rectangle(0, 0, 200, 20), i, DrawItemState.None)})
+                                              H.Clear(SystemColors.Window)
+                                              H.DrawString(L.comboCats.Items(i), L.comboCats.Font, SystemBrushes.ControlText, New RectangleF(16, 0, 184, 20), F)
+                                              ' The text is compared right of the flag icon's column.
+                                              Return Enumerable.Range(0, 184 * 20).Any(Function(p) B.GetPixel(16 + p Mod 184, p \ 184) <> R.GetPixel(16 + p Mod 184, p \ 184))
+                                          End Using
+                                      End Function).ToArray
+                              End Function)
+            Assert.Empty(Wrong)
+        Finally
+            W.Run(Sub()
+                      GCA5.UIConfig.UseCustomFilter(TraitTypes.Skills) = False
+                      GCA5.UIConfig.CustomFilter(TraitTypes.Skills) = Old
+                  End Sub)
+        End Try
+    End Sub
 End Class
