@@ -190,6 +190,13 @@ Public Class TraitsMenuTests
         W.Run(Sub() C.GetType.GetMethod(Method, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {E.GetType}, Nothing).Invoke(C, {E}))
     End Sub
 
+    ''' <summary>Presses and releases the left button at P over the list, as Windows Forms delivers a click.</summary>
+    Private Sub ClickAt(ByVal L As ListBox, ByVal P As Point)
+        For Each M In {"OnMouseDown", "OnMouseUp"}
+            Send(L, M, New MouseEventArgs(MouseButtons.Left, 1, P.X, P.Y, 0))
+        Next
+    End Sub
+
     <Fact>
     Public Sub ClassicAttributesCopyOnceAKey()
         Dim L = Attributes(), Copies = 0
@@ -232,9 +239,7 @@ Public Class TraitsMenuTests
         Dim L = Attributes(), Lst = L.lstCharList
         ' A click in the score column of the first row edits that row, whichever row was painted last.
         Dim T = W.Run(Function() CType(Lst.Items(0), RefField).Data)
-        Dim E = W.Run(Function() New MouseEventArgs(MouseButtons.Left, 1, CType(Field(L, "MainColLefts"), Integer())(Array.IndexOf(CType(Field(L, "SubHeads"), String()), "Score")) + 2, Lst.GetItemRectangle(0).Top + 2, 0))
-        Send(Lst, "OnMouseDown", E)
-        Send(Lst, "OnMouseUp", E)
+        ClickAt(Lst, W.Run(Function() New Point(CType(Field(L, "MainColLefts"), Integer())(Array.IndexOf(CType(Field(L, "SubHeads"), String()), "Score")) + 2, Lst.GetItemRectangle(0).Top + 2)))
         W.Run(Sub()
                   Dim Box = Lst.Controls.OfType(Of TextBox).Single
                   Box.Text = "13"
@@ -290,15 +295,6 @@ Public Class TraitsMenuTests
             Pick(A)
             Pick(V)
         Next
-    End Sub
-
-    ''' <summary>Presses and releases the left button at P over the list, as Windows Forms delivers a click.</summary>
-    Private Sub ClickAt(ByVal L As ListBox, ByVal P As Point)
-        W.Run(Sub()
-                  For Each M In {"OnMouseDown", "OnMouseUp"}
-                      GetType(Control).GetMethod(M, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(L, {New MouseEventArgs(MouseButtons.Left, 1, P.X, P.Y, 0)})
-                  Next
-              End Sub)
     End Sub
 
     ''' <summary>The Unified view's Skills box, with Bow and Knife added; Bow's row is clicked once.</summary>
